@@ -14,7 +14,7 @@ Partial Public Class Service1
     Public Sub RefreshUOM(lastSyncd As DateTime?, filter As String)
         ' Refreshes sharing this lock key run one at a time. A second caller waits here until the
         ' first has finished.
-        SyncLock LockManager.RefreshLock(ToDoer.refreshUOM.ToString())
+        SyncLock LockManager.GetLock(ToDoer.refreshUOM.ToString())
             Dim doRefreshAll As Boolean = False
 
             Dim OdataParams As String = ""
@@ -22,10 +22,10 @@ Partial Public Class Service1
             Try
                 ' BeginTransaction below needs an open connection, so this must return one already
                 ' open or Nothing.
-                Dim Conn As SqlConnection = CreateConnection()
+                Dim Conn As SqlConnection = ConnectDB()
 
                 If Conn Is Nothing Then
-                    LogItOut("No Database Connection", 1, False, "", "", 1, "", "", "")
+                    LogError("No Database Connection", 1, False, "", "", 1, "", "", "")
                     Return
                 End If
 
@@ -34,11 +34,11 @@ Partial Public Class Service1
                 If Not lastSyncd.HasValue OrElse IsDBNull(lastSyncd) OrElse filter <> "" Then
                     doRefreshAll = True
 
-                    If m_ShowExtendedLogging Then
-                        LogItOut("Refreshing All UOMs", 4, False, "", "", 1, "", "", "")
+                    If verbose Then
+                        LogError("Refreshing All UOMs", 4, False, "", "", 1, "", "", "")
                     End If
                 Else
-                    OdataParams = "&$filter=ModifiedOn gt DateTime'" & GetDateTimeForOdata(lastSyncd, True, False, True)
+                    OdataParams = "&$filter=ModifiedOn gt DateTime'" & FormatDate(lastSyncd, True, False, True)
                 End If
 
                 'include filter if exists
@@ -51,7 +51,7 @@ Partial Public Class Service1
                 Try
                     Dim connectionDetailsBo = CreateApiConfig(ServiceConfigurations.RefreshUOM & OdataParams)
 
-                    WriteJSonGetMessage(connectionDetailsBo, "")
+                    SetQueryString(connectionDetailsBo, "")
 
                     Using httpClient As HttpClient = New HttpClient()
                         ' The timeout applies to each page request on its own.
@@ -59,16 +59,16 @@ Partial Public Class Service1
 
                         Dim myResponse As HttpResponseMessage = Nothing
 
-                        WriteMyGetMessageTimoutIsEnd(connectionDetailsBo)
+                        CheckAuthToken(connectionDetailsBo)
 
                         ' This Exit Sub still runs the Finally that closes the connection, and it
                         ' leaves the last-sync time untouched.
-                        If MainEndpoint Is Nothing Then
+                        If AuthToken Is Nothing Then
                             Exit Sub
                         End If
 
                         ' The bearer token is read once and reused for every page request.
-                        httpClient.DefaultRequestHeaders.Authorization = New AuthenticationHeaderValue("Bearer", MainEndpoint.AccessToken)
+                        httpClient.DefaultRequestHeaders.Authorization = New AuthenticationHeaderValue("Bearer", AuthToken.AccessToken)
                         httpClient.DefaultRequestHeaders.Accept.Add(New MediaTypeWithQualityHeaderValue("application/json"))
 
                         Dim fullUri As Uri
@@ -83,9 +83,9 @@ Partial Public Class Service1
                         Do
                             ' $skip is the number of records collected so far, so each request
                             ' starts where the previous page ended.
-                            WriteMyConnectionParams(connectionDetailsBo, "$top=" & PageSize & "&$skip=" & uomList.Count & OdataParams)
+                            SetQueryString(connectionDetailsBo, "$top=" & PageSize & "&$skip=" & uomList.Count & OdataParams)
 
-                            fullUri = New Uri(connectionDetailsBo.GetConnectString(""))
+                            fullUri = New Uri(connectionDetailsBo.getURI(""))
 
                             Try
                                 ' Any request exception ends the refresh before the database is
@@ -93,7 +93,7 @@ Partial Public Class Service1
                                 myResponse = httpClient.GetAsync(fullUri).Result
                             Catch ex As Exception
                                 If ex.Message.IndexOf(EXCEPTION_BASE_UNABLE_TO_CONNECT) > -1 AndAlso ex.InnerException IsNot Nothing AndAlso ex.InnerException.Message.IndexOf(EXCEPTION_HIGHER_NO_CONNECTION) > -1 Then
-                                    LogItOut("Unable to refresh from internet - no or bad connection", 1, False, "", "", 1, "", "", "")
+                                    LogError("Unable to refresh from internet - no or bad connection", 1, False, "", "", 1, "", "", "")
                                 End If
 
                                 Return
@@ -104,7 +104,7 @@ Partial Public Class Service1
                                 ''If it worked store it in the database
                                 Try
                                     If myJSON <> "" Then
-                                        jsonList = JsonConvert.DeserializeObject(Of List(Of ApiRecords.DirectoryRecord))(ReadJSonMessage(myJSON).ToString())
+                                        jsonList = JsonConvert.DeserializeObject(Of List(Of ApiRecords.DirectoryRecord))(LoadJsonArray(myJSON).ToString())
 
                                         If jsonList.Count > 0 Then
                                             uomList.AddRange(jsonList)
@@ -119,15 +119,15 @@ Partial Public Class Service1
                                 End Try
                             Else
                                 'response failure
-                                LogItOut("UOM Refresh response is not valid - " & myResponse.ReasonPhrase, 1, False, "", "", 1, "", "", "")
+                                LogError("UOM Refresh response is not valid - " & myResponse.ReasonPhrase, 1, False, "", "", 1, "", "", "")
                                 ' A non-success status leaves the table and the last-sync time
                                 ' unchanged.
                                 Exit Sub 'this should exit the method
                             End If
                         Loop While uomList.Count > 0 AndAlso uomList.Count Mod PageSize = 0
 
-                        If m_ShowExtendedLogging Then
-                            LogItOut(uomList.Count & " UOMs retrieved from the internet", 4, False, "", "", 1, "", "", "")
+                        If verbose Then
+                            LogError(uomList.Count & " UOMs retrieved from the internet", 4, False, "", "", 1, "", "", "")
                         End If
 
                         ''rebuild the DB with the values here
@@ -181,17 +181,17 @@ Partial Public Class Service1
                                     Dim uomItr As Integer
 
                                     For uomItr = 0 To uomList.Count - 1
-                                        updateCommand.Parameters("@UOMName").Value = uomList(uomItr).ODataID
+                                        updateCommand.Parameters("@UOMName").Value = uomList(uomItr).code
 
-                                        If uomList(uomItr).UPCCode IsNot Nothing Then
-                                            updateCommand.Parameters("@UPCCode").Value = uomList(uomItr).UPCCode
+                                        If uomList(uomItr).displayName IsNot Nothing Then
+                                            updateCommand.Parameters("@UPCCode").Value = uomList(uomItr).displayName
                                         Else
                                             ' ADO.NET treats a parameter value of Nothing as not
                                             ' supplied, so a missing UPC code is sent as DBNull.
                                             updateCommand.Parameters("@UPCCode").Value = DBNull.Value
                                         End If
 
-                                        updateCommand.Parameters("@ModifiedOn").Value = uomList(uomItr).ModifiedOn
+                                        updateCommand.Parameters("@ModifiedOn").Value = uomList(uomItr).lastModifiedDateTime
 
                                         Try
                                             ' After an update that matches no row, the command
@@ -217,7 +217,7 @@ Partial Public Class Service1
 
                                                 updateCommand.ExecuteNonQuery()
                                             Else
-                                                LogItOut("Failed unknown exception duplicate key - " & ex.Message, 1, False, "", "", 1, "", "", "")
+                                                LogError("Failed unknown exception duplicate key - " & ex.Message, 1, False, "", "", 1, "", "", "")
                                             End If
                                         End Try
                                     Next
@@ -229,24 +229,24 @@ Partial Public Class Service1
                             ' The last-sync time is stored only after the commit. A failure before
                             ' this point keeps the previous value, so the next run asks for the
                             ' same range again.
-                            SetLastSyncd(EntityRefreshNames.UOMMaster, Conn)
+                            RaiseEvent updateDatabaseToShopify(EntityRefreshNames.UOMMaster, Conn)
 
-                            If m_ShowExtendedLogging Then
-                                LogItOut("Finished Refreshing UOMs from the internet", 4, False, "", "", 1, "", "", "")
+                            If verbose Then
+                                LogError("Finished Refreshing UOMs from the internet", 4, False, "", "", 1, "", "", "")
                             End If
                         End Using
                     End Using
 
-                    SetLastSyncd(EntityRefreshNames.UOMMaster, Conn)
+                    RaiseEvent updateDatabaseToShopify(EntityRefreshNames.UOMMaster, Conn)
                 Catch ex As Exception
-                    LogItOut("UOM refresh failed - " & ex.Message, 1, False, "", "", 1, "", "", "")
+                    LogError("UOM refresh failed - " & ex.Message, 1, False, "", "", 1, "", "", "")
                 Finally
                     ' This runs on every path out of the inner Try, including the early Exit Sub
                     ' and Return.
                     Conn.Close()
                 End Try
             Catch ex As Exception
-                LogItOut("UOM refresh error - " & ex.Message, 1, False, "", "", 1, "", "", "")
+                LogError("UOM refresh error - " & ex.Message, 1, False, "", "", 1, "", "", "")
             End Try
 
             Exit Sub 'this should exit the method
@@ -254,26 +254,26 @@ Partial Public Class Service1
     End Sub
 
     Public Sub RefreshLocations(lastSyncd As DateTime?, filter As String)
-        SyncLock LockManager.RefreshLock(ToDoer.refreshLocations.ToString())
+        SyncLock LockManager.GetLock(ToDoer.refreshLocations.ToString())
             Dim doRefreshAll As Boolean = False
 
             Dim OdataParams As String = ""
 
             Try
-                Dim Conn As SqlConnection = CreateConnection()
+                Dim Conn As SqlConnection = ConnectDB()
 
                 If Conn Is Nothing Then
-                    LogItOut("No Database Connection", 1, False, "", "", 1, "", "", "")
+                    LogError("No Database Connection", 1, False, "", "", 1, "", "", "")
                 Else
                     ' As in RefreshUOM, a non-empty filter forces the full-refresh path.
                     If Not lastSyncd.HasValue OrElse IsDBNull(lastSyncd) OrElse filter <> "" Then
                         doRefreshAll = True
 
-                        If m_ShowExtendedLogging Then
-                            LogItOut("Refreshing All Locations", 4, False, "", "", 1, "", "", "")
+                        If verbose Then
+                            LogError("Refreshing All Locations", 4, False, "", "", 1, "", "", "")
                         End If
                     Else
-                        OdataParams = "&$filter=ModifiedOn gt DateTime'" & GetDateTimeForOdata(lastSyncd, True, False, True)
+                        OdataParams = "&$filter=ModifiedOn gt DateTime'" & FormatDate(lastSyncd, True, False, True)
                     End If
 
                     'include filter if exists
@@ -291,13 +291,13 @@ Partial Public Class Service1
 
                             Dim myResponse As HttpResponseMessage = Nothing
 
-                            WriteMyGetMessageTimoutIsEnd(connectionDetailsBo)
+                            CheckAuthToken(connectionDetailsBo)
 
-                            If MainEndpoint Is Nothing Then
+                            If AuthToken Is Nothing Then
                                 Exit Sub
                             End If
 
-                            httpClient.DefaultRequestHeaders.Authorization = New AuthenticationHeaderValue("Bearer", MainEndpoint.AccessToken)
+                            httpClient.DefaultRequestHeaders.Authorization = New AuthenticationHeaderValue("Bearer", AuthToken.AccessToken)
                             httpClient.DefaultRequestHeaders.Accept.Add(New MediaTypeWithQualityHeaderValue("application/json"))
 
                             Dim fullUri As Uri
@@ -308,9 +308,9 @@ Partial Public Class Service1
                             ' Paging stops on a short or empty page. For 1000 records, the third
                             ' request with skip 1000 returns nothing.
                             Do
-                                WriteMyConnectionParams(connectionDetailsBo, "$top=" & PageSize & "&$skip=" & locationList.Count & OdataParams)
+                                SetQueryString(connectionDetailsBo, "$top=" & PageSize & "&$skip=" & locationList.Count & OdataParams)
 
-                                fullUri = New Uri(connectionDetailsBo.GetConnectString(""))
+                                fullUri = New Uri(connectionDetailsBo.getURI(""))
 
                                 Try
                                     ' Any request exception returns before the database is
@@ -318,7 +318,7 @@ Partial Public Class Service1
                                     myResponse = httpClient.GetAsync(fullUri).Result
                                 Catch ex As Exception
                                     If ex.Message.IndexOf(EXCEPTION_BASE_UNABLE_TO_CONNECT) > -1 AndAlso ex.InnerException IsNot Nothing AndAlso ex.InnerException.Message.IndexOf(EXCEPTION_HIGHER_NO_CONNECTION) > -1 Then
-                                        LogItOut("Unable to refresh from internet - no or bad connection", 1, False, "", "", 1, "", "", "")
+                                        LogError("Unable to refresh from internet - no or bad connection", 1, False, "", "", 1, "", "", "")
                                     End If
 
                                     Return
@@ -329,7 +329,7 @@ Partial Public Class Service1
                                     ''If it worked store it in the database
                                     Try
                                         If myJSON <> "" Then
-                                            jsonList = JsonConvert.DeserializeObject(Of List(Of ApiRecords.CodeNameCatalog))(ReadJSonMessage(myJSON).ToString())
+                                            jsonList = JsonConvert.DeserializeObject(Of List(Of ApiRecords.CodeNameCatalog))(LoadJsonArray(myJSON).ToString())
 
                                             If jsonList.Count > 0 Then
                                                 locationList.AddRange(jsonList)
@@ -339,17 +339,17 @@ Partial Public Class Service1
                                         End If
 
                                     Catch ex As Exception
-                                        LogItOut(EntityRefreshNames.UOMMaster & " fail - " & ex.Message, 1, False, "", "", 1, "", "", "")
+                                        LogError(EntityRefreshNames.LocationMaster & " fail - " & ex.Message, 1, False, "", "", 1, "", "", "")
                                     End Try
                                 Else
                                     'response failure
-                                    LogItOut("Location Refresh response is not valid - " & myResponse.ReasonPhrase, 1, False, "", "", 1, "", "", "")
+                                    LogError("Location Refresh response is not valid - " & myResponse.ReasonPhrase, 1, False, "", "", 1, "", "", "")
                                     Exit Sub 'this should exit the method
                                 End If
                             Loop While locationList.Count > 0 AndAlso locationList.Count Mod PageSize = 0
 
-                            If m_ShowExtendedLogging Then
-                                LogItOut(locationList.Count & " Locations retrieved from the internet", 4, False, "", "", 1, "", "", "")
+                            If verbose Then
+                                LogError(locationList.Count & " Locations retrieved from the internet", 4, False, "", "", 1, "", "", "")
                             End If
 
                             ''rebuild the DB with the values here
@@ -397,17 +397,17 @@ Partial Public Class Service1
                                         Dim sitecoreItr As Integer
 
                                         For sitecoreItr = 0 To locationList.Count - 1
-                                            updateCommand.Parameters("@LocationName").Value = locationList(sitecoreItr).ODataID
+                                            updateCommand.Parameters("@LocationName").Value = locationList(sitecoreItr).code
 
-                                            If locationList(sitecoreItr).Company IsNot Nothing Then
-                                                updateCommand.Parameters("@Company").Value = locationList(sitecoreItr).Company
+                                            If locationList(sitecoreItr).name IsNot Nothing Then
+                                                updateCommand.Parameters("@Company").Value = locationList(sitecoreItr).name
                                             Else
                                                 ' A missing company is sent as DBNull, because a
                                                 ' parameter value of Nothing counts as not supplied.
                                                 updateCommand.Parameters("@Company").Value = DBNull.Value
                                             End If
 
-                                            updateCommand.Parameters("@ModifiedOn").Value = locationList(sitecoreItr).ModifiedOn
+                                            updateCommand.Parameters("@ModifiedOn").Value = locationList(sitecoreItr).systemModifiedAt
 
                                             Try
                                                 ' The command text carries over to the next record
@@ -427,7 +427,7 @@ Partial Public Class Service1
 
                                                     updateCommand.ExecuteNonQuery()
                                                 Else
-                                                    LogItOut("Failed unknown exception duplicate key - " & ex.Message, 1, False, "", "", 1, "", "", "")
+                                                    LogError("Failed unknown exception duplicate key - " & ex.Message, 1, False, "", "", 1, "", "", "")
                                                 End If
                                             End Try
                                         Next
@@ -438,23 +438,23 @@ Partial Public Class Service1
 
                                 ' This is reached only after a successful commit, so failed runs
                                 ' repeat the same range next time.
-                                SetLastSyncd(EntityRefreshNames.LocationMaster, Conn)
+                                RaiseEvent updateDatabaseToShopify(EntityRefreshNames.LocationMaster, Conn)
 
-                                If m_ShowExtendedLogging Then
-                                    LogItOut("Finished Refreshing Locations from the internet", 4, False, "", "", 1, "", "", "")
+                                If verbose Then
+                                    LogError("Finished Refreshing Locations from the internet", 4, False, "", "", 1, "", "", "")
                                 End If
                             End Using
                         End Using
 
-                        SetLastSyncd(EntityRefreshNames.LocationMaster, Conn)
+                        RaiseEvent updateDatabaseToShopify(EntityRefreshNames.LocationMaster, Conn)
                     Catch ex As Exception
-                        LogItOut("Location refresh failed - " & ex.Message, 1, False, "", "", 1, "", "", "")
+                        LogError("Location refresh failed - " & ex.Message, 1, False, "", "", 1, "", "", "")
                     Finally
                         Conn.Close()
                     End Try
                 End If
             Catch ex As Exception
-                LogItOut("Location refresh error - " & ex.Message, 1, False, "", "", 1, "", "", "")
+                LogError("Location refresh error - " & ex.Message, 1, False, "", "", 1, "", "", "")
             End Try
 
             Exit Sub 'this should exit the method

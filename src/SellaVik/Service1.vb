@@ -28,11 +28,11 @@ Partial Public Class Service1
             Dim fullSync As Boolean = False
             Dim Token As String = ""
             Try
-                Dim SQLconn As System.Data.SqlClient.SqlConnection = Utils.getSQLConn
+                Dim SQLconn As System.Data.SqlClient.SqlConnection = Utils.ConnectDB()
                 ' BeginTransaction later needs an open connection, so getSQLConn must hand one
                 ' back already open. Nothing ends the run before any request is made.
                 If SQLconn Is Nothing Then
-                    Utils.LogError(Utils.GetResourceString("NOSQLCONN"), 1)
+                    Utils.LogError(GetResourceString("NOSQLCONN"), 1)
                     Exit Sub
                 End If
                 ' Any non-empty filter takes the full-reload path, so the clearing statements run
@@ -40,11 +40,11 @@ Partial Public Class Service1
                 ' below.
                 If lastSyncd Is Nothing OrElse lastSyncd = System.DateTime.MinValue OrElse filter <> "" Then
                     fullSync = True
-                    If LogDetailedInfo() = True Then Utils.LogError(Utils.GetResourceString("FULLSYNCRUN"), 4)
+                    If Utils.verbose = True Then Utils.LogError(GetResourceString("FULLSYNCRUN"), 4)
                 Else
                     ' Incremental runs fetch only customers modified since lastSyncd. This text
                     ' goes into the endpoint and into each page request.
-                    Token = GetResourceString("CUSTMODIFIEDFILTER", CleanDate(lastSyncd, True, False, True))
+                    Token = GetResourceString("CUSTMODIFIEDFILTER", Utils.FormatDate(lastSyncd, True, False, True))
                 End If
                 If filter <> "" Then
                     ' IIf evaluates both resource calls before it chooses one.
@@ -78,7 +78,7 @@ Partial Public Class Service1
                                 ' the third request skips 1000 when PageSize is 500. Token is also
                                 ' appended to every page's query string.
                                 Utils.SetQueryString(apiSettings, GetResourceString("HABCTOKENSTRING1") & PageSize & GetResourceString("HABCTOKEN3") & NAVCustomerString.Count & Token)
-                                Dim Url As Uri = New Uri(apiSettings.BuildUrl(""))
+                                Dim Url As Uri = New Uri(apiSettings.getURI(""))
                                 Try
                                     requestMessage = webClient.GetAsync(Url).Result
                                 Catch ex As Exception
@@ -99,7 +99,7 @@ Partial Public Class Service1
                                         ' nothing. The loop condition is then checked against the
                                         ' unchanged count.
                                         If JSONCust <> "" Then
-                                            NAVCustomers = JsonConvert.DeserializeObject(Of List(Of ApiRecords.Customer))(JsonToString(JSONCust).ToString())
+                                            NAVCustomers = JsonConvert.DeserializeObject(Of List(Of ApiRecords.Customer))(Utils.LoadJsonArray(JSONCust).ToString())
                                             ' An empty page means the previous page was the last
                                             ' one. A run with no records at all also ends here.
                                             If NAVCustomers.Count > 0 Then
@@ -117,7 +117,7 @@ Partial Public Class Service1
                                     Exit Sub
                                 End If
                             Loop While NAVCustomerString.Count > 0 AndAlso NAVCustomerString.Count Mod PageSize = 0
-                            If LogDetailedInfo() Then Utils.LogError(NAVCustomerString.Count & GetResourceString("RECORDSRETRIEVED"), 4)
+                            If Utils.verbose Then Utils.LogError(NAVCustomerString.Count & GetResourceString("RECORDSRETRIEVED"), 4)
                             ' Clearing and writing share one transaction. An exception that
                             ' escapes before Commit leaves the transaction uncommitted when it is
                             ' disposed. Disposing it then rolls it back and keeps the previous
@@ -219,7 +219,7 @@ Partial Public Class Service1
                                         mySqlCmd.Transaction = SQLTrans
 
                                         For currentRec = 0 To NAVCustomerString.Count - 1
-                                            mySqlCmd.Parameters(GetResourceString("SQLCUSTNAME")).Value = NAVCustomerString(currentRec).customerName
+                                            mySqlCmd.Parameters(GetResourceString("SQLCUSTNAME")).Value = NAVCustomerString(currentRec).displayName
                                             ' ADO.NET treats a parameter whose Value is Nothing as
                                             ' not supplied, so missing text fields are sent as
                                             ' DBNull.Value instead.
@@ -228,8 +228,8 @@ Partial Public Class Service1
                                             Else
                                                 mySqlCmd.Parameters(GetResourceString("SQLFIELDCONTACT")).Value = DBNull.Value
                                             End If
-                                            If NAVCustomerString(currentRec).mainPhone IsNot Nothing Then
-                                                mySqlCmd.Parameters(GetResourceString("SQLFIELDMAINPHONE")).Value = NAVCustomerString(currentRec).mainPhone
+                                            If NAVCustomerString(currentRec).phoneNumber IsNot Nothing Then
+                                                mySqlCmd.Parameters(GetResourceString("SQLFIELDMAINPHONE")).Value = NAVCustomerString(currentRec).phoneNumber
                                             Else
                                                 mySqlCmd.Parameters(GetResourceString("SQLFIELDMAINPHONE")).Value = DBNull.Value
                                             End If
@@ -238,8 +238,8 @@ Partial Public Class Service1
                                             Else
                                                 mySqlCmd.Parameters(GetResourceString("SQLFIELDOTHERPHONE")).Value = DBNull.Value
                                             End If
-                                            If NAVCustomerString(currentRec).email1 IsNot Nothing Then
-                                                mySqlCmd.Parameters(GetResourceString("SQLFIELDEMAIL1")).Value = NAVCustomerString(currentRec).email1
+                                            If NAVCustomerString(currentRec).email IsNot Nothing Then
+                                                mySqlCmd.Parameters(GetResourceString("SQLFIELDEMAIL1")).Value = NAVCustomerString(currentRec).email
                                             Else
                                                 mySqlCmd.Parameters(GetResourceString("SQLFIELDEMAIL1")).Value = DBNull.Value
                                             End If
@@ -253,22 +253,22 @@ Partial Public Class Service1
                                             Else
                                                 mySqlCmd.Parameters(GetResourceString("SQLFIELDCOUNTRY")).Value = DBNull.Value
                                             End If
-                                            If NAVCustomerString(currentRec).fax IsNot Nothing Then
-                                                mySqlCmd.Parameters(GetResourceString("SQLFIELDFAX")).Value = NAVCustomerString(currentRec).fax
+                                            If NAVCustomerString(currentRec).faxNo IsNot Nothing Then
+                                                mySqlCmd.Parameters(GetResourceString("SQLFIELDFAX")).Value = NAVCustomerString(currentRec).faxNo
                                             Else
                                                 mySqlCmd.Parameters(GetResourceString("SQLFIELDFAX")).Value = DBNull.Value
                                             End If
                                             If NAVCustomerString(currentRec).contactsInformation IsNot Nothing AndAlso NAVCustomerString(currentRec).contactsInformation.Count > 0 Then
                                                 If NAVCustomerString(currentRec).contactsInformation.FindIndex(Function(e) e.contactAlternateEmail IsNot Nothing) > -1 Then
-                                                    mySqlCmd.Parameters(GetResourceString("SQLFIELDEMAIL3")).Value = NAVCustomerString(currentRec).contactsInformation(0).contactAlternateEmail
+                                                    mySqlCmd.Parameters(GetResourceString("SQLFIELDEMAIL3")).Value = NAVCustomerString(currentRec).contactsInformation.Find(Function(e) e.contactAlternateEmail IsNot Nothing).contactAlternateEmail
                                                 Else
                                                     mySqlCmd.Parameters(GetResourceString("SQLFIELDEMAIL3")).Value = DBNull.Value
                                                 End If
                                             Else
                                                 mySqlCmd.Parameters(GetResourceString("SQLFIELDEMAIL3")).Value = DBNull.Value
                                             End If
-                                            If NAVCustomerString(currentRec).address IsNot Nothing Then
-                                                mySqlCmd.Parameters(GetResourceString("SQLFIELDADDRESS")).Value = NAVCustomerString(currentRec).address
+                                            If NAVCustomerString(currentRec).addressLine1 IsNot Nothing Then
+                                                mySqlCmd.Parameters(GetResourceString("SQLFIELDADDRESS")).Value = NAVCustomerString(currentRec).addressLine1
                                             Else
                                                 mySqlCmd.Parameters(GetResourceString("SQLFIELDADDRESS")).Value = DBNull.Value
                                             End If
@@ -282,8 +282,8 @@ Partial Public Class Service1
                                             Else
                                                 mySqlCmd.Parameters(GetResourceString("SQLFIELDSTATE")).Value = DBNull.Value
                                             End If
-                                            If NAVCustomerString(currentRec).zip IsNot Nothing Then
-                                                mySqlCmd.Parameters(GetResourceString("SQLFIELDZIP")).Value = NAVCustomerString(currentRec).zip
+                                            If NAVCustomerString(currentRec).postalCode IsNot Nothing Then
+                                                mySqlCmd.Parameters(GetResourceString("SQLFIELDZIP")).Value = NAVCustomerString(currentRec).postalCode
                                             Else
                                                 mySqlCmd.Parameters(GetResourceString("SQLFIELDZIP")).Value = DBNull.Value
                                             End If
@@ -298,17 +298,17 @@ Partial Public Class Service1
                                                 mySqlCmd.Parameters(GetResourceString("SQLFIELDTAXID")).Value = DBNull.Value
                                                 mySqlCmd.Parameters(GetResourceString("SQLFIELDTAXREGNO")).Value = DBNull.Value
                                             End If
-                                            mySqlCmd.Parameters(GetResourceString("SQLFIELDLIMIT")).Value = NAVCustomerString(currentRec).limit
+                                            mySqlCmd.Parameters(GetResourceString("SQLFIELDLIMIT")).Value = NAVCustomerString(currentRec).creditLimit
                                             mySqlCmd.Parameters(GetResourceString("SQLFIELDCUSTDISCPERC")).Value = NAVCustomerString(currentRec).customerDiscountPerc
-                                            mySqlCmd.Parameters(GetResourceString("SQLFIELDTAXLIABILITY")).Value = NAVCustomerString(currentRec).taxLiability
-                                            If NAVCustomerString(currentRec).currency IsNot Nothing Then
-                                                mySqlCmd.Parameters(GetResourceString("SQLFIELDCURRENCY")).Value = NAVCustomerString(currentRec).currency
+                                            mySqlCmd.Parameters(GetResourceString("SQLFIELDTAXLIABILITY")).Value = NAVCustomerString(currentRec).taxLiable
+                                            If NAVCustomerString(currentRec).currencyCode IsNot Nothing Then
+                                                mySqlCmd.Parameters(GetResourceString("SQLFIELDCURRENCY")).Value = NAVCustomerString(currentRec).currencyCode
                                             Else
                                                 mySqlCmd.Parameters(GetResourceString("SQLFIELDCURRENCY")).Value = DBNull.Value
                                             End If
-                                            mySqlCmd.Parameters(GetResourceString("SQLFIELDLASTDATEMODIFIED")).Value = NAVCustomerString(currentRec).systemModifiedAt
-                                            If NAVCustomerString(currentRec).paymentTerms IsNot Nothing AndAlso NAVCustomerString(currentRec).paymentTerms.code IsNot Nothing Then
-                                                mySqlCmd.Parameters(GetResourceString("SQLFIELDPAYMENTTERMS")).Value = NAVCustomerString(currentRec).paymentTerms.code
+                                            mySqlCmd.Parameters(GetResourceString("SQLFIELDLASTDATEMODIFIED")).Value = NAVCustomerString(currentRec).lastModifiedDateTime
+                                            If NAVCustomerString(currentRec).paymentTerm IsNot Nothing AndAlso NAVCustomerString(currentRec).paymentTerm.code IsNot Nothing Then
+                                                mySqlCmd.Parameters(GetResourceString("SQLFIELDPAYMENTTERMS")).Value = NAVCustomerString(currentRec).paymentTerm.code
                                             Else
                                                 mySqlCmd.Parameters(GetResourceString("SQLFIELDPAYMENTTERMS")).Value = DBNull.Value
                                             End If
@@ -328,13 +328,13 @@ Partial Public Class Service1
                                             Else
                                                 mySqlCmd.Parameters(GetResourceString("SQLFIELDSHIPMETHOD")).Value = DBNull.Value
                                             End If
-                                            If NAVCustomerString(currentRec).customerGroup IsNot Nothing Then
-                                                mySqlCmd.Parameters(GetResourceString("SQLFIELDGROUP")).Value = NAVCustomerString(currentRec).customerGroup
+                                            If NAVCustomerString(currentRec).customerPriceGroup IsNot Nothing Then
+                                                mySqlCmd.Parameters(GetResourceString("SQLFIELDGROUP")).Value = NAVCustomerString(currentRec).customerPriceGroup
                                             Else
                                                 mySqlCmd.Parameters(GetResourceString("SQLFIELDGROUP")).Value = DBNull.Value
                                             End If
-                                            If NAVCustomerString(currentRec).sellerCode IsNot Nothing Then
-                                                mySqlCmd.Parameters(GetResourceString("SQLFIELDSELLERCODE")).Value = NAVCustomerString(currentRec).sellerCode
+                                            If NAVCustomerString(currentRec).salespersonCode IsNot Nothing Then
+                                                mySqlCmd.Parameters(GetResourceString("SQLFIELDSELLERCODE")).Value = NAVCustomerString(currentRec).salespersonCode
                                             Else
                                                 mySqlCmd.Parameters(GetResourceString("SQLFIELDSELLERCODE")).Value = DBNull.Value
                                             End If
@@ -375,7 +375,7 @@ Partial Public Class Service1
                                 ' still open. RaiseEvent is synchronous, so handlers finish before
                                 ' the connection is closed.
                                 RaiseEvent updateDatabaseToShopify(GetResourceString("CUST_OBJECT"), SQLconn)
-                                If LogDetailedInfo() Then Utils.LogError(GetResourceString("CUSTREPLICATED"), 4)
+                                If Utils.verbose Then Utils.LogError(GetResourceString("CUSTREPLICATED"), 4)
                             Finally
                                 If Not SQLTrans Is Nothing Then
                                     SQLTrans.Dispose()

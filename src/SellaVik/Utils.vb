@@ -119,7 +119,7 @@ Namespace SellaVik
 			Return oParams
 		End Function
 
-		Public Shared Sub LogError(ByVal msg As String, ByVal categ As Integer, ByVal toSQL As Boolean, Optional ByVal doc As String = "", Optional ByVal erpno As String = "", Optional ByVal success As Integer = 1, Optional ByVal user As String = "", Optional ByVal doctype As String = "", Optional ByVal xml As String = "")
+		Public Shared Sub LogError(ByVal msg As String, ByVal categ As Integer, Optional ByVal toSQL As Boolean = False, Optional ByVal doc As String = "", Optional ByVal erpno As String = "", Optional ByVal success As Integer = 1, Optional ByVal user As String = "", Optional ByVal doctype As String = "", Optional ByVal xml As String = "")
 			SyncLock LockManager.GetLock(StringTable.DecodeStringAt2400Len16())
 				Try
 					If eventCount >= 65000 Then
@@ -143,7 +143,7 @@ Namespace SellaVik
 
 					End If
 
-					EventLog.WriteEntry(myServName & StringTable.DecodeStringAt742Len14(), msg, categ, eventCount)
+					EventLog.WriteEntry(myServName & StringTable.DecodeStringAt742Len14(), msg, CType(categ, EventLogEntryType), eventCount)
 				Catch ex As Exception
 				End Try
 
@@ -283,6 +283,28 @@ Namespace SellaVik
 			End Try
 		End Function
 
+
+		''' <summary>
+		''' Formats a date (a Date, a date text, Nothing or DBNull) as text: with the time when withTime,
+		''' in a file-name safe form when forFileName, in UTC with a Z for an OData filter when forOData,
+		''' and otherwise in the ISO form SQL Server reads. Nothing or DBNull gives "".
+		''' </summary>
+		Public Shared Function FormatDate(ByVal value As Object, ByVal withTime As Boolean, ByVal forFileName As Boolean, Optional ByVal forOData As Boolean = False) As String
+			If value Is Nothing OrElse IsDBNull(value) Then Return ""
+			Dim d As Date = CDate(value)
+			If forFileName Then Return d.ToString(If(withTime, "yyyyMMdd_HHmmss", "yyyyMMdd"))
+			If forOData AndAlso withTime Then Return d.ToUniversalTime().ToString("yyyy-MM-ddTHH:mm:ssZ")
+			Return d.ToString(If(withTime, "yyyy-MM-ddTHH:mm:ss", "yyyy-MM-dd"))
+		End Function
+
+		''' <summary>
+		''' Sets the page query of a request: keeps the entity part of apiEndpoint (up to its first "?" or
+		''' "&amp;") and puts "?" and the query after it, so a filter in the endpoint is sent only once.
+		''' </summary>
+		Friend Shared Sub SetQueryString(ByVal settings As ApiRecords.ApiConnectionSettings, ByVal query As String)
+			Dim entity As String = settings.apiEndpoint.Split("?"c, "&"c)(0)
+			settings.apiEndpoint = If(query = "", entity, entity & "?" & query)
+		End Sub
 
 		Private Shared dbPassword As String
 		Private Shared aString As String

@@ -850,6 +850,48 @@ Partial Module ApiRecords
 
 #End Region
 
+
+        Partial Friend Class SalesCreditMemoSerializationConditions
+            Friend Shared Function IsIdSpecified(c As Object) As Boolean
+                Return DirectCast(c, SalesCreditMemo).idSpecified
+            End Function
+            Friend Shared Function IsNumberSpecified(c As Object) As Boolean
+                Return DirectCast(c, SalesCreditMemo).numberSpecified
+            End Function
+            Friend Shared Function IsExternalDocumentNumberSpecified(c As Object) As Boolean
+                Return DirectCast(c, SalesCreditMemo).externalDocumentNumberSpecified
+            End Function
+            Friend Shared Function IsCreditMemoDateSpecified(c As Object) As Boolean
+                Return DirectCast(c, SalesCreditMemo).creditMemoDateSpecified
+            End Function
+            Friend Shared Function IsPostingDateSpecified(c As Object) As Boolean
+                Return DirectCast(c, SalesCreditMemo).postingDateSpecified
+            End Function
+            Friend Shared Function IsCustomerNumberSpecified(c As Object) As Boolean
+                Return DirectCast(c, SalesCreditMemo).customerNumberSpecified
+            End Function
+            Friend Shared Function IsCustomerNameSpecified(c As Object) As Boolean
+                Return DirectCast(c, SalesCreditMemo).customerNameSpecified
+            End Function
+            Friend Shared Function IsCurrencyCodeSpecified(c As Object) As Boolean
+                Return DirectCast(c, SalesCreditMemo).currencyCodeSpecified
+            End Function
+            Friend Shared Function IsPaymentTermsIdSpecified(c As Object) As Boolean
+                Return DirectCast(c, SalesCreditMemo).paymentTermsIdSpecified
+            End Function
+            Friend Shared Function IsShipmentMethodIdSpecified(c As Object) As Boolean
+                Return DirectCast(c, SalesCreditMemo).shipmentMethodIdSpecified
+            End Function
+            Friend Shared Function IsSalespersonSpecified(c As Object) As Boolean
+                Return DirectCast(c, SalesCreditMemo).salespersonSpecified
+            End Function
+            Friend Shared Function IsDiscountAmountSpecified(c As Object) As Boolean
+                Return DirectCast(c, SalesCreditMemo).discountAmountSpecified
+            End Function
+            Friend Shared Function IsDiscountAppliedBeforeTaxSpecified(c As Object) As Boolean
+                Return DirectCast(c, SalesCreditMemo).discountAppliedBeforeTaxSpecified
+            End Function
+        End Class
     End Class
 End Module
 End Namespace

@@ -67,6 +67,7 @@ Partial Module ApiRecords
         Public Property contactName As String
         Public Property contactType As String
         Public Property relatedType As String
+        Public Property contactAlternateEmail As String
     End Class
 
     Public Class DirectoryRecord

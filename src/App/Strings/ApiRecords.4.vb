@@ -613,6 +613,33 @@ Partial Friend Module ApiRecords
         End Function
         Public Property unitPrice As Decimal
 
+
+        Friend Class SalesOrderLineSerializationConditions
+            Friend Shared Function ReadIdSpecified(c As Object) As Boolean
+                Return DirectCast(c, SalesOrderLine).idSpecified
+            End Function
+            Friend Shared Function ReadDocumentIdSpecified(c As Object) As Boolean
+                Return DirectCast(c, SalesOrderLine).documentIdSpecified
+            End Function
+            Friend Shared Function ReadSequenceSpecified(c As Object) As Boolean
+                Return DirectCast(c, SalesOrderLine).sequenceSpecified
+            End Function
+            Friend Shared Function ReadLineTypeSpecified(c As Object) As Boolean
+                Return DirectCast(c, SalesOrderLine).lineTypeSpecified
+            End Function
+            Friend Shared Function ReadLineObjectNumberSpecified(c As Object) As Boolean
+                Return DirectCast(c, SalesOrderLine).lineObjectNumberSpecified
+            End Function
+            Friend Shared Function ReadDescriptionSpecified(c As Object) As Boolean
+                Return DirectCast(c, SalesOrderLine).descriptionSpecified
+            End Function
+            Friend Shared Function ReadUnitOfMeasureCodeSpecified(c As Object) As Boolean
+                Return DirectCast(c, SalesOrderLine).unitOfMeasureCodeSpecified
+            End Function
+            Friend Shared Function ReadQuantitySpecified(c As Object) As Boolean
+                Return DirectCast(c, SalesOrderLine).quantitySpecified
+            End Function
+        End Class
     End Class
 
 End Module

@@ -449,6 +449,87 @@ Partial Module ApiRecords
             End Set
         End Property
 
+        Property contact As String
+            Get
+                Return _contact
+            End Get
+            Set(value As String)
+                _contact = value
+            End Set
+        End Property
+
+        Property otherPhone As String
+            Get
+                Return _otherPhone
+            End Get
+            Set(value As String)
+                _otherPhone = value
+            End Set
+        End Property
+
+        Property email2 As String
+            Get
+                Return _email2
+            End Get
+            Set(value As String)
+                _email2 = value
+            End Set
+        End Property
+
+        Property taxID As String
+            Get
+                Return _taxID
+            End Get
+            Set(value As String)
+                _taxID = value
+            End Set
+        End Property
+
+        Property customerDiscountPerc As Decimal
+            Get
+                Return _customerDiscountPerc
+            End Get
+            Set(value As Decimal)
+                _customerDiscountPerc = value
+            End Set
+        End Property
+
+        Property defaultValueOfInclInShopify As String
+            Get
+                Return _defaultValueOfInclInShopify
+            End Get
+            Set(value As String)
+                _defaultValueOfInclInShopify = value
+            End Set
+        End Property
+
+        Property paymentMethod As String
+            Get
+                Return _paymentMethod
+            End Get
+            Set(value As String)
+                _paymentMethod = value
+            End Set
+        End Property
+
+        Property shipmentMethod As String
+            Get
+                Return _shipmentMethod
+            End Get
+            Set(value As String)
+                _shipmentMethod = value
+            End Set
+        End Property
+
+        Property pricesIncludingVAT As Boolean
+            Get
+                Return _pricesIncludingVAT
+            End Get
+            Set(value As Boolean)
+                _pricesIncludingVAT = value
+            End Set
+        End Property
+
         Private _number As String
         Private _displayName As String
         Private _addressLine1 As String
@@ -478,6 +559,15 @@ Partial Module ApiRecords
         Private _haPrintDiscountVEL As Boolean
         Private _paymentTerm As ApiRecords.PaymentTerm
         Private _contactsInformation As List(Of Contact)
+        Private _contact As String
+        Private _otherPhone As String
+        Private _email2 As String
+        Private _taxID As String
+        Private _customerDiscountPerc As Decimal
+        Private _defaultValueOfInclInShopify As String
+        Private _paymentMethod As String
+        Private _shipmentMethod As String
+        Private _pricesIncludingVAT As Boolean
     End Class
     ''' <summary>
     ''' Like Customer, this class writes every property on every serialization, with defaults for

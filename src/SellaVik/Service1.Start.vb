@@ -1,0 +1,85 @@
+Imports System.Configuration
+Imports System.Data.SqlClient
+Imports System.ServiceProcess
+Imports App.Strings
+Imports Microsoft.Identity.Client
+
+Namespace SellaVik
+Partial Public Class Service1
+    Inherits ServiceBase
+
+    ''' <summary>Raised after a refresh has committed, to record its sync.</summary>
+    Public Event updateDatabaseToShopify(ByVal key As String, ByVal conn As SqlConnection)
+    ''' <summary>Raised after a refresh has ended, to run its follow-up.</summary>
+    Public Event updateDatabaseFromShopify(ByVal key As String, ByVal conn As SqlConnection)
+
+    ''' <summary>One MSAL application for the process, so its cache serves a token until it expires.</summary>
+    Private Shared authApp As IConfidentialClientApplication
+    Private WithEvents tickTimer As New System.Timers.Timer With {.AutoReset = False}
+    ''' <summary>The start time of the previous tick; Nothing before the first, so that one is a full run.</summary>
+    Private lastTick As Date?
+
+    Public Shared Sub Main()
+        ServiceBase.Run(New Service1 With {.ServiceName = "SellaVik"})
+    End Sub
+
+    Protected Overrides Sub OnStart(ByVal args() As String)
+        Dim settings = ConfigurationManager.AppSettings
+        Utils.server = settings("server")
+        Utils.database = settings("database")
+        Utils.login = settings("login")
+        Utils.Passw = settings("Passw")
+        Utils.WinAuth = CBool(settings("WinAuth"))
+        Utils.BCclientID = settings("BCclientID")
+        Utils.BCclientSecret = settings("BCclientSecret")
+        Utils.BCtenant = settings("BCtenant")
+        Utils.BCcomp = settings("BCcomp")
+        Utils.BCinstance = settings("BCinstance")
+        Utils.BCapiGroup = settings("BCapiGroup")
+        Utils.verbose = CBool(settings("verbose"))
+        Utils.Path1 = System.IO.Path.GetDirectoryName(GetType(Service1).Assembly.Location)
+        Utils.myServName = settings("myServName")
+        Utils.myEventLogFile = settings("myEventLogFile")
+        Utils.eventCount = CInt(settings(StringTable.DecodeStringAt27850Len20()))
+        tickTimer.Interval = CDbl(settings("intervalSeconds")) * 1000
+        tickTimer.Start()
+    End Sub
+
+    Protected Overrides Sub OnStop()
+        tickTimer.Stop()
+    End Sub
+
+    Private Sub tickTimer_Elapsed(ByVal sender As Object, ByVal e As System.Timers.ElapsedEventArgs) Handles tickTimer.Elapsed
+        Dim started As Date = Now
+        Try
+            RefreshCustomers(lastTick, "")
+            RefreshUOM(lastTick, "")
+            RefreshLocations(lastTick, "")
+            lastTick = started
+        Finally
+            tickTimer.Start()
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Fills the Shared AuthToken with a client-credentials token for the settings' client, tenant
+    ''' and scope. On failure the error is logged and AuthToken is Nothing.
+    ''' </summary>
+    Friend Shared Sub CheckAuthToken(ByVal settings As ApiRecords.ApiConnectionSettings)
+        Try
+            If authApp Is Nothing Then
+                authApp = ConfidentialClientApplicationBuilder.Create(settings.ClientId).WithClientSecret(settings.ClientSecret).WithTenantId(settings.tenantId).Build()
+            End If
+            AuthToken = authApp.AcquireTokenForClient({settings.apiScope}).ExecuteAsync().Result
+        Catch ex As Exception
+            AuthToken = Nothing
+            Utils.LogError(ex.Message, 1)
+        End Try
+    End Sub
+
+    ''' <summary>The project's named string for key, with args put into its {0}, {1}... places.</summary>
+    Public Shared Function GetResourceString(ByVal key As String, ByVal ParamArray args() As Object) As String
+        Return String.Format(My.Resources.ResourceManager.GetString(key), args)
+    End Function
+End Class
+End Namespace

@@ -1,0 +1,222 @@
+' Stand-in for the project's hidden string table (see README): one member for each name the
+' files in the build call, each returning String.Empty. The owner drops in the real table.
+Namespace App.Strings
+    Friend Module StringTable
+        Function DecodeStringAt10296Len52() As String
+            Return String.Empty
+        End Function
+        Function DecodeStringAt10746Len32() As String
+            Return String.Empty
+        End Function
+        Function DecodeStringAt11090Len32() As String
+            Return String.Empty
+        End Function
+        Function DecodeStringAt11332Len32() As String
+            Return String.Empty
+        End Function
+        Function DecodeStringAt1168Len10() As String
+            Return String.Empty
+        End Function
+        Function DecodeStringAt12084Len32() As String
+            Return String.Empty
+        End Function
+        Function DecodeStringAt12106Len2() As String
+            Return String.Empty
+        End Function
+        Function DecodeStringAt12290Len10() As String
+            Return String.Empty
+        End Function
+        Function DecodeStringAt12300Len32() As String
+            Return String.Empty
+        End Function
+        Function DecodeStringAt12328Len4() As String
+            Return String.Empty
+        End Function
+        Function DecodeStringAt12332Len16() As String
+            Return String.Empty
+        End Function
+        Function DecodeStringAt13314Len32() As String
+            Return String.Empty
+        End Function
+        Function DecodeStringAt13316Len30() As String
+            Return String.Empty
+        End Function
+        Function DecodeStringAt14272Len26() As String
+            Return String.Empty
+        End Function
+        Function DecodeStringAt14386Len28() As String
+            Return String.Empty
+        End Function
+        Function DecodeStringAt15672Len32() As String
+            Return String.Empty
+        End Function
+        Function DecodeStringAt16598Len8() As String
+            Return String.Empty
+        End Function
+        Function DecodeStringAt1748Len2() As String
+            Return String.Empty
+        End Function
+        Function DecodeStringAt18808Len24() As String
+            Return String.Empty
+        End Function
+        Function DecodeStringAt20536Len66() As String
+            Return String.Empty
+        End Function
+        Function DecodeStringAt20726Len12() As String
+            Return String.Empty
+        End Function
+        Function DecodeStringAt2160Len18() As String
+            Return String.Empty
+        End Function
+        Function DecodeStringAt21614Len12() As String
+            Return String.Empty
+        End Function
+        Function DecodeStringAt2208Len2() As String
+            Return String.Empty
+        End Function
+        Function DecodeStringAt2400Len16() As String
+            Return String.Empty
+        End Function
+        Function DecodeStringAt2418Len10() As String
+            Return String.Empty
+        End Function
+        Function DecodeStringAt24326Len74() As String
+            Return String.Empty
+        End Function
+        Function DecodeStringAt24736Len18() As String
+            Return String.Empty
+        End Function
+        Function DecodeStringAt27072Len26() As String
+            Return String.Empty
+        End Function
+        Function DecodeStringAt27610Len168() As String
+            Return String.Empty
+        End Function
+        Function DecodeStringAt27626Len6() As String
+            Return String.Empty
+        End Function
+        Function DecodeStringAt27692Len8() As String
+            Return String.Empty
+        End Function
+        Function DecodeStringAt27850Len20() As String
+            Return String.Empty
+        End Function
+        Function DecodeStringAt2880Len248() As String
+            Return String.Empty
+        End Function
+        Function DecodeStringAt28850Len36() As String
+            Return String.Empty
+        End Function
+        Function DecodeStringAt2928Len6() As String
+            Return String.Empty
+        End Function
+        Function DecodeStringAt2992Len8() As String
+            Return String.Empty
+        End Function
+        Function DecodeStringAt3028Len10() As String
+            Return String.Empty
+        End Function
+        Function DecodeStringAt3094Len2() As String
+            Return String.Empty
+        End Function
+        Function DecodeStringAt3128Len14() As String
+            Return String.Empty
+        End Function
+        Function DecodeStringAt31482Len84() As String
+            Return String.Empty
+        End Function
+        Function DecodeStringAt32078Len160() As String
+            Return String.Empty
+        End Function
+        Function DecodeStringAt35488Len142() As String
+            Return String.Empty
+        End Function
+        Function DecodeStringAt36268Len202() As String
+            Return String.Empty
+        End Function
+        Function DecodeStringAt3648Len22() As String
+            Return String.Empty
+        End Function
+        Function DecodeStringAt38328Len20() As String
+            Return String.Empty
+        End Function
+        Function DecodeStringAt38632Len108() As String
+            Return String.Empty
+        End Function
+        Function DecodeStringAt38730Len10() As String
+            Return String.Empty
+        End Function
+        Function DecodeStringAt40332Len30() As String
+            Return String.Empty
+        End Function
+        Function DecodeStringAt40674Len84() As String
+            Return String.Empty
+        End Function
+        Function DecodeStringAt40758Len32() As String
+            Return String.Empty
+        End Function
+        Function DecodeStringAt41194Len110() As String
+            Return String.Empty
+        End Function
+        Function DecodeStringAt41610Len14() As String
+            Return String.Empty
+        End Function
+        Function DecodeStringAt41628Len98() As String
+            Return String.Empty
+        End Function
+        Function DecodeStringAt41776Len90() As String
+            Return String.Empty
+        End Function
+        Function DecodeStringAt44180Len26() As String
+            Return String.Empty
+        End Function
+        Function DecodeStringAt47272Len168() As String
+            Return String.Empty
+        End Function
+        Function DecodeStringAt50712Len80() As String
+            Return String.Empty
+        End Function
+        Function DecodeStringAt50918Len8() As String
+            Return String.Empty
+        End Function
+        Function DecodeStringAt5108Len2() As String
+            Return String.Empty
+        End Function
+        Function DecodeStringAt51398Len16() As String
+            Return String.Empty
+        End Function
+        Function DecodeStringAt51824Len8() As String
+            Return String.Empty
+        End Function
+        Function DecodeStringAt52012Len306() As String
+            Return String.Empty
+        End Function
+        Function DecodeStringAt52242Len16() As String
+            Return String.Empty
+        End Function
+        Function DecodeStringAt5298Len4() As String
+            Return String.Empty
+        End Function
+        Function DecodeStringAt54472Len18() As String
+            Return String.Empty
+        End Function
+        Function DecodeStringAt62Len4() As String
+            Return String.Empty
+        End Function
+        Function DecodeStringAt6456Len32() As String
+            Return String.Empty
+        End Function
+        Function DecodeStringAt742Len14() As String
+            Return String.Empty
+        End Function
+        Function DecodeStringAt742Len2() As String
+            Return String.Empty
+        End Function
+        Function DecodeStringAt8250Len64() As String
+            Return String.Empty
+        End Function
+        Function DecodeStringAt9046Len16() As String
+            Return String.Empty
+        End Function
+    End Module
+End Namespace
