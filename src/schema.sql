@@ -50,3 +50,50 @@ CREATE TABLE Location (
     Company NVARCHAR(100) NULL,
     ModifiedOn DATETIME NULL
 );
+
+CREATE TABLE SyncStatus (
+    TableKey NVARCHAR(50) NOT NULL PRIMARY KEY,
+    LastSyncd DATETIME NULL
+);
+
+CREATE TABLE ItemLocQty (
+    LocationCode NVARCHAR(10) NOT NULL,
+    ItemNo NVARCHAR(20) NOT NULL,
+    QtyOnHand DECIMAL(38, 20) NULL,
+    QtyAvailable DECIMAL(38, 20) NULL,
+    QtyOnSalesOrder DECIMAL(38, 20) NULL,
+    QtyOnPurchOrder DECIMAL(38, 20) NULL,
+    QtyInTransit DECIMAL(38, 20) NULL,
+    QtyOnHold DECIMAL(38, 20) NULL,
+    QtyOffsite DECIMAL(38, 20) NULL,
+    PRIMARY KEY (LocationCode, ItemNo)
+);
+
+CREATE TABLE ShipAgent (
+    Code NVARCHAR(10) NOT NULL PRIMARY KEY,
+    Name NVARCHAR(50) NULL,
+    ModifiedAt DATETIME NULL
+);
+
+-- Documents made on the handhelds, waiting (Status 'Pending') to be sent to the API.
+CREATE TABLE HandDocHeader (
+    DocNo NVARCHAR(20) NOT NULL,
+    UserName NVARCHAR(50) NOT NULL,
+    DocType NVARCHAR(20) NOT NULL,
+    CustomerNo NVARCHAR(20) NULL,
+    ExternalDocNo NVARCHAR(35) NULL,
+    DocDate DATETIME NULL,
+    Status NVARCHAR(20) NOT NULL,
+    PRIMARY KEY (DocNo, UserName)
+);
+
+CREATE TABLE HandDocLine (
+    DocNo NVARCHAR(20) NOT NULL,
+    UserName NVARCHAR(50) NOT NULL,
+    LineNumber INT NOT NULL,
+    ItemNo NVARCHAR(20) NOT NULL,
+    UnitOfMeasure NVARCHAR(10) NULL,
+    Quantity DECIMAL(38, 20) NOT NULL,
+    UnitPrice DECIMAL(38, 20) NOT NULL,
+    PRIMARY KEY (DocNo, UserName, LineNumber)
+);

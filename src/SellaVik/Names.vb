@@ -41,5 +41,12 @@ Namespace SellaVik
         Private Const EXCEPTION_HIGHER_NO_CONNECTION As String = "An error occurred while sending the request."
         ''' <summary>Text SQL Server reports for a duplicate key.</summary>
         Private Const EXCEPTION_DESSUPP_SUPP_UNIQUE As String = "Cannot insert duplicate key"
+
+        ''' <summary>The time SaveSettingValue records as a table's last sync: now.</summary>
+        Private ReadOnly Property CLIENT_ID As Date
+            Get
+                Return Now
+            End Get
+        End Property
     End Class
 End Namespace

@@ -16,14 +16,14 @@ Partial Public Class Service1
         ' The lock object comes from LockManager by a configured key, so concurrent calls for this
         ' table run one at a time. A second call waits here until the first has finished paging
         ' and writing.
-        SyncLock LockManager.Lock(DAL.Factory.GetSettingFromCache("lock_item_loc_qty"))
+        SyncLock LockManager.GetLock(GetResourceString("lock_item_loc_qty"))
             Dim refreshed As Boolean = False
             Dim where As String = ""
 
             Try
-                Dim db As SqlConnection = DAL.Factory.GetDBConnection()
+                Dim db As SqlConnection = Utils.ConnectDB()
                 If db Is Nothing Then
-                    ErrorLogger.Log("Failed to acquire DB connection.", 1, False, "", "", 1, "", "", "")
+                    Utils.LogError("Failed to acquire DB connection.", 1, False, "", "", 1, "", "", "")
                     Return
                 End If
 
@@ -32,19 +32,19 @@ Partial Public Class Service1
                 ' since lastSyncd.
                 If lastSyncd Is Nothing OrElse IsDBNull(lastSyncd) OrElse filter <> "" Then
                     refreshed = True
-                    If DAL.Factory.EnableDebugging Then
-                        ErrorLogger.Log(DAL.Factory.GetSettingFromCache("save_all_message"), 4, False, "", "", 1, "", "", "")
+                    If Utils.verbose Then
+                        Utils.LogError(GetResourceString("save_all_message"), 4, False, "", "", 1, "", "", "")
                     End If
                 Else
-                    where = DAL.Factory.GetSettingFromCache("having_clause") & DataFlowManager.GetLocalSqlDateTime(lastSyncd, True, False, True)
+                    where = GetResourceString("having_clause") & Utils.FormatDate(lastSyncd, True, False, True)
                 End If
 
                 If filter <> "" Then
-                    where = CStr(where & IIf(where <> "", DAL.Factory.GetSettingFromCache("filter_and_clause") & filter, DAL.Factory.GetSettingFromCache("filter_clause") & filter))
+                    where = CStr(where & IIf(where <> "", GetResourceString("filter_and_clause") & filter, GetResourceString("filter_clause") & filter))
                 End If
 
                 Try
-                    Dim connSettings As ApiRecords.ApiConnectionSettings = Utils.CreateApiConfig(DAL.Factory.GetSettingFromCache("item_loc_qty_endpoint") & where)
+                    Dim connSettings As ApiRecords.ApiConnectionSettings = Utils.CreateApiConfig(GetResourceString("item_loc_qty_endpoint") & where)
                     Using client As New HttpClient()
                         ' Applies to each page request separately, not to the whole paging run.
                         client.Timeout = TimeSpan.FromMinutes(3)
@@ -52,11 +52,11 @@ Partial Public Class Service1
 
                         ' One token serves every page of this call. If none is obtained, the call
                         ' ends before any request, and the Finally still closes the connection.
-                        LibraryCancellationHandler.AcquireToken(connSettings)
-                        If LibraryCancellationHandler.cancelToken Is Nothing Then
+                        CheckAuthToken(connSettings)
+                        If AuthToken Is Nothing Then
                             Return
                         End If
-                        client.DefaultRequestHeaders.Authorization = New AuthenticationHeaderValue("Bearer", LibraryCancellationHandler.cancelToken.AccessToken)
+                        client.DefaultRequestHeaders.Authorization = New AuthenticationHeaderValue("Bearer", AuthToken.AccessToken)
                         client.DefaultRequestHeaders.Accept.Add(New MediaTypeWithQualityHeaderValue("application/json"))
 
                         Dim uri As Uri
@@ -71,8 +71,8 @@ Partial Public Class Service1
                         Do
                             ' The query is rebuilt on every pass because the skip value is
                             ' allItems.Count, which grows by the size of each page.
-                            Utils.SetApiQuery(connSettings, DAL.Factory.GetSettingFromCache("multiple_parameters") & PageSize & DAL.Factory.GetSettingFromCache("skip_parameter") & allItems.Count & where)
-                            uri = New Uri(connSettings.GetAPIAddress(""))
+                            Utils.SetQueryString(connSettings, GetResourceString("multiple_parameters") & PageSize & GetResourceString("skip_parameter") & allItems.Count & where)
+                            uri = New Uri(connSettings.getURI(""))
                             Try
                                 ' Blocking on Result wraps request failures in an
                                 ' AggregateException, so the useful reason is in InnerException,
@@ -83,8 +83,8 @@ Partial Public Class Service1
                                 ' and the inner message contain the configured texts. Every
                                 ' request failure ends the call before the database is touched,
                                 ' and the Finally below still closes the connection.
-                                If ex.Message.IndexOf(DAL.Factory.GetSettingFromCache("sync_host_string")) > -1 AndAlso ex.InnerException IsNot Nothing AndAlso ex.InnerException.Message.IndexOf(DAL.Factory.GetSettingFromCache("sync_host_failure_text")) > -1 Then
-                                    ErrorLogger.Log("Cannot reach host. If problem persists, contact administrator.", 1, False, "", "", 1, "", "", "")
+                                If ex.Message.IndexOf(GetResourceString("sync_host_string")) > -1 AndAlso ex.InnerException IsNot Nothing AndAlso ex.InnerException.Message.IndexOf(GetResourceString("sync_host_failure_text")) > -1 Then
+                                    Utils.LogError("Cannot reach host. If problem persists, contact administrator.", 1, False, "", "", 1, "", "", "")
                                 End If
                                 Return
                             End Try
@@ -95,7 +95,7 @@ Partial Public Class Service1
                                 jsonString = result.Content.ReadAsStringAsync().Result
                                 Try
                                     If jsonString <> "" Then
-                                        items = JsonConvert.DeserializeObject(Of List(Of ApiRecords.ItemLocationStock))(DAL.Factory.ConvertODataJson(jsonString).ToString())
+                                        items = JsonConvert.DeserializeObject(Of List(Of ApiRecords.ItemLocationStock))(Utils.LoadJsonArray(jsonString).ToString())
                                         ' An empty page ends paging; this is how a total that is
                                         ' an exact multiple of PageSize stops.
                                         If items.Count > 0 Then
@@ -105,31 +105,31 @@ Partial Public Class Service1
                                         End If
                                     End If
                                 Catch ex As Exception
-                                    ErrorLogger.Log(DAL.Factory.GetSettingFromCache("deserialization_error_message") & ex.Message, 1, False, "", "", 1, "", "", "")
+                                    Utils.LogError(GetResourceString("deserialization_error_message") & ex.Message, 1, False, "", "", 1, "", "", "")
                                     If ex.InnerException IsNot Nothing Then _
-                                    ErrorLogger.Log(DAL.Factory.GetSettingFromCache("deserialization_inner_error_message") & ex.InnerException.Message, 1, False, "", "", 1, "", "", "")
+                                    Utils.LogError(GetResourceString("deserialization_inner_error_message") & ex.InnerException.Message, 1, False, "", "", 1, "", "", "")
                                 End Try
                             Else
-                                ErrorLogger.Log(DAL.Factory.GetSettingFromCache("sync_server_message") & result.ReasonPhrase, 1, False, "", "", 1, "", "", "")
+                                Utils.LogError(GetResourceString("sync_server_message") & result.ReasonPhrase, 1, False, "", "", 1, "", "", "")
                                 Return
                             End If
                         Loop While allItems.Count > 0 AndAlso allItems.Count Mod PageSize = 0
 
-                        If DAL.Factory.EnableDebugging Then ErrorLogger.Log(allItems.Count & DAL.Factory.GetSettingFromCache("returned_results"), 4, False, "", "", 1, "", "", "")
+                        If Utils.verbose Then Utils.LogError(allItems.Count & GetResourceString("returned_results"), 4, False, "", "", 1, "", "", "")
 
                         ' Deletes and writes share one transaction. If anything throws before
                         ' Commit, disposing the uncommitted transaction rolls it back and the
                         ' table keeps its previous contents.
                         Using sqlTran As SqlTransaction = db.BeginTransaction()
                             If refreshed Then
-                                Using locDelete As New SqlCommand(DAL.Factory.GetSettingFromCache("dalrolio_delete_location_quantity"), db)
+                                Using locDelete As New SqlCommand(GetResourceString("dalrolio_delete_location_quantity"), db)
                                     locDelete.Transaction = sqlTran
                                     locDelete.ExecuteNonQuery()
                                 End Using
                                 ' A failure of this second delete is ignored, and the refresh goes
                                 ' on with the first delete still pending in the transaction.
                                 Try
-                                    Using itemDelete As New SqlCommand(DAL.Factory.GetSettingFromCache("item_quantity_on_hand_delete"), db)
+                                    Using itemDelete As New SqlCommand(GetResourceString("item_quantity_on_hand_delete"), db)
                                         itemDelete.Transaction = sqlTran
                                         itemDelete.ExecuteNonQuery()
                                     End Using
@@ -139,8 +139,8 @@ Partial Public Class Service1
 
                             If allItems.Count > 0 Then
 
-                                Dim insertOrUpdate As String = DAL.Factory.GetSettingFromCache("item_quantity_on_hand_insert")
-                                Dim updateSQL As String = DAL.Factory.GetSettingFromCache("item_quantity_on_hand_update")
+                                Dim insertOrUpdate As String = GetResourceString("item_quantity_on_hand_insert")
+                                Dim updateSQL As String = GetResourceString("item_quantity_on_hand_update")
 
 
                                 Dim sqlCmd As String
@@ -155,15 +155,15 @@ Partial Public Class Service1
 
                                 Using itemLoc As SqlCommand = New SqlCommand(sqlCmd, db)
                                     With itemLoc
-                                        .Parameters.Add(DAL.Factory.GetSettingFromCache("parameter_companyid"), SqlDbType.NVarChar)
-                                        .Parameters.Add(DAL.Factory.GetSettingFromCache("parameter_itemid"), SqlDbType.NVarChar)
-                                        .Parameters.Add(DAL.Factory.GetSettingFromCache("parameter_qtyonhand"), SqlDbType.Decimal)
-                                        .Parameters.Add(DAL.Factory.GetSettingFromCache("parameter_qtyallocated"), SqlDbType.Decimal)
-                                        .Parameters.Add(DAL.Factory.GetSettingFromCache("parameter_qtybreakassemblies"), SqlDbType.Decimal)
-                                        .Parameters.Add(DAL.Factory.GetSettingFromCache("parameter_qtyreceivedandorating"), SqlDbType.Decimal)
-                                        .Parameters.Add(DAL.Factory.GetSettingFromCache("parameter_qtyaccountingpurchase"), SqlDbType.Decimal)
-                                        .Parameters.Add(DAL.Factory.GetSettingFromCache("parameter_qtyaccountingproduction"), SqlDbType.Decimal)
-                                        .Parameters.Add(DAL.Factory.GetSettingFromCache("parameter_qtypropstock"), SqlDbType.Decimal)
+                                        .Parameters.Add(GetResourceString("parameter_companyid"), SqlDbType.NVarChar)
+                                        .Parameters.Add(GetResourceString("parameter_itemid"), SqlDbType.NVarChar)
+                                        .Parameters.Add(GetResourceString("parameter_qtyonhand"), SqlDbType.Decimal)
+                                        .Parameters.Add(GetResourceString("parameter_qtyallocated"), SqlDbType.Decimal)
+                                        .Parameters.Add(GetResourceString("parameter_qtybreakassemblies"), SqlDbType.Decimal)
+                                        .Parameters.Add(GetResourceString("parameter_qtyreceivedandorating"), SqlDbType.Decimal)
+                                        .Parameters.Add(GetResourceString("parameter_qtyaccountingpurchase"), SqlDbType.Decimal)
+                                        .Parameters.Add(GetResourceString("parameter_qtyaccountingproduction"), SqlDbType.Decimal)
+                                        .Parameters.Add(GetResourceString("parameter_qtypropstock"), SqlDbType.Decimal)
 
                                         .Transaction = sqlTran
                                     End With
@@ -171,15 +171,15 @@ Partial Public Class Service1
                                     ' Looping through global (memory table) and adding it to Table.
 
                                     For i As Integer = 0 To allItems.Count - 1
-                                        itemLoc.Parameters(DAL.Factory.GetSettingFromCache("parameter_companyid")).Value = allItems(i).LocationCode
-                                        itemLoc.Parameters(DAL.Factory.GetSettingFromCache("parameter_itemid")).Value = allItems(i).ItemNo
-                                        itemLoc.Parameters(DAL.Factory.GetSettingFromCache("parameter_qtyonhand")).Value = allItems(i).OnHandInventory
-                                        itemLoc.Parameters(DAL.Factory.GetSettingFromCache("parameter_qtyallocated")).Value = allItems(i).AvailableInventory
-                                        itemLoc.Parameters(DAL.Factory.GetSettingFromCache("parameter_qtybreakassemblies")).Value = allItems(i).QtyOnSalesOrder
-                                        itemLoc.Parameters(DAL.Factory.GetSettingFromCache("parameter_qtyreceivedandorating")).Value = allItems(i).QtyOnPurchOrder
-                                        itemLoc.Parameters(DAL.Factory.GetSettingFromCache("parameter_qtyaccountingpurchase")).Value = allItems(i).IntransitInventory
-                                        itemLoc.Parameters(DAL.Factory.GetSettingFromCache("parameter_qtyaccountingproduction")).Value = allItems(i).OnHoldInventory
-                                        itemLoc.Parameters(DAL.Factory.GetSettingFromCache("parameter_qtypropstock")).Value = allItems(i).OffsiteInventory
+                                        itemLoc.Parameters(GetResourceString("parameter_companyid")).Value = allItems(i).LocationCode
+                                        itemLoc.Parameters(GetResourceString("parameter_itemid")).Value = allItems(i).ItemNo
+                                        itemLoc.Parameters(GetResourceString("parameter_qtyonhand")).Value = allItems(i).onHandInventory10
+                                        itemLoc.Parameters(GetResourceString("parameter_qtyallocated")).Value = allItems(i).availableInventory10
+                                        itemLoc.Parameters(GetResourceString("parameter_qtybreakassemblies")).Value = allItems(i).qtyonSalesOrder10
+                                        itemLoc.Parameters(GetResourceString("parameter_qtyreceivedandorating")).Value = allItems(i).qtyonPurchOrder10
+                                        itemLoc.Parameters(GetResourceString("parameter_qtyaccountingpurchase")).Value = allItems(i).intransitInventory10
+                                        itemLoc.Parameters(GetResourceString("parameter_qtyaccountingproduction")).Value = allItems(i).onHoldInventory10
+                                        itemLoc.Parameters(GetResourceString("parameter_qtypropstock")).Value = allItems(i).offsiteInventory10
 
                                         Try
                                             ' ExecuteNonQuery returns the affected row count, so 0
@@ -199,11 +199,11 @@ Partial Public Class Service1
                                             ' other failure is logged, the row is skipped and the
                                             ' loop carries on, so the transaction still commits
                                             ' the remaining rows.
-                                            If ex.Message.Contains(DAL.Factory.GetSettingFromCache("primary_key")) Then
+                                            If ex.Message.Contains(GetResourceString("primary_key")) Then
                                                 itemLoc.CommandText = updateSQL
                                                 itemLoc.ExecuteNonQuery()
                                             Else
-                                                ErrorLogger.Log(DAL.Factory.GetSettingFromCache("insert_loc_qty_error") & ex.Message, 1, False, "", "", 1, "", "", "")
+                                                Utils.LogError(GetResourceString("insert_loc_qty_error") & ex.Message, 1, False, "", "", 1, "", "", "")
                                             End If
                                         End Try
                                     Next
@@ -217,26 +217,26 @@ Partial Public Class Service1
                             ' The sync is recorded only after Commit succeeds. SaveSettingValue
                             ' ignores its own errors, so a failed record does not undo the
                             ' committed data.
-                            SaveSettingValue(DAL.Factory.GetSettingFromCache("item_qoh_tb_name"), db)
+                            SaveSettingValue(GetResourceString("item_qoh_tb_name"), db)
 
-                            If DAL.Factory.EnableDebugging Then
-                                ErrorLogger.Log(DAL.Factory.GetSettingFromCache("successful_link"), 4, False, "", "", 1, "", "", "")
+                            If Utils.verbose Then
+                                Utils.LogError(GetResourceString("successful_link"), 4, False, "", "", 1, "", "", "")
                             End If
                         End Using
                     End Using
 
                     ' Runs after the transaction is disposed. item_qoh_tb_name is listed among the
                     ' no-lookup cases there, so for this table it returns before any SQL runs.
-                    ApplyLookupCommand(DAL.Factory.GetSettingFromCache("item_qoh_tb_name"), db)
+                    ApplyLookupCommand(GetResourceString("item_qoh_tb_name"), db)
                 Catch ex As Exception
-                    ErrorLogger.Log(DAL.Factory.GetSettingFromCache("table_error") & ex.Message, 1, False, "", "", 1, "", "", "")
+                    Utils.LogError(GetResourceString("table_error") & ex.Message, 1, False, "", "", 1, "", "", "")
                     If ex.InnerException IsNot Nothing Then _
-                        ErrorLogger.Log(DAL.Factory.GetSettingFromCache("table_inner_error") & ex.InnerException.Message, 1, False, "", "", 1, "", "", "")
+                        Utils.LogError(GetResourceString("table_inner_error") & ex.InnerException.Message, 1, False, "", "", 1, "", "", "")
                 Finally
                     db.Close()
                 End Try
             Catch ex As Exception
-                ErrorLogger.Log(DAL.Factory.GetSettingFromCache("general_database_error") & ex.Message, 1, False, "", "", 1, "", "", "")
+                Utils.LogError(GetResourceString("general_database_error") & ex.Message, 1, False, "", "", 1, "", "", "")
             End Try
         End SyncLock
     End Sub
@@ -246,14 +246,14 @@ Partial Public Class Service1
     ''' lock, so their records are written one at a time. Errors are ignored.
     ''' </summary>
     Private Sub SaveSettingValue(ByVal key As String, ByVal db As SqlConnection)
-        SyncLock LockManager.Lock(DAL.Factory.GetSettingFromCache("lock_sync_settings"))
+        SyncLock LockManager.GetLock(GetResourceString("lock_sync_settings"))
             Try
-                Using sqlCmd As New SqlCommand(DAL.Factory.GetSettingFromCache("s_dict_company"), db)
+                Using sqlCmd As New SqlCommand(GetResourceString("s_dict_company"), db)
                     With sqlCmd
-                        .Parameters.Add(DAL.Factory.GetSettingFromCache("parameter_companyid"), SqlDbType.NVarChar)
-                        .Parameters(DAL.Factory.GetSettingFromCache("parameter_companyid")).Value = Utils.FormatValue(CLIENT_ID, True, False)
-                        .Parameters.Add(DAL.Factory.GetSettingFromCache("parameter_key"), SqlDbType.NVarChar)
-                        .Parameters(DAL.Factory.GetSettingFromCache("parameter_key")).Value = key
+                        .Parameters.Add(GetResourceString("parameter_companyid"), SqlDbType.NVarChar)
+                        .Parameters(GetResourceString("parameter_companyid")).Value = Utils.FormatDate(CLIENT_ID, True, False)
+                        .Parameters.Add(GetResourceString("parameter_key"), SqlDbType.NVarChar)
+                        .Parameters(GetResourceString("parameter_key")).Value = key
                         .ExecuteNonQuery()
                     End With
                 End Using
@@ -271,14 +271,14 @@ Partial Public Class Service1
     End Function
 
     Public Sub RefreshShipAgents(ByVal lastSyncd As Date?, ByVal filter As String)
-        SyncLock LockManager.Lock(DAL.Factory.GetSettingFromCache("lock_ship_agents"))
+        SyncLock LockManager.GetLock(GetResourceString("lock_ship_agents"))
             Dim refreshed As Boolean = False
             Dim where As String = ""
 
             Try
-                Dim db As SqlConnection = DAL.Factory.GetDBConnection()
+                Dim db As SqlConnection = Utils.ConnectDB()
                 If db Is Nothing Then
-                    ErrorLogger.Log("Failed to acquire DB connection.", 1, False, "", "", 1, "", "", "")
+                    Utils.LogError("Failed to acquire DB connection.", 1, False, "", "", 1, "", "", "")
                     Return
                 End If
 
@@ -286,28 +286,28 @@ Partial Public Class Service1
                 ' and refill.
                 If lastSyncd Is Nothing OrElse IsDBNull(lastSyncd) OrElse filter <> "" Then
                     refreshed = True
-                    If DAL.Factory.EnableDebugging Then
-                        ErrorLogger.Log(DAL.Factory.GetSettingFromCache("save_all_message"), 4, False, "", "", 1, "", "", "")
+                    If Utils.verbose Then
+                        Utils.LogError(GetResourceString("save_all_message"), 4, False, "", "", 1, "", "", "")
                     End If
                 Else
-                    where = DAL.Factory.GetSettingFromCache("having_clause") & DataFlowManager.GetLocalSqlDateTime(lastSyncd, True, False, True)
+                    where = GetResourceString("having_clause") & Utils.FormatDate(lastSyncd, True, False, True)
                 End If
 
                 If filter <> "" Then
-                    where = CStr(where & IIf(where <> "", DAL.Factory.GetSettingFromCache("filter_and_clause") & filter, DAL.Factory.GetSettingFromCache("filter_clause") & filter))
+                    where = CStr(where & IIf(where <> "", GetResourceString("filter_and_clause") & filter, GetResourceString("filter_clause") & filter))
                 End If
 
                 Try
-                    Dim connSettings As ApiRecords.ApiConnectionSettings = Utils.CreateApiConfig(DAL.Factory.GetSettingFromCache("ship_agent_endpoint") & where)
+                    Dim connSettings As ApiRecords.ApiConnectionSettings = Utils.CreateApiConfig(GetResourceString("ship_agent_endpoint") & where)
                     Using client As New HttpClient()
                         client.Timeout = TimeSpan.FromMinutes(3)
                         Dim result As HttpResponseMessage = Nothing
 
-                        LibraryCancellationHandler.AcquireToken(connSettings)
-                        If LibraryCancellationHandler.cancelToken Is Nothing Then
+                        CheckAuthToken(connSettings)
+                        If AuthToken Is Nothing Then
                             Return
                         End If
-                        client.DefaultRequestHeaders.Authorization = New AuthenticationHeaderValue("Bearer", LibraryCancellationHandler.cancelToken.AccessToken)
+                        client.DefaultRequestHeaders.Authorization = New AuthenticationHeaderValue("Bearer", AuthToken.AccessToken)
                         client.DefaultRequestHeaders.Accept.Add(New MediaTypeWithQualityHeaderValue("application/json"))
 
                         Dim uri As Uri
@@ -316,13 +316,13 @@ Partial Public Class Service1
                         Dim items As New List(Of ApiRecords.CodeNameEntry)
 
                         Do
-                            Utils.SetApiQuery(connSettings, DAL.Factory.GetSettingFromCache("multiple_parameters") & PageSize & DAL.Factory.GetSettingFromCache("skip_parameter") & allItems.Count & where)
-                            uri = New Uri(connSettings.GetAPIAddress(""))
+                            Utils.SetQueryString(connSettings, GetResourceString("multiple_parameters") & PageSize & GetResourceString("skip_parameter") & allItems.Count & where)
+                            uri = New Uri(connSettings.getURI(""))
                             Try
                                 result = client.GetAsync(uri).Result
                             Catch ex As Exception
-                                If ex.Message.IndexOf(DAL.Factory.GetSettingFromCache("sync_host_string")) > -1 AndAlso ex.InnerException IsNot Nothing AndAlso ex.InnerException.Message.IndexOf(DAL.Factory.GetSettingFromCache("sync_host_failure_text")) > -1 Then
-                                    ErrorLogger.Log("Cannot reach host. If problem persists, contact administrator.", 1, False, "", "", 1, "", "", "")
+                                If ex.Message.IndexOf(GetResourceString("sync_host_string")) > -1 AndAlso ex.InnerException IsNot Nothing AndAlso ex.InnerException.Message.IndexOf(GetResourceString("sync_host_failure_text")) > -1 Then
+                                    Utils.LogError("Cannot reach host. If problem persists, contact administrator.", 1, False, "", "", 1, "", "", "")
                                 End If
                                 Return
                             End Try
@@ -333,7 +333,7 @@ Partial Public Class Service1
                                     If jsonString <> "" Then
                                         ' Deserialization errors here are ignored without logging,
                                         ' unlike in the item stock refresh.
-                                        items = JsonConvert.DeserializeObject(Of List(Of ApiRecords.CodeNameEntry))(DAL.Factory.ConvertODataJson(jsonString).ToString())
+                                        items = JsonConvert.DeserializeObject(Of List(Of ApiRecords.CodeNameEntry))(Utils.LoadJsonArray(jsonString).ToString())
                                         If items.Count > 0 Then
                                             allItems.AddRange(items)
                                         Else
@@ -343,25 +343,25 @@ Partial Public Class Service1
                                 Catch ex As Exception
                                 End Try
                             Else
-                                ErrorLogger.Log(DAL.Factory.GetSettingFromCache("sync_server_message") & result.ReasonPhrase, 1, False, "", "", 1, "", "", "")
+                                Utils.LogError(GetResourceString("sync_server_message") & result.ReasonPhrase, 1, False, "", "", 1, "", "", "")
                                 Return
                             End If
                         Loop While allItems.Count > 0 AndAlso allItems.Count Mod PageSize = 0
 
-                        If DAL.Factory.EnableDebugging Then ErrorLogger.Log(allItems.Count & DAL.Factory.GetSettingFromCache("returned_results"), 4, False, "", "", 1, "", "", "")
+                        If Utils.verbose Then Utils.LogError(allItems.Count & GetResourceString("returned_results"), 4, False, "", "", 1, "", "", "")
 
                         ' As in the item stock refresh, the deletes only take effect if the whole
                         ' refresh commits.
                         Using sqlTran As SqlTransaction = db.BeginTransaction()
                             If refreshed Then
-                                Using cmdDelete As New SqlCommand(DAL.Factory.GetSettingFromCache("dalrolio_delete_ship_agent"), db)
+                                Using cmdDelete As New SqlCommand(GetResourceString("dalrolio_delete_ship_agent"), db)
                                     cmdDelete.Transaction = sqlTran
                                     cmdDelete.ExecuteNonQuery()
                                 End Using
 
                                 Try
                                     ' A failure of this second delete is ignored.
-                                    Using cmdDelete As New SqlCommand(DAL.Factory.GetSettingFromCache("incomplete_ship_agent_delete"), db)
+                                    Using cmdDelete As New SqlCommand(GetResourceString("incomplete_ship_agent_delete"), db)
                                         cmdDelete.Transaction = sqlTran
                                         cmdDelete.ExecuteNonQuery()
                                     End Using
@@ -371,8 +371,8 @@ Partial Public Class Service1
 
                             If allItems.Count > 0 Then
 
-                                Dim insertOrUpdate As String = DAL.Factory.GetSettingFromCache("ship_agent_insert")
-                                Dim updateSQL As String = DAL.Factory.GetSettingFromCache("ship_agent_update")
+                                Dim insertOrUpdate As String = GetResourceString("ship_agent_insert")
+                                Dim updateSQL As String = GetResourceString("ship_agent_update")
 
 
                                 Dim sqlCmd As String
@@ -384,26 +384,26 @@ Partial Public Class Service1
 
                                 Using cmd As SqlCommand = New SqlCommand(sqlCmd, db)
                                     With cmd
-                                        .Parameters.Add(DAL.Factory.GetSettingFromCache("parameter_shipping_agent_id"), SqlDbType.NVarChar)
-                                        .Parameters.Add(DAL.Factory.GetSettingFromCache("parameter_shipagent_company_id"), SqlDbType.NVarChar)
-                                        .Parameters.Add(DAL.Factory.GetSettingFromCache("parameter_updated_at"), SqlDbType.DateTime)
+                                        .Parameters.Add(GetResourceString("parameter_shipping_agent_id"), SqlDbType.NVarChar)
+                                        .Parameters.Add(GetResourceString("parameter_shipagent_company_id"), SqlDbType.NVarChar)
+                                        .Parameters.Add(GetResourceString("parameter_updated_at"), SqlDbType.DateTime)
 
                                         .Transaction = sqlTran
                                     End With
                                     ' Looping through global (memory table) and adding it to Table.
 
                                     For i As Integer = 0 To allItems.Count - 1
-                                        cmd.Parameters(DAL.Factory.GetSettingFromCache("parameter_shipping_agent_id")).Value = allItems(i).Code
+                                        cmd.Parameters(GetResourceString("parameter_shipping_agent_id")).Value = allItems(i).Code
                                         ' A parameter whose Value is Nothing is not sent and the
                                         ' statement would fail, so DBNull is used to store a NULL
                                         ' name instead.
                                         If allItems(i).Name IsNot Nothing Then
-                                            cmd.Parameters(DAL.Factory.GetSettingFromCache("parameter_shipagent_company_id")).Value = allItems(i).Name
+                                            cmd.Parameters(GetResourceString("parameter_shipagent_company_id")).Value = allItems(i).Name
                                         Else
-                                            cmd.Parameters(DAL.Factory.GetSettingFromCache("parameter_shipagent_company_id")).Value = DBNull.Value
+                                            cmd.Parameters(GetResourceString("parameter_shipagent_company_id")).Value = DBNull.Value
                                         End If
 
-                                        cmd.Parameters(DAL.Factory.GetSettingFromCache("parameter_updated_at")).Value = allItems(i).ModifiedAt
+                                        cmd.Parameters(GetResourceString("parameter_updated_at")).Value = allItems(i).systemModifiedAt
 
                                         Try
                                             If cmd.ExecuteNonQuery() = 0 Then
@@ -414,11 +414,11 @@ Partial Public Class Service1
                                             ' Same primary-key fallback as the item stock refresh;
                                             ' the changed CommandText carries over to the next
                                             ' agent.
-                                            If ex.Message.Contains(DAL.Factory.GetSettingFromCache("primary_key")) Then
+                                            If ex.Message.Contains(GetResourceString("primary_key")) Then
                                                 cmd.CommandText = updateSQL
                                                 cmd.ExecuteNonQuery()
                                             Else
-                                                ErrorLogger.Log(DAL.Factory.GetSettingFromCache("insert_ship_agent_error") & ex.Message, 1, False, "", "", 1, "", "", "")
+                                                Utils.LogError(GetResourceString("insert_ship_agent_error") & ex.Message, 1, False, "", "", 1, "", "", "")
                                             End If
                                         End Try
                                     Next
@@ -429,24 +429,24 @@ Partial Public Class Service1
 
                             ' Recorded only after Commit succeeds; errors in the record are
                             ' ignored.
-                            SaveSettingValue(DAL.Factory.GetSettingFromCache("ship_agent_tb_name"), db)
+                            SaveSettingValue(GetResourceString("ship_agent_tb_name"), db)
 
-                            If DAL.Factory.EnableDebugging Then
-                                ErrorLogger.Log(DAL.Factory.GetSettingFromCache("successful_link"), 4, False, "", "", 1, "", "", "")
+                            If Utils.verbose Then
+                                Utils.LogError(GetResourceString("successful_link"), 4, False, "", "", 1, "", "", "")
                             End If
                         End Using
                     End Using
 
                     ' Runs outside the transaction. Whether any SQL runs depends on which case
                     ' ship_agent_tb_name matches in ApplyLookupCommand.
-                    ApplyLookupCommand(DAL.Factory.GetSettingFromCache("ship_agent_tb_name"), db)
+                    ApplyLookupCommand(GetResourceString("ship_agent_tb_name"), db)
                 Catch ex As Exception
-                    ErrorLogger.Log(DAL.Factory.GetSettingFromCache("table_error") & ex.Message, 1, False, "", "", 1, "", "", "")
+                    Utils.LogError(GetResourceString("table_error") & ex.Message, 1, False, "", "", 1, "", "", "")
                 Finally
                     db.Close()
                 End Try
             Catch ex As Exception
-                ErrorLogger.Log(DAL.Factory.GetSettingFromCache("general_database_error") & ex.Message, 1, False, "", "", 1, "", "", "")
+                Utils.LogError(GetResourceString("general_database_error") & ex.Message, 1, False, "", "", 1, "", "", "")
             End Try
         End SyncLock
     End Sub
@@ -467,25 +467,25 @@ Partial Public Class Service1
         Try
             Dim sql As String
             Select Case table
-                Case DAL.Factory.GetSettingFromCache("no_lookup_table_1"),
-                     DAL.Factory.GetSettingFromCache("no_lookup_table_2"),
-                     DAL.Factory.GetSettingFromCache("no_lookup_table_3"),
-                     DAL.Factory.GetSettingFromCache("item_qoh_tb_name"),
-                     DAL.Factory.GetSettingFromCache("no_lookup_table_4"),
-                     DAL.Factory.GetSettingFromCache("no_lookup_table_5"),
-                     DAL.Factory.GetSettingFromCache("no_lookup_table_6"),
-                     DAL.Factory.GetSettingFromCache("no_lookup_table_7"),
-                     DAL.Factory.GetSettingFromCache("no_lookup_table_8"),
-                     DAL.Factory.GetSettingFromCache("no_lookup_table_9"),
-                     DAL.Factory.GetSettingFromCache("no_lookup_table_10")
+                Case GetResourceString("no_lookup_table_1"),
+                     GetResourceString("no_lookup_table_2"),
+                     GetResourceString("no_lookup_table_3"),
+                     GetResourceString("item_qoh_tb_name"),
+                     GetResourceString("no_lookup_table_4"),
+                     GetResourceString("no_lookup_table_5"),
+                     GetResourceString("no_lookup_table_6"),
+                     GetResourceString("no_lookup_table_7"),
+                     GetResourceString("no_lookup_table_8"),
+                     GetResourceString("no_lookup_table_9"),
+                     GetResourceString("no_lookup_table_10")
                     Return
-                Case DAL.Factory.GetSettingFromCache("lookup_command_table")
-                    sql = DAL.Factory.GetSettingFromCache("lookup_command_sql")
+                Case GetResourceString("lookup_command_table")
+                    sql = GetResourceString("lookup_command_sql")
                     Using cmd As New SqlCommand(sql, db)
                         cmd.ExecuteNonQuery()
                     End Using
-                Case DAL.Factory.GetSettingFromCache("lookup_ignored_table_1")
-                Case DAL.Factory.GetSettingFromCache("lookup_ignored_table_2")
+                Case GetResourceString("lookup_ignored_table_1")
+                Case GetResourceString("lookup_ignored_table_2")
             End Select
         Catch ex As Exception
         End Try

@@ -19,6 +19,11 @@ Partial Public Class Service1
     ''' <summary>The start time of the previous tick; Nothing before the first, so that one is a full run.</summary>
     Private lastTick As Date?
 
+    Public Sub New()
+        AddHandler updateDatabaseToShopify, AddressOf SaveSettingValue
+        AddHandler updateDatabaseFromShopify, AddressOf ApplyLookupCommand
+    End Sub
+
     Public Shared Sub Main()
         ServiceBase.Run(New Service1 With {.ServiceName = "SellaVik"})
     End Sub
@@ -55,6 +60,9 @@ Partial Public Class Service1
             RefreshCustomers(lastTick, "")
             RefreshUOM(lastTick, "")
             RefreshLocations(lastTick, "")
+            RefreshItemLocQty(lastTick, "")
+            RefreshShipAgents(lastTick, "")
+            InsertDocs()
             lastTick = started
         Finally
             tickTimer.Start()
