@@ -97,3 +97,19 @@ CREATE TABLE HandDocLine (
     UnitPrice DECIMAL(38, 20) NOT NULL,
     PRIMARY KEY (DocNo, UserName, LineNumber)
 );
+
+CREATE TABLE ShipMethod (
+    Code NVARCHAR(10) NOT NULL PRIMARY KEY,
+    BCID UNIQUEIDENTIFIER NULL,
+    Description NVARCHAR(100) NULL,
+    BCModTime DATETIME NULL
+);
+
+CREATE TABLE ReasonCode (
+    Code NVARCHAR(10) NOT NULL PRIMARY KEY,
+    Description NVARCHAR(100) NULL,
+    Type NVARCHAR(30) NULL,
+    AffectsStockLevel BIT NULL,
+    DefaultLocationCode NVARCHAR(10) NULL,
+    RcDiscount DECIMAL(38, 20) NULL
+);

@@ -23,17 +23,17 @@ Partial Public Class Service1
             Try
                 Dim siSQL As String
                 'get the conneciton
-                Dim cn As SqlConnection = Utils.GetConnection()
+                Dim cn As SqlConnection = Utils.ConnectDB()
                 If cn Is Nothing Then
-                    Utils.LogMessage(My.Resources.MsgNoConnection, 1, False, "", "", 1, "", "", "")
+                    Utils.LogError(My.Resources.MsgNoConnection, 1, False, "", "", 1, "", "", "")
                     Return
                 End If
                 'get rows from BC
                 If (Not lastSyncd.HasValue) OrElse IsDBNull(lastSyncd) OrElse filter <> "" Then
                     aggActive = True
-                    If Utils.DebugLogging Then Utils.LogMessage(My.Resources.MsgNewRefresh, 4, False, "", "", 1, "", "", "")
+                    If Utils.verbose Then Utils.LogError(My.Resources.MsgNewRefresh, 4, False, "", "", 1, "", "", "")
                 Else
-                    aggFilter = My.Resources.MsgBCModTimeFilter & Utils.FormatFilterDate(lastSyncd, True, False, True)
+                    aggFilter = My.Resources.MsgBCModTimeFilter & Utils.FormatDate(lastSyncd, True, False, True)
                 End If
 
                 'filter  shipmentmethodcode
@@ -47,7 +47,7 @@ Partial Public Class Service1
                     Try
                         'Get the record from BC
                         Dim apiSettings As ApiConnectionSettings = Utils.CreateApiConfig(My.Resources.MsgGetRows & aggFilter)
-                        Utils.ResetApiQuery(apiSettings, "")
+                        Utils.SetQueryString(apiSettings, "")
                         Dim pipeline As HttpClient = New HttpClient
                         Try
                             ' Applies to each page request. A request past three minutes throws
@@ -57,12 +57,12 @@ Partial Public Class Service1
                             ' When no token is obtained, the method returns before any request,
                             ' and the Finally blocks still dispose the client and close the
                             ' connection.
-                            Utils.AcquireToken(apiSettings)
-                            If Utils.AuthResult Is Nothing Then
+                            CheckAuthToken(apiSettings)
+                            If AuthToken Is Nothing Then
                                 Return
                             End If
                             ' Headers are set once on the client and reused by every page request.
-                            pipeline.DefaultRequestHeaders.Authorization = New System.Net.Http.Headers.AuthenticationHeaderValue(My.Resources.HttpAuthorizationBearer, Utils.AuthResult.AccessToken)
+                            pipeline.DefaultRequestHeaders.Authorization = New System.Net.Http.Headers.AuthenticationHeaderValue(My.Resources.HttpAuthorizationBearer, AuthToken.AccessToken)
                             pipeline.DefaultRequestHeaders.Accept.Add(New System.Net.Http.Headers.MediaTypeWithQualityHeaderValue(My.Resources.HttpJSON))
                             Dim requestUri As Uri
                             Dim myShipMethods As New List(Of ShipmentMethod)
@@ -71,16 +71,16 @@ Partial Public Class Service1
                             Do
                                 ' The skip value is the count of rows already received, so each
                                 ' request starts where the last page ended.
-                                Utils.SetApiQuery(apiSettings, My.Resources.MsgShipMethodsRequest & PageSize & My.Resources.MsgBCSkip & myShipMethods.Count & aggFilter) 'call REST Method
+                                Utils.SetQueryString(apiSettings, My.Resources.MsgShipMethodsRequest & PageSize & My.Resources.MsgBCSkip & myShipMethods.Count & aggFilter) 'call REST Method
 
-                                requestUri = New Uri(apiSettings.BuildUrl(""))
+                                requestUri = New Uri(apiSettings.getURI(""))
                                 Try
                                     rsp = pipeline.GetAsync(requestUri).Result
                                 Catch ex As Exception
                                     If ex.Message.IndexOf(My.Resources.MsgTimeoutPattern) > -1 Then
                                         If ex.InnerException IsNot Nothing Then
                                             If ex.InnerException.Message.IndexOf(My.Resources.MsgInnerTimeoutPattern) > -1 Then
-                                                Utils.LogMessage(My.Resources.MsgTimedOut, 1, False, "", "", 1, "", "", "")
+                                                Utils.LogError(My.Resources.MsgTimedOut, 1, False, "", "", 1, "", "", "")
                                             End If
                                         End If
                                     End If
@@ -92,7 +92,7 @@ Partial Public Class Service1
                                     Try
 
                                         If rspBody <> "" Then
-                                            bcShipMethods = JsonConvert.DeserializeObject(Of List(Of ShipmentMethod))(Utils.GetJsonArray(rspBody).ToString())
+                                            bcShipMethods = JsonConvert.DeserializeObject(Of List(Of ShipmentMethod))(Utils.LoadJsonArray(rspBody).ToString())
                                             If bcShipMethods.Count > 0 Then
                                                 myShipMethods.AddRange(bcShipMethods)
                                             Else
@@ -103,11 +103,11 @@ Partial Public Class Service1
                                         Continue Do
                                     End Try
                                 Else
-                                    Utils.LogMessage(My.Resources.MsgBC & rsp.ReasonPhrase, 1, False, "", "", 1, "", "", "")
+                                    Utils.LogError(My.Resources.MsgBC & rsp.ReasonPhrase, 1, False, "", "", 1, "", "", "")
                                     Return
                                 End If
                             Loop While myShipMethods.Count > 0 AndAlso myShipMethods.Count Mod PageSize = 0
-                            If Utils.DebugLogging Then Utils.LogMessage(myShipMethods.Count & My.Resources.MsgGetShipMethodsCount, 4, False, "", "", 1, "", "", "")
+                            If Utils.verbose Then Utils.LogError(myShipMethods.Count & My.Resources.MsgGetShipMethodsCount, 4, False, "", "", 1, "", "", "")
 
                             'load list of Shipment Method in BC into the local table
                             Dim tran As SqlTransaction = cn.BeginTransaction()
@@ -195,7 +195,7 @@ Partial Public Class Service1
                                                     ' Any other per-row error is only logged. The loop
                                                     ' goes on, and the rows that succeeded are still
                                                     ' committed.
-                                                    Utils.LogMessage(My.Resources.MsgErrorpdatingTempShipMethods & ex.Message, 1, False, "", "", 1, "", "", "")
+                                                    Utils.LogError(My.Resources.MsgErrorpdatingTempShipMethods & ex.Message, 1, False, "", "", 1, "", "", "")
                                                 End If
                                             End Try
                                         Next
@@ -209,8 +209,8 @@ Partial Public Class Service1
                                 ' Commit runs even when some rows failed and were only logged.
                                 tran.Commit()
 
-                                LogData(My.Resources.I_RShipMethods, cn)
-                                If Utils.DebugLogging Then Utils.LogMessage(My.Resources.MsgShipMethodsRefreshed, 4, False, "", "", 1, "", "", "")
+                                RaiseEvent updateDatabaseToShopify(My.Resources.I_RShipMethods, cn)
+                                If Utils.verbose Then Utils.LogError(My.Resources.MsgShipMethodsRefreshed, 4, False, "", "", 1, "", "", "")
                             Finally
                                 If tran IsNot Nothing Then
                                     tran.Dispose()
@@ -221,9 +221,9 @@ Partial Public Class Service1
                                 pipeline.Dispose()
                             End If
                         End Try
-                        LogData(My.Resources.I_RShipMethods, cn)
+                        RaiseEvent updateDatabaseToShopify(My.Resources.I_RShipMethods, cn)
                     Catch ex As Exception
-                        Utils.LogMessage(My.Resources.MsgErrorRefreshingShipMethods & ex.Message, 1, False, "", "", 1, "", "", "")
+                        Utils.LogError(My.Resources.MsgErrorRefreshingShipMethods & ex.Message, 1, False, "", "", 1, "", "", "")
                     End Try
                 Finally
                     ' Runs on every exit from the inner block, including the early Returns, so the
@@ -233,7 +233,7 @@ Partial Public Class Service1
             Catch ex As Exception
                 ' Catches failures outside the fetch-and-store block, such as opening the
                 ' connection or building the filter.
-                Utils.LogMessage(My.Resources.MsgFailedShpMethodRefresh & ex.Message, 1, False, "", "", 1, "", "", "")
+                Utils.LogError(My.Resources.MsgFailedShpMethodRefresh & ex.Message, 1, False, "", "", 1, "", "", "")
             End Try
         End SyncLock
     End Sub
@@ -253,17 +253,17 @@ Partial Public Class Service1
             Try
                 Dim siSQL As String
                 'get the conneciton
-                Dim cn As SqlConnection = Utils.GetConnection()
+                Dim cn As SqlConnection = Utils.ConnectDB()
                 If cn Is Nothing Then
-                    Utils.LogMessage(My.Resources.MsgNoConnection, 1, False, "", "", 1, "", "", "")
+                    Utils.LogError(My.Resources.MsgNoConnection, 1, False, "", "", 1, "", "", "")
                     Return
                 End If
                 'get rows from BC
                 If (Not lastSyncd.HasValue) OrElse IsDBNull(lastSyncd) OrElse filter <> "" Then
                     aggActive = True
-                    If Utils.DebugLogging Then Utils.LogMessage(My.Resources.MsgNewRefresh, 4, False, "", "", 1, "", "", "")
+                    If Utils.verbose Then Utils.LogError(My.Resources.MsgNewRefresh, 4, False, "", "", 1, "", "", "")
                 Else
-                    aggFilter = My.Resources.MsgBCfilterReasonCodes & Utils.FormatFilterDate(lastSyncd, True, False, True)
+                    aggFilter = My.Resources.MsgBCfilterReasonCodes & Utils.FormatDate(lastSyncd, True, False, True)
                 End If
 
                 If filter <> "" Then
@@ -278,11 +278,11 @@ Partial Public Class Service1
                         Try
                             pipeline.Timeout = TimeSpan.FromMinutes(3)
                             Dim rsp As HttpResponseMessage = Nothing
-                            Utils.AcquireToken(apiSettings)
-                            If Utils.AuthResult Is Nothing Then
+                            CheckAuthToken(apiSettings)
+                            If AuthToken Is Nothing Then
                                 Return
                             End If
-                            pipeline.DefaultRequestHeaders.Authorization = New System.Net.Http.Headers.AuthenticationHeaderValue(My.Resources.HttpAuthorizationBearer, Utils.AuthResult.AccessToken)
+                            pipeline.DefaultRequestHeaders.Authorization = New System.Net.Http.Headers.AuthenticationHeaderValue(My.Resources.HttpAuthorizationBearer, AuthToken.AccessToken)
                             pipeline.DefaultRequestHeaders.Accept.Add(New System.Net.Http.Headers.MediaTypeWithQualityHeaderValue(My.Resources.HttpJSON))
                             Dim requestUri As Uri
                             Dim myReasonCodes As New List(Of ItemGroup)
@@ -292,16 +292,16 @@ Partial Public Class Service1
                                 ' Skip equals the rows already received. Paging ends on an empty
                                 ' page or on a total that is not a multiple of PageSize, e.g. 730
                                 ' rows come as pages of 500 and 230.
-                                Utils.SetApiQuery(apiSettings, My.Resources.MsgReasonCodesRequest & PageSize & My.Resources.MsgBCSkip & myReasonCodes.Count & aggFilter) 'call REST Method
+                                Utils.SetQueryString(apiSettings, My.Resources.MsgReasonCodesRequest & PageSize & My.Resources.MsgBCSkip & myReasonCodes.Count & aggFilter) 'call REST Method
 
-                                requestUri = New Uri(apiSettings.BuildUrl(""))
+                                requestUri = New Uri(apiSettings.getURI(""))
                                 Try
                                     rsp = pipeline.GetAsync(requestUri).Result
                                 Catch ex As Exception
                                     If ex.Message.IndexOf(My.Resources.MsgTimeoutPattern) > -1 Then
                                         If ex.InnerException IsNot Nothing Then
                                             If ex.InnerException.Message.IndexOf(My.Resources.MsgInnerTimeoutPattern) > -1 Then
-                                                Utils.LogMessage(My.Resources.MsgReasonCodesTimedOut, 1, False, "", "", 1, "", "", "")
+                                                Utils.LogError(My.Resources.MsgReasonCodesTimedOut, 1, False, "", "", 1, "", "", "")
                                             End If
                                         End If
                                     End If
@@ -313,7 +313,7 @@ Partial Public Class Service1
                                     Try
 
                                         If rspBody <> "" Then
-                                            bcReasonCodes = JsonConvert.DeserializeObject(Of List(Of ItemGroup))(Utils.GetJsonArray(rspBody).ToString())
+                                            bcReasonCodes = JsonConvert.DeserializeObject(Of List(Of ItemGroup))(Utils.LoadJsonArray(rspBody).ToString())
                                             If bcReasonCodes.Count > 0 Then
                                                 myReasonCodes.AddRange(bcReasonCodes)
                                             Else
@@ -324,11 +324,11 @@ Partial Public Class Service1
                                         Continue Do
                                     End Try
                                 Else
-                                    Utils.LogMessage(My.Resources.MsgBCReasonCodesError & rsp.ReasonPhrase, 1, False, "", "", 1, "", "", "")
+                                    Utils.LogError(My.Resources.MsgBCReasonCodesError & rsp.ReasonPhrase, 1, False, "", "", 1, "", "", "")
                                     Return
                                 End If
                             Loop While myReasonCodes.Count > 0 AndAlso myReasonCodes.Count Mod PageSize = 0
-                            If Utils.DebugLogging Then Utils.LogMessage(myReasonCodes.Count & My.Resources.MsgGetReasonCodesCount, 4, False, "", "", 1, "", "", "")
+                            If Utils.verbose Then Utils.LogError(myReasonCodes.Count & My.Resources.MsgGetReasonCodesCount, 4, False, "", "", 1, "", "", "")
 
                             ' Clearing and upserting happen in one transaction. An exit before
                             ' Commit rolls back on Dispose.
@@ -385,7 +385,7 @@ Partial Public Class Service1
                                         InsertCmd.Transaction = tran
                                         For i As Integer = 0 To myReasonCodes.Count - 1
                                             InsertCmd.Parameters(My.Resources.ColName_ColCode).Value = myReasonCodes(i).Code
-                                            InsertCmd.Parameters(My.Resources.ColName_ColType).Value = myReasonCodes(i).Type
+                                            InsertCmd.Parameters(My.Resources.ColName_ColType).Value = myReasonCodes(i).haType
                                             ' Nullable text fields are mapped to DBNull, because a
                                             ' parameter whose value is Nothing counts as not
                                             ' supplied.
@@ -394,13 +394,13 @@ Partial Public Class Service1
                                             Else
                                                 InsertCmd.Parameters(My.Resources.ColName_ColDescription).Value = DBNull.Value
                                             End If
-                                            InsertCmd.Parameters(My.Resources.ColName_ColAffectsStockLevel).Value = myReasonCodes(i).AffectsStockLevel
+                                            InsertCmd.Parameters(My.Resources.ColName_ColAffectsStockLevel).Value = myReasonCodes(i).haAffectStockLevel
                                             If myReasonCodes(i).DefaultLocationCode IsNot Nothing Then
                                                 InsertCmd.Parameters(My.Resources.ColName_ColDefaultLocationCode).Value = myReasonCodes(i).DefaultLocationCode
                                             Else
                                                 InsertCmd.Parameters(My.Resources.ColName_ColDefaultLocationCode).Value = DBNull.Value
                                             End If
-                                            InsertCmd.Parameters(My.Resources.ColName_ColRcDiscount).Value = myReasonCodes(i).RcDiscount
+                                            InsertCmd.Parameters(My.Resources.ColName_ColRcDiscount).Value = myReasonCodes(i).haRCDiscountVEL
 
                                             Try
                                                 ' Zero rows updated means a new code, so the insert
@@ -419,7 +419,7 @@ Partial Public Class Service1
                                                     InsertCmd.CommandText = updateSQL
                                                     InsertCmd.ExecuteNonQuery()
                                                 Else
-                                                    Utils.LogMessage(My.Resources.MsgErrorpdatingTempReasonCodes & ex.Message, 1, False, "", "", 1, "", "", "")
+                                                    Utils.LogError(My.Resources.MsgErrorpdatingTempReasonCodes & ex.Message, 1, False, "", "", 1, "", "", "")
                                                 End If
                                             End Try
                                         Next
@@ -433,8 +433,8 @@ Partial Public Class Service1
                                 ' Commits whatever rows succeeded, including when some per-row
                                 ' errors were logged.
                                 tran.Commit()
-                                LogData(My.Resources.I_RReasonCodes, cn)
-                                If Utils.DebugLogging Then Utils.LogMessage(My.Resources.MsgReasonCodesRefreshed, 4, False, "", "", 1, "", "", "")
+                                RaiseEvent updateDatabaseToShopify(My.Resources.I_RReasonCodes, cn)
+                                If Utils.verbose Then Utils.LogError(My.Resources.MsgReasonCodesRefreshed, 4, False, "", "", 1, "", "", "")
                             Finally
                                 If tran IsNot Nothing Then
                                     tran.Dispose()
@@ -445,9 +445,9 @@ Partial Public Class Service1
                                 pipeline.Dispose()
                             End If
                         End Try
-                        LogData(My.Resources.I_RReasonCodes, cn)
+                        RaiseEvent updateDatabaseToShopify(My.Resources.I_RReasonCodes, cn)
                     Catch ex As Exception
-                        Utils.LogMessage(My.Resources.MsgErrorRefreshingReasonCodes & ex.Message, 1, False, "", "", 1, "", "", "")
+                        Utils.LogError(My.Resources.MsgErrorRefreshingReasonCodes & ex.Message, 1, False, "", "", 1, "", "", "")
                     End Try
                 Finally
                     ' Reached on every exit path, including the early Returns, so the connection
@@ -455,7 +455,7 @@ Partial Public Class Service1
                     cn.Close()
                 End Try
             Catch ex As Exception
-                Utils.LogMessage(My.Resources.MsgFailedReasonCodesRefresh & ex.Message, 1, False, "", "", 1, "", "", "")
+                Utils.LogError(My.Resources.MsgFailedReasonCodesRefresh & ex.Message, 1, False, "", "", 1, "", "", "")
             End Try
         End SyncLock
     End Sub

@@ -62,6 +62,8 @@ Partial Public Class Service1
             RefreshLocations(lastTick, "")
             RefreshItemLocQty(lastTick, "")
             RefreshShipAgents(lastTick, "")
+            RefreshShipMethods(lastTick, "")
+            RefreshReasonCodes(lastTick, "")
             InsertDocs()
             lastTick = started
         Finally
