@@ -113,3 +113,17 @@ CREATE TABLE ReasonCode (
     DefaultLocationCode NVARCHAR(10) NULL,
     RcDiscount DECIMAL(38, 20) NULL
 );
+
+CREATE TABLE TaxCode (
+    ID NVARCHAR(20) NOT NULL PRIMARY KEY,
+    Description NVARCHAR(20) NULL,
+    Rate DECIMAL(38, 20) NULL,
+    Status NVARCHAR(30) NULL,
+    LastSyncd DATETIME NULL
+);
+
+CREATE TABLE SalesRep (
+    SystemUserId NVARCHAR(20) NOT NULL PRIMARY KEY,
+    Email NVARCHAR(100) NULL,
+    Modified DATETIME NULL
+);

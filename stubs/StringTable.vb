@@ -167,6 +167,9 @@ Namespace App.Strings
         Function DecodeStringAt41776Len90() As String
             Return String.Empty
         End Function
+        Function DecodeStringAt438Len20() As String
+            Return String.Empty
+        End Function
         Function DecodeStringAt44180Len26() As String
             Return String.Empty
         End Function
@@ -216,6 +219,24 @@ Namespace App.Strings
             Return String.Empty
         End Function
         Function DecodeStringAt9046Len16() As String
+            Return String.Empty
+        End Function
+        Function ReadAt10498Length18() As String
+            Return String.Empty
+        End Function
+        Function ReadAt12376Length20() As String
+            Return String.Empty
+        End Function
+        Function ReadAt39786Length80() As String
+            Return String.Empty
+        End Function
+        Function ReadAt5148Length82() As String
+            Return String.Empty
+        End Function
+        Function ReadAt56810Length20() As String
+            Return String.Empty
+        End Function
+        Function ReadAt9180Length20() As String
             Return String.Empty
         End Function
     End Module

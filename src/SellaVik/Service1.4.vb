@@ -26,21 +26,21 @@ Partial Public Class Service1
                 Dim destinationTable As String
                 Dim command As String
 
-                Dim connection As SqlConnection = GetConnection()
+                Dim connection As SqlConnection = Utils.ConnectDB()
 
                 If connection Is Nothing Then
-                    StoreSyncLog(NO_CONNECTION_KEY, 1, False, "", "", 1, "", "", "")
+                    Utils.LogError(NO_CONNECTION_KEY, 1, False, "", "", 1, "", "", "")
                     Exit Sub
                 Else
                     ' A non-empty filter forces the full reload even when lastSyncd is given.
                     If Not lastSyncd.HasValue OrElse IsDBNull(lastSyncd) OrElse filter <> "" Then
                         deleteBeforeInsert = True
 
-                        If LogAll Then
-                            StoreSyncLog(EMPTYING_TAX_CODES_KEY, 4, False, "", "", 1, "", "", "")
+                        If Utils.verbose Then
+                            Utils.LogError(EMPTYING_TAX_CODES_KEY, 4, False, "", "", 1, "", "", "")
                         End If
                     Else
-                        lastSyncdFilter = LAST_MODIFIED_AFTER & ToStringNullable(lastSyncd, True, False, True)
+                        lastSyncdFilter = LAST_MODIFIED_AFTER & Utils.FormatDate(lastSyncd, True, False, True)
                     End If
 
                     ' A non-empty filter always takes the full-reload branch above, so
@@ -54,7 +54,7 @@ Partial Public Class Service1
 
                     Try
 
-                        Dim apiSettings As ApiConnectionSettings = ParseSyncRequest("tax-codes/etc/etc?" & lastSyncdFilter)
+                        Dim apiSettings As ApiConnectionSettings = Utils.CreateApiConfig("tax-codes/etc/etc?" & lastSyncdFilter)
 
                         Using client As HttpClient = New HttpClient()
                             client.Timeout = TimeSpan.FromMinutes(3)
@@ -63,13 +63,13 @@ Partial Public Class Service1
 
                             ' If no token is obtained, the run stops before any request. The
                             ' Finally below still closes the connection.
-                            AcquireAccessToken(apiSettings)
-                            If _currentToken Is Nothing Then
+                            CheckAuthToken(apiSettings)
+                            If AuthToken Is Nothing Then
                                 Exit Sub
                             End If
 
                             ' The same bearer token is sent on every page request of this run.
-                            client.DefaultRequestHeaders.Authorization = New AuthenticationHeaderValue(AUTHORIZATION_KEY, _currentToken.AccessToken)
+                            client.DefaultRequestHeaders.Authorization = New AuthenticationHeaderValue(AUTHORIZATION_KEY, AuthToken.AccessToken)
                             client.DefaultRequestHeaders.Accept.Add(New Headers.MediaTypeWithQualityHeaderValue(JSON_KEY))
 
                             Dim FinalURL As Uri
@@ -84,8 +84,8 @@ Partial Public Class Service1
                             ' and 1000 and stops at 1120. An exact 1000 needs a fourth request,
                             ' and its empty list ends the loop.
                             Do
-                                SetRequestPath(apiSettings, CHECKING_TAX & PageSize & OFFSET_KEY & taxDetails.Count & lastSyncdFilter)
-                                FinalURL = New Uri(apiSettings.GetUrl(""))
+                                Utils.SetQueryString(apiSettings, CHECKING_TAX & PageSize & OFFSET_KEY & taxDetails.Count & lastSyncdFilter)
+                                FinalURL = New Uri(apiSettings.getURI(""))
                                 Try
                                     ' The call blocks on the result, so a failure arrives wrapped,
                                     ' with the cancellation from the 3-minute timeout as the inner
@@ -96,7 +96,7 @@ Partial Public Class Service1
                                     If e.Message.IndexOf("despatch") > -1 Then
                                         If e.InnerException IsNot Nothing Then
                                             If e.InnerException.Message.IndexOf("A task was canceled.") > -1 Then
-                                                StoreSyncLog(ERROR_TAX_DETAIL_TIMEOUT, 1, False, "", "", 1, "", "", "")
+                                                Utils.LogError(ERROR_TAX_DETAIL_TIMEOUT, 1, False, "", "", 1, "", "", "")
                                             End If
                                         End If
                                     End If
@@ -111,7 +111,7 @@ Partial Public Class Service1
                                         ' An empty body adds nothing, and the loop condition then
                                         ' decides whether to request again.
                                         If nextItems <> "" Then
-                                            itemsList = JsonConvert.DeserializeObject(Of List(Of TaxDetail))(GetItemsFromJSON(nextItems).ToString())
+                                            itemsList = JsonConvert.DeserializeObject(Of List(Of TaxDetail))(Utils.LoadJsonArray(nextItems).ToString())
                                             If itemsList.Count > 0 Then
                                                 taxDetails.AddRange(itemsList)
                                             Else
@@ -122,13 +122,13 @@ Partial Public Class Service1
                                     End Try
 
                                 Else
-                                    StoreSyncLog(ERROR_REFRESHING_TAX_DETAILS_KEY & response.ReasonPhrase, 1, False, "", "", 1, "", "", "")
+                                    Utils.LogError(ERROR_REFRESHING_TAX_DETAILS_KEY & response.ReasonPhrase, 1, False, "", "", 1, "", "", "")
                                     Exit Sub
                                 End If
                             Loop While taxDetails.Count > 0 AndAlso taxDetails.Count Mod PageSize = 0
 
-                            If LogAll Then
-                                StoreSyncLog(taxDetails.Count & StringTable.ReadAt5148Length82(), 4, False, "", "", 1, "", "", "")
+                            If Utils.verbose Then
+                                Utils.LogError(taxDetails.Count & StringTable.ReadAt5148Length82(), 4, False, "", "", 1, "", "", "")
                             End If
 
                             ' The deletes and all inserts or updates commit together. An exception
@@ -180,19 +180,19 @@ Partial Public Class Service1
                                         command3.Transaction = transaction
 
                                         For i As Integer = 0 To taxDetails.Count - 1
-                                            command3.Parameters(ID_KEY).Value = taxDetails(i).id
-                                            command3.Parameters(DESCRIPTION_KEY).Value = taxDetails(i).description
-                                            command3.Parameters(LAST_SYNCD_KEY).Value = taxDetails(i).lastSyncd
+                                            command3.Parameters(ID_KEY).Value = taxDetails(i).taxJurisdictionCode
+                                            command3.Parameters(DESCRIPTION_KEY).Value = taxDetails(i).taxGroupCode
+                                            command3.Parameters(LAST_SYNCD_KEY).Value = taxDetails(i).systemModifiedAt
                                             ' A lastSyncd equal to one fixed value is stored as
                                             ' another fixed value instead.
                                             If command3.Parameters(LAST_SYNCD_KEY).Value = StringTable.ReadAt9180Length20() Then
                                                 command3.Parameters(LAST_SYNCD_KEY).Value = StringTable.ReadAt56810Length20()
                                             End If
-                                            command3.Parameters(RATE_KEY).Value = taxDetails(i).rate
+                                            command3.Parameters(RATE_KEY).Value = taxDetails(i).taxBelowMaximum
                                             ' A Nothing value would leave the parameter unsent, so
                                             ' a missing status is passed as DBNull.
-                                            If taxDetails(i).status IsNot Nothing Then
-                                                command3.Parameters(STATE_STATUS).Value = taxDetails(i).status
+                                            If taxDetails(i).taxType IsNot Nothing Then
+                                                command3.Parameters(STATE_STATUS).Value = taxDetails(i).taxType
                                             Else
                                                 command3.Parameters(STATE_STATUS).Value = DBNull.Value
                                             End If
@@ -216,7 +216,7 @@ Partial Public Class Service1
                                                     command3.CommandText = destinationTable
                                                     command3.ExecuteNonQuery()
                                                 Else
-                                                    StoreSyncLog(ERROR_INSERTING_RECORD_KEY & ex5.Message, 1, False, "", "", 1, "", "", "")
+                                                    Utils.LogError(ERROR_INSERTING_RECORD_KEY & ex5.Message, 1, False, "", "", 1, "", "", "")
                                                 End If
                                             End Try
 
@@ -228,20 +228,20 @@ Partial Public Class Service1
                                 ' The sync time is recorded only after the commit succeeds, and
                                 ' outside the transaction.
                                 transaction.Commit()
-                                UpdateLastSyncdTime(Me, StringTable.ReadAt10498Length18(), connection)
+                                RaiseEvent updateDatabaseToShopify(StringTable.ReadAt10498Length18(), connection)
 
-                                If LogAll Then
-                                    StoreSyncLog(REFRESHED_TAX_CODES_KEY, 4, False, "", "", 1, "", "", "")
+                                If Utils.verbose Then
+                                    Utils.LogError(REFRESHED_TAX_CODES_KEY, 4, False, "", "", 1, "", "", "")
                                 End If
 
                             End Using
 
                         End Using
 
-                        UpdateLastSyncdTime(Me, StringTable.ReadAt10498Length18(), connection)
+                        RaiseEvent updateDatabaseToShopify(StringTable.ReadAt10498Length18(), connection)
 
                     Catch ex6 As Exception
-                        StoreSyncLog(ERROR_REFRESHING_TAX_DETAILS & ex6.Message, 1, False, "", "", 1, "", "", "")
+                        Utils.LogError(ERROR_REFRESHING_TAX_DETAILS & ex6.Message, 1, False, "", "", 1, "", "", "")
 
                     Finally
                         ' This runs on every exit from the inner Try, including the early Exit Sub
@@ -255,7 +255,7 @@ Partial Public Class Service1
             Catch ex As Exception
                 ' Catches errors that happen outside the inner Try, such as a failure in
                 ' GetConnection.
-                StoreSyncLog(TAX_CODES_LAST_SYNCD_KEY & ex.Message, 1, False, "", "", 1, "", "", "")
+                Utils.LogError(TAX_CODES_LAST_SYNCD_KEY & ex.Message, 1, False, "", "", 1, "", "", "")
             End Try
 
         End SyncLock
@@ -280,21 +280,21 @@ Partial Public Class Service1
                 Dim destinationTable As String
                 Dim command As String
 
-                Dim connection As SqlConnection = GetConnection()
+                Dim connection As SqlConnection = Utils.ConnectDB()
 
                 If connection Is Nothing Then
-                    StoreSyncLog(NO_CONNECTION_KEY, 1, False, "", "", 1, "", "", "")
+                    Utils.LogError(NO_CONNECTION_KEY, 1, False, "", "", 1, "", "", "")
                     Exit Sub
                 Else
                     ' A non-empty filter forces the full reload even when lastSyncd is given.
                     If Not lastSyncd.HasValue OrElse IsDBNull(lastSyncd) OrElse filter <> "" Then
                         deleteBeforeInsert = True
 
-                        If LogAll Then
-                            StoreSyncLog(EMPTYING_USERS_KEY, 4, False, "", "", 1, "", "", "")
+                        If Utils.verbose Then
+                            Utils.LogError(EMPTYING_USERS_KEY, 4, False, "", "", 1, "", "", "")
                         End If
                     Else
-                        lastSyncdFilter = LAST_MODIFIED_AFTER & ToStringNullable(lastSyncd, True, False, True)
+                        lastSyncdFilter = LAST_MODIFIED_AFTER & Utils.FormatDate(lastSyncd, True, False, True)
                     End If
 
 
@@ -307,17 +307,17 @@ Partial Public Class Service1
                     End If
                     Try
 
-                        Dim apiSettings As ApiConnectionSettings = ParseSyncRequest("api/users?" & lastSyncdFilter)
+                        Dim apiSettings As ApiConnectionSettings = Utils.CreateApiConfig("api/users?" & lastSyncdFilter)
                         Using client As HttpClient = New HttpClient()
                             client.Timeout = TimeSpan.FromMinutes(3)
 
                             Dim response As HttpResponseMessage = Nothing
 
-                            AcquireAccessToken(apiSettings)
-                            If _currentToken Is Nothing Then
+                            CheckAuthToken(apiSettings)
+                            If AuthToken Is Nothing Then
                                 Exit Sub
                             End If
-                            client.DefaultRequestHeaders.Authorization = New AuthenticationHeaderValue(AUTHORIZATION_KEY, _currentToken.AccessToken)
+                            client.DefaultRequestHeaders.Authorization = New AuthenticationHeaderValue(AUTHORIZATION_KEY, AuthToken.AccessToken)
                             client.DefaultRequestHeaders.Accept.Add(New Headers.MediaTypeWithQualityHeaderValue(JSON_KEY))
 
                             Dim FinalURL As Uri
@@ -330,8 +330,8 @@ Partial Public Class Service1
                                 ' The offset is the count collected so far. Paging stops at the
                                 ' first page that leaves the total short of a multiple of
                                 ' PageSize, or at an empty page.
-                                SetRequestPath(apiSettings, CHECKING_SALES_REPS & PageSize & OFFSET_KEY & salesReps.Count & lastSyncdFilter)
-                                FinalURL = New Uri(apiSettings.GetUrl(""))
+                                Utils.SetQueryString(apiSettings, CHECKING_SALES_REPS & PageSize & OFFSET_KEY & salesReps.Count & lastSyncdFilter)
+                                FinalURL = New Uri(apiSettings.getURI(""))
                                 Try
                                     response = (client.GetAsync(FinalURL)).Result
                                 Catch e As Exception
@@ -339,7 +339,7 @@ Partial Public Class Service1
                                     If e.Message.IndexOf("despatch") > -1 Then
                                         If e.InnerException IsNot Nothing Then
                                             If e.InnerException.Message.IndexOf("A task was canceled.") > -1 Then
-                                                StoreSyncLog(ERROR_SALES_REPS_PAGE_TIMEOUT, 1, False, "", "", 1, "", "", "")
+                                                Utils.LogError(ERROR_SALES_REPS_PAGE_TIMEOUT, 1, False, "", "", 1, "", "", "")
                                             End If
                                         End If
                                     End If
@@ -349,7 +349,7 @@ Partial Public Class Service1
                                     nextItems = response.Content.ReadAsStringAsync().Result
                                     Try
                                         If nextItems <> "" Then
-                                            itemsList = JsonConvert.DeserializeObject(Of List(Of CodeNameRecord))(GetItemsFromJSON(nextItems).ToString())
+                                            itemsList = JsonConvert.DeserializeObject(Of List(Of CodeNameRecord))(Utils.LoadJsonArray(nextItems).ToString())
                                             If itemsList.Count > 0 Then
                                                 salesReps.AddRange(itemsList)
                                             Else
@@ -362,13 +362,13 @@ Partial Public Class Service1
                                 Else
                                     ' Any non-success status discards all fetched pages and leaves
                                     ' the tables unchanged.
-                                    StoreSyncLog(ERROR_REFRESHING_USERS_KEY & response.ReasonPhrase, 1, False, "", "", 1, "", "", "")
+                                    Utils.LogError(ERROR_REFRESHING_USERS_KEY & response.ReasonPhrase, 1, False, "", "", 1, "", "", "")
                                     Exit Sub
                                 End If
                             Loop While salesReps.Count > 0 AndAlso salesReps.Count Mod PageSize = 0
 
-                            If LogAll Then
-                                StoreSyncLog(salesReps.Count & StringTable.ReadAt39786Length80(), 4, False, "", "", 1, "", "", "")
+                            If Utils.verbose Then
+                                Utils.LogError(salesReps.Count & StringTable.ReadAt39786Length80(), 4, False, "", "", 1, "", "", "")
                             End If
 
                             Using transaction As SqlTransaction = connection.BeginTransaction()
@@ -411,16 +411,16 @@ Partial Public Class Service1
                                         command3.Transaction = transaction
 
                                         For i As Integer = 0 To salesReps.Count - 1
-                                            command3.Parameters(SYSTEM_USER_ID_KEY).Value = salesReps(i).id
+                                            command3.Parameters(SYSTEM_USER_ID_KEY).Value = salesReps(i).code
                                             ' A missing email is stored as DBNull, because a
                                             ' Nothing value would leave the parameter unsent.
-                                            If salesReps(i).emailAddress IsNot Nothing Then
-                                                command3.Parameters(EMAIL_KEY).Value = salesReps(i).emailAddress
+                                            If salesReps(i).name IsNot Nothing Then
+                                                command3.Parameters(EMAIL_KEY).Value = salesReps(i).name
                                             Else
                                                 command3.Parameters(EMAIL_KEY).Value = DBNull.Value
                                             End If
 
-                                            command3.Parameters(StringTable.DecodeStringAt438Len20()).Value = salesReps(i).createdDateTime
+                                            command3.Parameters(StringTable.DecodeStringAt438Len20()).Value = salesReps(i).systemModifiedAt
 
                                             Try
                                                 ' Same fallback as tax codes. The switched
@@ -436,7 +436,7 @@ Partial Public Class Service1
                                                     command3.CommandText = destinationTable
                                                     command3.ExecuteNonQuery()
                                                 Else
-                                                    StoreSyncLog(ERROR_INSERTING_USER_KEY & ex5.Message, 1, False, "", "", 1, "", "", "")
+                                                    Utils.LogError(ERROR_INSERTING_USER_KEY & ex5.Message, 1, False, "", "", 1, "", "", "")
                                                 End If
                                             End Try
 
@@ -449,21 +449,21 @@ Partial Public Class Service1
                                 ' The sync time is written after the commit and is not part of the
                                 ' transaction.
                                 transaction.Commit()
-                                UpdateLastSyncdTime(Me, StringTable.ReadAt12376Length20(), connection)
+                                RaiseEvent updateDatabaseToShopify(StringTable.ReadAt12376Length20(), connection)
 
 
-                                If LogAll Then
-                                    StoreSyncLog(REFRESHED_SALES_REPS_KEY, 4, False, "", "", 1, "", "", "")
+                                If Utils.verbose Then
+                                    Utils.LogError(REFRESHED_SALES_REPS_KEY, 4, False, "", "", 1, "", "", "")
                                 End If
 
                             End Using
 
                         End Using
 
-                        UpdateLastSyncdTime(Me, StringTable.ReadAt12376Length20(), connection)
+                        RaiseEvent updateDatabaseToShopify(StringTable.ReadAt12376Length20(), connection)
 
                     Catch ex6 As Exception
-                        StoreSyncLog(ERROR_REFRESHING_SALES_REPS & ex6.Message, 1, False, "", "", 1, "", "", "")
+                        Utils.LogError(ERROR_REFRESHING_SALES_REPS & ex6.Message, 1, False, "", "", 1, "", "", "")
 
                     Finally
                         ' Closes the connection on every exit from the inner Try, including the
@@ -475,7 +475,7 @@ Partial Public Class Service1
 
                 End If
             Catch ex As Exception
-                StoreSyncLog(ERROR_GETTING_SYNCD_METADATA_FOR_USERS_KEY & ex.Message, 1, False, "", "", 1, "", "", "")
+                Utils.LogError(ERROR_GETTING_SYNCD_METADATA_FOR_USERS_KEY & ex.Message, 1, False, "", "", 1, "", "", "")
             End Try
 
         End SyncLock

@@ -60,6 +60,8 @@ Partial Public Class Service1
             RefreshCustomers(lastTick, "")
             RefreshUOM(lastTick, "")
             RefreshLocations(lastTick, "")
+            RefreshTaxDetails(lastTick, "")
+            RefreshSalesReps(lastTick, "")
             RefreshItemLocQty(lastTick, "")
             RefreshShipAgents(lastTick, "")
             RefreshShipMethods(lastTick, "")
