@@ -127,3 +127,30 @@ CREATE TABLE SalesRep (
     Email NVARCHAR(100) NULL,
     Modified DATETIME NULL
 );
+
+CREATE TABLE CustPriceGroup (
+    CustomerPriceGroupId NVARCHAR(10) NOT NULL PRIMARY KEY,
+    DisplayValue NVARCHAR(100) NULL,
+    PublicValue BIT NULL,
+    Favourite BIT NULL,
+    IsDefault BIT NULL
+);
+
+CREATE TABLE SalesPrice (
+    Article NVARCHAR(20) NOT NULL,
+    ValidFromDate NVARCHAR(30) NOT NULL,
+    Price DECIMAL(38, 20) NULL,
+    ValidFromTime DATETIME NULL,
+    Note NVARCHAR(10) NOT NULL,
+    Modified DATETIME NULL,
+    Created DATETIME NULL,
+    Imported BIT NULL,
+    Exported BIT NULL,
+    AccountNum NVARCHAR(20) NOT NULL,
+    SellingUnit DECIMAL(38, 20) NOT NULL,
+    Currency NVARCHAR(10) NOT NULL,
+    UnitId NVARCHAR(10) NOT NULL,
+    Favourite BIT NULL,
+    ExternalItemId NVARCHAR(50) NULL,
+    PRIMARY KEY (Article, ValidFromDate, Note, AccountNum, SellingUnit, Currency, UnitId)
+);

@@ -71,6 +71,9 @@ Namespace App.Strings
         Function DecodeStringAt21614Len12() As String
             Return String.Empty
         End Function
+        Function DecodeStringAt2192Len18() As String
+            Return String.Empty
+        End Function
         Function DecodeStringAt2208Len2() As String
             Return String.Empty
         End Function
@@ -119,6 +122,9 @@ Namespace App.Strings
         Function DecodeStringAt3094Len2() As String
             Return String.Empty
         End Function
+        Function DecodeStringAt31140Len14() As String
+            Return String.Empty
+        End Function
         Function DecodeStringAt3128Len14() As String
             Return String.Empty
         End Function
@@ -135,6 +141,9 @@ Namespace App.Strings
             Return String.Empty
         End Function
         Function DecodeStringAt3648Len22() As String
+            Return String.Empty
+        End Function
+        Function DecodeStringAt38196Len20() As String
             Return String.Empty
         End Function
         Function DecodeStringAt38328Len20() As String
@@ -197,6 +206,9 @@ Namespace App.Strings
         Function DecodeStringAt52242Len16() As String
             Return String.Empty
         End Function
+        Function DecodeStringAt5230Len10() As String
+            Return String.Empty
+        End Function
         Function DecodeStringAt5298Len4() As String
             Return String.Empty
         End Function
@@ -233,7 +245,19 @@ Namespace App.Strings
         Function ReadAt5148Length82() As String
             Return String.Empty
         End Function
+        Function ReadAt52408Length180() As String
+            Return String.Empty
+        End Function
+        Function ReadAt54868Length84() As String
+            Return String.Empty
+        End Function
         Function ReadAt56810Length20() As String
+            Return String.Empty
+        End Function
+        Function ReadAt59210Length94() As String
+            Return String.Empty
+        End Function
+        Function ReadAt6248Length24() As String
             Return String.Empty
         End Function
         Function ReadAt9180Length20() As String

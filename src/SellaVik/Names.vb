@@ -5,6 +5,12 @@ Namespace SellaVik
         refreshLocations
     End Enum
 
+    ''' <summary>Lock keys of the price refreshes.</summary>
+    Public Class LockNames
+        Public Const REFRESH_CUSTPRICEGROUP_LOCK As String = "CustPriceGroup"
+        Public Const REFRESH_SALESPRICE_LOCK As String = "SalesPrice"
+    End Class
+
     ''' <summary>API entity endpoints.</summary>
     Public Class ServiceConfigurations
         Public Const RefreshUOM As String = "unitsOfMeasure"
@@ -84,6 +90,74 @@ Namespace SellaVik
         Private Const ERROR_REFRESHING_SALES_REPS As String = "Sales rep refresh failed - "
         Private Const TAX_CODES_LAST_SYNCD_KEY As String = "Tax code refresh error - "
         Private Const ERROR_GETTING_SYNCD_METADATA_FOR_USERS_KEY As String = "Sales rep refresh error - "
+
+        ' RefreshCustPriceGroup and RefreshSalesPrices (Service1.5.vb)
+        Private Const TEXT_APP_ERROR As String = "Error: "
+        Private Const TEXT_APP_INFO As String = "Info: "
+        Private Const TEXT_APP_WARNING As String = "Warning: "
+        Private Const ERROR_STRING_CANNOT_SAVE_TO_SQL As String = "No Database Connection"
+        Private Const INFO_STRING_CUSTPRICEGROUP_COMPLETERESYNC As String = "Refreshing All Customer Price Groups"
+        Private Const INFO_STRING_SALESPRICE_COMPLETERESYNC As String = "Refreshing All Sales Prices"
+        Private Const ERROR_WEBSERVICE_OPTION_NO_RESYNCVS As String = "Unable to refresh from internet - no or bad connection"
+        Private Const ERROR_STRING_WEBSERVICE_ERROR As String = "Refresh response is not valid - "
+        Private Const INFO_STRING_CUSTOMER_PRICE_GROUP As String = " Customer Price Groups retrieved from the internet"
+        Private Const INFO_STRING_SALES_PRICINGS As String = " Sales Prices retrieved from the internet"
+        Private Const ERROR_STRING_DB_ERROR As String = "Could not store a row - "
+        Private Const INFO_STRING_COMMIT_CUSTPRICEGROUP As String = "Finished Refreshing Customer Price Groups from the internet"
+        Private Const INFO_STRING_COMMIT_SALES_PRICING As String = "Finished Refreshing Sales Prices from the internet"
+        Private Const WARNING_STRING_UNABLE_TO_REFRESH_CUSTPRICEGROUP As String = "Customer price group refresh failed - "
+        Private Const WARNING_STRING_UNABLE_TO_REFRESH_SALES_PRICE As String = "Sales price refresh failed - "
+        Private Const ERROR_STRING_UNABLE_TO_REFRESH_CUSTPRICEGROUP As String = "Customer price group refresh error - "
+        Private Const ERROR_STRING_UNABLE_TO_REFRESH_SALES_PRICING As String = "Sales price refresh error - "
+        Private Const URL_COMMAND_RECEIVE As String = "customerPriceGroups"
+        Private Const URL_SALES_PRICE As String = "salesPrices"
+        Private Const TEXT_SLASH_CHARACTER As String = "/"
+        ''' <summary>What follows the entity set and the slash: nothing.</summary>
+        Private Const SERVICE_AUTHORISATION As String = ""
+        Private Const TEXT_S_MODIFIED_FIELDNAME As String = "&$filter=systemModifiedAt"
+        Private Const TEXT_EQUALS As String = " gt "
+        Private Const TEXT_MODIFIED_URL As String = "&$filter="
+        Private Const URL_FILTER As String = "systemModifiedAt gt "
+        ''' <summary>The space that joins the start date's condition to the filter's start.</summary>
+        Private Const URL_JOIN_AND_CHARACTER As String = " "
+        Private Const CONST_PARAMETER_NAME_BEARER_AUTHORISATION As String = "Bearer"
+        Private Const CONST_PARAMETER_NAME_ODATA_TYPE As String = "application/json"
+        Private Const STATUS_501 As String = "One or more errors occurred."
+        Private Const STATUS_NOT_IMPLEMENTED As String = "An error occurred while sending the request."
+        Private Const CONST_ERROR_STRING_VIOLATION_OF_PRIMARY_KEY As String = "Violation of PRIMARY KEY constraint"
+        Private Const SQL_CLEAR_IW_CUSTOMERPRICEGROUP As String = "DELETE FROM CustPriceGroup"
+        Private Const SQL_SP_CLEAR_AVAILABLECUSTOMERPRICEGROUPS As String = "TRUNCATE TABLE CustPriceGroup"
+        Private Const SQL_SP_INSERT_AVAILABLECUSTOMERPRICEGROUPS As String = "INSERT INTO CustPriceGroup (CustomerPriceGroupId, DisplayValue, PublicValue, Favourite, IsDefault) VALUES (@CustomerPriceGroupId, @DisplayValue, @PublicValue, @Favourite, @IsDefault)"
+        Private Const SQL_SP_UPDATE_AVAILABLECUSTOMERPRICEGROUPS As String = "UPDATE CustPriceGroup SET DisplayValue = @DisplayValue, PublicValue = @PublicValue, Favourite = @Favourite, IsDefault = @IsDefault WHERE CustomerPriceGroupId = @CustomerPriceGroupId"
+        Private Const SQL_CLEAR_IW_SALESPRICING As String = "DELETE FROM SalesPrice"
+        Private Const SQL_CLEAR_SALESPRICE As String = "DELETE FROM SalesPrice WHERE Article = @Article AND SellingUnit = @SellingUnit AND ValidFromDate = @ValidFromDate AND AccountNum = @AccountNum AND Currency = @Currency AND Note = @PriceUnit AND UnitId = @UnitId"
+        Private Const SQL_SP_INSERT_SALESPRICE As String = "INSERT INTO SalesPrice (Article, ValidFromDate, Price, ValidFromTime, Note, Modified, Created, Imported, Exported, AccountNum, SellingUnit, Currency, UnitId, Favourite, ExternalItemId) VALUES (@Article, @ValidFromDate, @Price, @ValidFromTime, @Note, @Modified, @Created, @Imported, @Exported, @AccountNum, @SellingUnit, @Currency, @UnitId, @Favourite, @ExternalItemId)"
+        Private Const SQL_SP_UPDATE_SALESPRICE As String = "UPDATE SalesPrice SET Price = @Price, ValidFromTime = @ValidFromTime, Modified = @Modified, Created = @Created, Imported = @Imported, Exported = @Exported, Favourite = @Favourite, ExternalItemId = @ExternalItemId WHERE Article = @Article AND ValidFromDate = @ValidFromDate AND Note = @Note AND AccountNum = @AccountNum AND SellingUnit = @SellingUnit AND Currency = @Currency AND UnitId = @UnitId"
+        Private Const TEXT_PARAMETER_NAME_PARAM_CUSTOMERPRICEGROUPID As String = "@CustomerPriceGroupId"
+        Private Const TEXT_PARAMETER_NAME_DISPLAYVALUE As String = "@DisplayValue"
+        Private Const TEXT_PARAMETER_NAME_PARAM_PUBLICVALUE As String = "@PublicValue"
+        Private Const TEXT_PARAMETER_NAME_PARAM_FAVOURITE As String = "@Favourite"
+        Private Const TEXT_PARAMETER_NAME_PARAM_ISDEFAULT As String = "@IsDefault"
+        Private Const TEXT_PARAMETER_NAME_PARAM_ARTICLE As String = "@Article"
+        Private Const TEXT_PARAMETER_NAME_PARAM_VALIDFROMDATE As String = "@ValidFromDate"
+        Private Const TEXT_PARAMETER_NAME_PARAM_NOTE As String = "@Note"
+        Private Const TEXT_PARAMETER_NAME_PARAM_ACCOUNTNUM As String = "@AccountNum"
+        Private Const TEXT_PARAMETER_NAME_PARAM_CURRENCY As String = "@Currency"
+        Private Const TEXT_PARAMETER_NAME_PARAM_UNITID As String = "@UnitId"
+        Private Const TEXT_PARAMETER_NAME_PARAM_PRICEUNIT As String = "@PriceUnit"
+        Private Const TEXT_PARAMETER_NAME_PARAM_EXTERNALITEMID As String = "@ExternalItemId"
+        Private Const TEXT_PARAMETER_NAME_PARAM_PRICE As String = "@Price"
+        Private Const TEXT_PARAMETER_NAME_PARAM_SELLINGUNIT As String = "@SellingUnit"
+        Private Const TEXT_PARAMETER_NAME_PARAM_VALIDFROMTIME As String = "@ValidFromTime"
+        Private Const TEXT_PARAMETER_NAME_PARAM_MODIFIED As String = "@Modified"
+        Private Const TEXT_PARAMETER_NAME_PARAM_CREATED As String = "@Created"
+        Private Const TEXT_PARAMETER_NAME_PARAM_IMPORTED As String = "@Imported"
+        Private Const TEXT_PARAMETER_NAME_PARAM_EXPORTED As String = "@Exported"
+        ''' <summary>The date the API sends for "no date".</summary>
+        Private Const CONST_DATE_1970_1_1 As String = "1970-01-01"
+        ''' <summary>The earliest date SQL Server's datetime holds.</summary>
+        Private Const CONST_MINIMUM_SQL_DATE As String = "1753-01-01"
+        Private Const TABLE_CONST_SALESPRICINGS As String = "SalesPrice"
 
         ''' <summary>The time SaveSettingValue records as a table's last sync: now.</summary>
         Private ReadOnly Property CLIENT_ID As Date

@@ -18,14 +18,14 @@ Partial Public Class Service1
     Public Sub RefreshCustPriceGroup(ByVal lastSyncd As DateTime?, ByVal filter As String)
         ' Runs of the same refresh cannot overlap within this process. Price groups and sales
         ' prices use different locks, so those two can run at the same time.
-        SyncLock LockManager.Instance.GetLock(LockNames.REFRESH_CUSTPRICEGROUP_LOCK)
+        SyncLock LockManager.GetLock(LockNames.REFRESH_CUSTPRICEGROUP_LOCK)
             Dim completeResync As Boolean = False
             Dim url As String = ""
             Try
                 Dim cnt As SqlConnection
-                cnt = GetConnection()
+                cnt = Utils.ConnectDB()
                 If cnt Is Nothing Then
-                    LogError(TEXT_APP_ERROR & ERROR_STRING_CANNOT_SAVE_TO_SQL, 1)
+                    Utils.LogError(TEXT_APP_ERROR & ERROR_STRING_CANNOT_SAVE_TO_SQL, 1)
                     Exit Sub
                 End If
 
@@ -33,11 +33,11 @@ Partial Public Class Service1
                 ' case no modified-date condition is added, because url stays empty.
                 If lastSyncd Is Nothing OrElse Not lastSyncd.HasValue OrElse filter <> "" Then
                     completeResync = True
-                    If LogFull() Then
-                        LogError(TEXT_APP_INFO & INFO_STRING_CUSTPRICEGROUP_COMPLETERESYNC, 4)
+                    If Utils.verbose Then
+                        Utils.LogError(TEXT_APP_INFO & INFO_STRING_CUSTPRICEGROUP_COMPLETERESYNC, 4)
                     End If
                 Else
-                    url = TEXT_S_MODIFIED_FIELDNAME & TEXT_EQUALS & DateToString(lastSyncd.Value, True, False, True)
+                    url = TEXT_S_MODIFIED_FIELDNAME & TEXT_EQUALS & Utils.FormatDate(lastSyncd.Value, True, False, True)
                 End If
                 If filter <> "" Then
                     ' The filter gets one prefix when url already holds a condition and another
@@ -52,13 +52,13 @@ Partial Public Class Service1
                         ' The three-minute limit applies to each page request separately.
                         client.Timeout = TimeSpan.FromMinutes(3)
                         Dim response As HttpResponseMessage = Nothing
-                        SetupAuthenticationToken(apiConfig)
+                        CheckAuthToken(apiConfig)
                         ' With no token, the run ends here without logging or touching the
                         ' database. The Finally below still disposes the connection.
-                        If SI_dynamicsCRMOAuthToken Is Nothing Then
+                        If AuthToken Is Nothing Then
                             Exit Sub
                         End If
-                        client.DefaultRequestHeaders.Authorization = New AuthenticationHeaderValue(CONST_PARAMETER_NAME_BEARER_AUTHORISATION, SI_dynamicsCRMOAuthToken)
+                        client.DefaultRequestHeaders.Authorization = New AuthenticationHeaderValue(CONST_PARAMETER_NAME_BEARER_AUTHORISATION, AuthToken.AccessToken)
                         client.DefaultRequestHeaders.Accept.Add(New MediaTypeWithQualityHeaderValue(CONST_PARAMETER_NAME_ODATA_TYPE))
                         Dim uri As Uri
                         Dim customerPriceGroups As New List(Of ApiRecords.PriceGroup)
@@ -68,8 +68,8 @@ Partial Public Class Service1
                         Do
                             ' Each request carries PageSize and the number of records gathered so
                             ' far: 0 on the first request, 500 on the second, 1000 on the third.
-                            Utils.SetQueryUrl(apiConfig, CStr(StringTable.ReadAt59210Length94()) & CStr(PageSize) & CStr(StringTable.DecodeStringAt31140Len14()) & CStr(customerPriceGroups.Count) & url)
-                            uri = New Uri(apiConfig.GetUrl(""))
+                            Utils.SetQueryString(apiConfig, CStr(StringTable.ReadAt59210Length94()) & CStr(PageSize) & CStr(StringTable.DecodeStringAt31140Len14()) & CStr(customerPriceGroups.Count) & url)
+                            uri = New Uri(apiConfig.getURI(""))
                             Try
                                 ' Result blocks until the request finishes. Any failure here ends
                                 ' the run before the database is touched, and only the 501 /
@@ -78,7 +78,7 @@ Partial Public Class Service1
                             Catch ex0 As Exception
                                 ex = ex0
                                 If ex.Message.IndexOf(STATUS_501) > -1 AndAlso ex.InnerException IsNot Nothing AndAlso ex.InnerException.Message.IndexOf(STATUS_NOT_IMPLEMENTED) > -1 Then
-                                    LogError(TEXT_APP_ERROR & ERROR_WEBSERVICE_OPTION_NO_RESYNCVS, 1)
+                                    Utils.LogError(TEXT_APP_ERROR & ERROR_WEBSERVICE_OPTION_NO_RESYNCVS, 1)
                                 End If
                                 Exit Sub
                             End Try
@@ -87,7 +87,7 @@ Partial Public Class Service1
                                 result = response.Content.ReadAsStringAsync().Result
                                 Try
                                     If result <> "" Then
-                                        receivedData = JsonConvert.DeserializeObject(Of List(Of ApiRecords.PriceGroup))(Deserialise(result))
+                                        receivedData = JsonConvert.DeserializeObject(Of List(Of ApiRecords.PriceGroup))(Utils.LoadJsonArray(result).ToString())
                                         If receivedData.Count > 0 Then
                                             customerPriceGroups.AddRange(receivedData)
                                         Else
@@ -100,12 +100,12 @@ Partial Public Class Service1
                             Else
                                 ' A non-success status ends the run with nothing written, so the
                                 ' existing rows stay as they were.
-                                LogError(TEXT_APP_ERROR & ERROR_STRING_WEBSERVICE_ERROR & response.ReasonPhrase, 1)
+                                Utils.LogError(TEXT_APP_ERROR & ERROR_STRING_WEBSERVICE_ERROR & response.ReasonPhrase, 1)
                                 Exit Sub
                             End If
                         Loop While (customerPriceGroups.Count > 0 AndAlso customerPriceGroups.Count Mod PageSize = 0)
-                        If LogFull() Then
-                            LogError(CStr(customerPriceGroups.Count) & INFO_STRING_CUSTOMER_PRICE_GROUP, 4)
+                        If Utils.verbose Then
+                            Utils.LogError(CStr(customerPriceGroups.Count) & INFO_STRING_CUSTOMER_PRICE_GROUP, 4)
                         End If
 
                         ' The clear and all writes share one transaction. If anything throws
@@ -157,9 +157,9 @@ Partial Public Class Service1
                                         .Transaction = trans
 
                                         For i As Integer = 0 To customerPriceGroups.Count - 1
-                                            .Parameters(TEXT_PARAMETER_NAME_PARAM_CUSTOMERPRICEGROUPID).Value = customerPriceGroups(i).customerpricegroupno
-                                            If customerPriceGroups(i).displayvalue IsNot Nothing Then
-                                                .Parameters(TEXT_PARAMETER_NAME_DISPLAYVALUE).Value = customerPriceGroups(i).displayvalue
+                                            .Parameters(TEXT_PARAMETER_NAME_PARAM_CUSTOMERPRICEGROUPID).Value = customerPriceGroups(i).code
+                                            If customerPriceGroups(i).description IsNot Nothing Then
+                                                .Parameters(TEXT_PARAMETER_NAME_DISPLAYVALUE).Value = customerPriceGroups(i).description
                                             Else
                                                 ' A parameter left as Nothing is not sent to SQL
                                                 ' Server, so a missing display value is passed as
@@ -193,7 +193,7 @@ Partial Public Class Service1
                                                     .CommandText = strUpdCmd
                                                     .ExecuteNonQuery()
                                                 Else
-                                                    LogError(TEXT_APP_ERROR & ERROR_STRING_DB_ERROR & ex.Message, 1)
+                                                    Utils.LogError(TEXT_APP_ERROR & ERROR_STRING_DB_ERROR & ex.Message, 1)
                                                 End If
                                             End Try
                                         Next
@@ -203,15 +203,15 @@ Partial Public Class Service1
                             ' Listeners are notified only after the commit, so they read committed
                             ' data.
                             trans.Commit()
-                            NotifyDataAreaChanged(CStr(StringTable.ReadAt6248Length24()), cnt)
-                            If LogFull() Then
-                                LogError(TEXT_APP_INFO & INFO_STRING_COMMIT_CUSTPRICEGROUP, 4)
+                            RaiseEvent updateDatabaseToShopify(CStr(StringTable.ReadAt6248Length24()), cnt)
+                            If Utils.verbose Then
+                                Utils.LogError(TEXT_APP_INFO & INFO_STRING_COMMIT_CUSTPRICEGROUP, 4)
                             End If
                         End Using
                     End Using
-                    NotifyDataAreaChanged(CStr(StringTable.ReadAt6248Length24()), cnt)
+                    RaiseEvent updateDatabaseToShopify(CStr(StringTable.ReadAt6248Length24()), cnt)
                 Catch ex As Exception
-                    LogError(TEXT_APP_WARNING & WARNING_STRING_UNABLE_TO_REFRESH_CUSTPRICEGROUP & ex.Message, 1)
+                    Utils.LogError(TEXT_APP_WARNING & WARNING_STRING_UNABLE_TO_REFRESH_CUSTPRICEGROUP & ex.Message, 1)
                 Finally
                     ' Runs on every path out of the inner Try, including the early Exit Sub
                     ' statements.
@@ -220,7 +220,7 @@ Partial Public Class Service1
             Catch ex As Exception
                 ' Catches failures outside the inner Try, such as building the URL or the filter
                 ' text.
-                LogError(TEXT_APP_ERROR & ERROR_STRING_UNABLE_TO_REFRESH_CUSTPRICEGROUP & ex.Message, 1)
+                Utils.LogError(TEXT_APP_ERROR & ERROR_STRING_UNABLE_TO_REFRESH_CUSTPRICEGROUP & ex.Message, 1)
             End Try
         End SyncLock
     End Sub
@@ -233,29 +233,29 @@ Partial Public Class Service1
     Public Sub RefreshSalesPrices(ByVal lastSyncd As DateTime?, ByVal filter As String)
         ' Runs of this refresh cannot overlap within this process. The price group refresh uses a
         ' different lock and may run alongside it.
-        SyncLock LockManager.Instance.GetLock(LockNames.REFRESH_SALESPRICE_LOCK)
+        SyncLock LockManager.GetLock(LockNames.REFRESH_SALESPRICE_LOCK)
             Dim completeResync As Boolean = False
             Dim url As String = TEXT_MODIFIED_URL
 
             Try
                 Dim cnt As SqlConnection
-                cnt = GetConnection()
+                cnt = Utils.ConnectDB()
                 If cnt Is Nothing Then
-                    LogError(TEXT_APP_ERROR & ERROR_STRING_CANNOT_SAVE_TO_SQL, 1)
+                    Utils.LogError(TEXT_APP_ERROR & ERROR_STRING_CANNOT_SAVE_TO_SQL, 1)
                     Exit Sub
                 End If
 
                 ' A non-empty filter forces a complete resync even when lastSyncd is set.
                 If lastSyncd Is Nothing OrElse Not lastSyncd.HasValue OrElse filter <> "" Then
                     completeResync = True
-                    If LogFull() Then
-                        LogError(TEXT_APP_INFO & INFO_STRING_SALESPRICE_COMPLETERESYNC, 4)
+                    If Utils.verbose Then
+                        Utils.LogError(TEXT_APP_INFO & INFO_STRING_SALESPRICE_COMPLETERESYNC, 4)
                     End If
                     ' Unlike price groups, a complete resync here is still limited by
                     ' GetStartDate, joined with URL_JOIN_AND_CHARACTER.
-                    url = AddURLValue(url, URL_FILTER, DateToString(GetStartDate, False, False, True), URL_JOIN_AND_CHARACTER)
+                    url = AddURLValue(url, URL_FILTER, Utils.FormatDate(GetStartDate, False, False, True), URL_JOIN_AND_CHARACTER)
                 Else
-                    url = AddURLValue(url, URL_FILTER, DateToString(lastSyncd.Value, True, False, True))
+                    url = AddURLValue(url, URL_FILTER, Utils.FormatDate(lastSyncd.Value, True, False, True))
                 End If
                 If filter <> "" Then
                     ' The filter gets one prefix when url already holds a condition and another
@@ -269,13 +269,13 @@ Partial Public Class Service1
                     Using client As HttpClient = New HttpClient
                         client.Timeout = TimeSpan.FromMinutes(3)
                         Dim response As HttpResponseMessage = Nothing
-                        SetupAuthenticationToken(apiConfig)
+                        CheckAuthToken(apiConfig)
                         ' With no token, the run ends here without logging or touching the
                         ' database. The Finally below still disposes the connection.
-                        If SI_dynamicsCRMOAuthToken Is Nothing Then
+                        If AuthToken Is Nothing Then
                             Exit Sub
                         End If
-                        client.DefaultRequestHeaders.Authorization = New AuthenticationHeaderValue(CONST_PARAMETER_NAME_BEARER_AUTHORISATION, SI_dynamicsCRMOAuthToken)
+                        client.DefaultRequestHeaders.Authorization = New AuthenticationHeaderValue(CONST_PARAMETER_NAME_BEARER_AUTHORISATION, AuthToken.AccessToken)
                         client.DefaultRequestHeaders.Accept.Add(New MediaTypeWithQualityHeaderValue(CONST_PARAMETER_NAME_ODATA_TYPE))
                         Dim uri As Uri
                         Dim salesPrices As New List(Of ApiRecords.PurchasePrice)
@@ -285,8 +285,8 @@ Partial Public Class Service1
                         Do
                             ' Each request carries PageSize and the number of records gathered so
                             ' far, so every request continues after the records already held.
-                            Utils.SetQueryUrl(apiConfig, CStr(StringTable.ReadAt54868Length84()) & CStr(PageSize) & CStr(StringTable.DecodeStringAt31140Len14()) & CStr(salesPrices.Count) & url)
-                            uri = New Uri(apiConfig.GetUrl(""))
+                            Utils.SetQueryString(apiConfig, CStr(StringTable.ReadAt54868Length84()) & CStr(PageSize) & CStr(StringTable.DecodeStringAt31140Len14()) & CStr(salesPrices.Count) & url)
+                            uri = New Uri(apiConfig.getURI(""))
                             Try
                                 ' Result blocks until the request finishes. Any failure here ends
                                 ' the run before the database is touched, and only the 501 /
@@ -295,7 +295,7 @@ Partial Public Class Service1
                             Catch ex0 As Exception
                                 ex = ex0
                                 If ex.Message.IndexOf(STATUS_501) > -1 AndAlso ex.InnerException IsNot Nothing AndAlso ex.InnerException.Message.IndexOf(STATUS_NOT_IMPLEMENTED) > -1 Then
-                                    LogError(TEXT_APP_ERROR & ERROR_WEBSERVICE_OPTION_NO_RESYNCVS, 1)
+                                    Utils.LogError(TEXT_APP_ERROR & ERROR_WEBSERVICE_OPTION_NO_RESYNCVS, 1)
                                 End If
                                 Exit Sub
                             End Try
@@ -304,7 +304,7 @@ Partial Public Class Service1
                                 result = response.Content.ReadAsStringAsync().Result
                                 Try
                                     If result <> "" Then
-                                        receivedData = JsonConvert.DeserializeObject(Of List(Of ApiRecords.PurchasePrice))(Deserialise(result))
+                                        receivedData = JsonConvert.DeserializeObject(Of List(Of ApiRecords.PurchasePrice))(Utils.LoadJsonArray(result).ToString())
                                         If receivedData.Count > 0 Then
                                             salesPrices.AddRange(receivedData)
                                         Else
@@ -317,12 +317,12 @@ Partial Public Class Service1
                             Else
                                 ' A non-success status ends the run with nothing written, so the
                                 ' existing rows stay as they were.
-                                LogError(TEXT_APP_ERROR & ERROR_STRING_WEBSERVICE_ERROR & response.ReasonPhrase, 1)
+                                Utils.LogError(TEXT_APP_ERROR & ERROR_STRING_WEBSERVICE_ERROR & response.ReasonPhrase, 1)
                                 Exit Sub
                             End If
                         Loop While (salesPrices.Count > 0 AndAlso salesPrices.Count Mod PageSize = 0)
-                        If LogFull() Then
-                            LogError(CStr(salesPrices.Count) & INFO_STRING_SALES_PRICINGS, 4)
+                        If Utils.verbose Then
+                            Utils.LogError(CStr(salesPrices.Count) & INFO_STRING_SALES_PRICINGS, 4)
                         End If
 
                         ' The clear, the key deletes and all writes share one transaction. If
@@ -373,13 +373,13 @@ Partial Public Class Service1
 
                                         For i As Integer = 0 To reducedHistory.Count - 1
 
-                                            .Parameters(TEXT_PARAMETER_NAME_PARAM_ARTICLE).Value = reducedHistory(i).article
-                                            .Parameters(TEXT_PARAMETER_NAME_PARAM_VALIDFROMDATE).Value = reducedHistory(i).validFromDate
-                                            .Parameters(TEXT_PARAMETER_NAME_PARAM_SELLINGUNIT).Value = reducedHistory(i).sellingunit
-                                            .Parameters(TEXT_PARAMETER_NAME_PARAM_ACCOUNTNUM).Value = reducedHistory(i).accountnum
-                                            .Parameters(TEXT_PARAMETER_NAME_PARAM_CURRENCY).Value = reducedHistory(i).currency
-                                            .Parameters(TEXT_PARAMETER_NAME_PARAM_PRICEUNIT).Value = reducedHistory(i).priceunit
-                                            .Parameters(TEXT_PARAMETER_NAME_PARAM_UNITID).Value = reducedHistory(i).unitid
+                                            .Parameters(TEXT_PARAMETER_NAME_PARAM_ARTICLE).Value = reducedHistory(i).productNo
+                                            .Parameters(TEXT_PARAMETER_NAME_PARAM_VALIDFROMDATE).Value = reducedHistory(i).startingDate
+                                            .Parameters(TEXT_PARAMETER_NAME_PARAM_SELLINGUNIT).Value = reducedHistory(i).minimumQuantity
+                                            .Parameters(TEXT_PARAMETER_NAME_PARAM_ACCOUNTNUM).Value = reducedHistory(i).sourceNo
+                                            .Parameters(TEXT_PARAMETER_NAME_PARAM_CURRENCY).Value = reducedHistory(i).currencyCode
+                                            .Parameters(TEXT_PARAMETER_NAME_PARAM_PRICEUNIT).Value = reducedHistory(i).variantCode
+                                            .Parameters(TEXT_PARAMETER_NAME_PARAM_UNITID).Value = reducedHistory(i).unitOfMeasureCode
                                             deleteCmd.ExecuteNonQuery()
                                         Next
                                     End With
@@ -420,18 +420,18 @@ Partial Public Class Service1
                                         .Transaction = trans
 
                                         For i As Integer = 0 To salesPrices.Count - 1
-                                            .Parameters(TEXT_PARAMETER_NAME_PARAM_VALIDFROMDATE).Value = salesPrices(i).validFromDate
-                                            .Parameters(TEXT_PARAMETER_NAME_PARAM_ARTICLE).Value = salesPrices(i).article
-                                            .Parameters(TEXT_PARAMETER_NAME_PARAM_PRICE).Value = salesPrices(i).price
-                                            .Parameters(TEXT_PARAMETER_NAME_PARAM_VALIDFROMTIME).Value = salesPrices(i).validFromTime
-                                            .Parameters(TEXT_PARAMETER_NAME_PARAM_NOTE).Value = salesPrices(i).priceunit
+                                            .Parameters(TEXT_PARAMETER_NAME_PARAM_VALIDFROMDATE).Value = salesPrices(i).startingDate
+                                            .Parameters(TEXT_PARAMETER_NAME_PARAM_ARTICLE).Value = salesPrices(i).productNo
+                                            .Parameters(TEXT_PARAMETER_NAME_PARAM_PRICE).Value = salesPrices(i).unitPrice
+                                            .Parameters(TEXT_PARAMETER_NAME_PARAM_VALIDFROMTIME).Value = salesPrices(i).startingDate
+                                            .Parameters(TEXT_PARAMETER_NAME_PARAM_NOTE).Value = salesPrices(i).variantCode
 
                                             ' A modified date equal to CONST_DATE_1970_1_1 is
                                             ' stored as CONST_MINIMUM_SQL_DATE instead.
-                                            If salesPrices(i).modified = CDate(CONST_DATE_1970_1_1) Then
+                                            If salesPrices(i).systemModifiedAt = CDate(CONST_DATE_1970_1_1) Then
                                                 .Parameters(TEXT_PARAMETER_NAME_PARAM_MODIFIED).Value = CONST_MINIMUM_SQL_DATE
                                             Else
-                                                .Parameters(TEXT_PARAMETER_NAME_PARAM_MODIFIED).Value = salesPrices(i).modified
+                                                .Parameters(TEXT_PARAMETER_NAME_PARAM_MODIFIED).Value = salesPrices(i).systemModifiedAt
                                             End If
                                             ' A created date equal to CONST_DATE_1970_1_1 is
                                             ' replaced with the value below instead of being
@@ -444,10 +444,10 @@ Partial Public Class Service1
                                             .Parameters(TEXT_PARAMETER_NAME_PARAM_IMPORTED).Value = salesPrices(i).imported
                                             .Parameters(TEXT_PARAMETER_NAME_PARAM_EXPORTED).Value = salesPrices(i).exported
                                             .Parameters(TEXT_PARAMETER_NAME_PARAM_FAVOURITE).Value = salesPrices(i).favourite
-                                            .Parameters(TEXT_PARAMETER_NAME_PARAM_ACCOUNTNUM).Value = salesPrices(i).accountnum
-                                            .Parameters(TEXT_PARAMETER_NAME_PARAM_SELLINGUNIT).Value = salesPrices(i).sellingunit
-                                            .Parameters(TEXT_PARAMETER_NAME_PARAM_CURRENCY).Value = salesPrices(i).currency
-                                            .Parameters(TEXT_PARAMETER_NAME_PARAM_UNITID).Value = salesPrices(i).unitid
+                                            .Parameters(TEXT_PARAMETER_NAME_PARAM_ACCOUNTNUM).Value = salesPrices(i).sourceNo
+                                            .Parameters(TEXT_PARAMETER_NAME_PARAM_SELLINGUNIT).Value = salesPrices(i).minimumQuantity
+                                            .Parameters(TEXT_PARAMETER_NAME_PARAM_CURRENCY).Value = salesPrices(i).currencyCode
+                                            .Parameters(TEXT_PARAMETER_NAME_PARAM_UNITID).Value = salesPrices(i).unitOfMeasureCode
                                             .Parameters(TEXT_PARAMETER_NAME_PARAM_EXTERNALITEMID).Value = salesPrices(i).externalitemid
 
                                             Try
@@ -471,7 +471,7 @@ Partial Public Class Service1
                                                     .CommandText = strUpdCmd
                                                     .ExecuteNonQuery()
                                                 Else
-                                                    LogError(TEXT_APP_ERROR & ERROR_STRING_DB_ERROR & ex.Message, 1)
+                                                    Utils.LogError(TEXT_APP_ERROR & ERROR_STRING_DB_ERROR & ex.Message, 1)
                                                 End If
                                             End Try
                                         Next
@@ -479,22 +479,22 @@ Partial Public Class Service1
                                 End Using
                             End If
                             trans.Commit()
-                            NotifyDataAreaChanged(TABLE_CONST_SALESPRICINGS, cnt)
-                            If LogFull() Then
-                                LogError(TEXT_APP_INFO & INFO_STRING_COMMIT_SALES_PRICING, 4)
+                            RaiseEvent updateDatabaseToShopify(TABLE_CONST_SALESPRICINGS, cnt)
+                            If Utils.verbose Then
+                                Utils.LogError(TEXT_APP_INFO & INFO_STRING_COMMIT_SALES_PRICING, 4)
                             End If
                         End Using
                     End Using
-                    NotifyDataAreaChanged(TABLE_CONST_SALESPRICINGS, cnt)
+                    RaiseEvent updateDatabaseToShopify(TABLE_CONST_SALESPRICINGS, cnt)
                 Catch ex As Exception
-                    LogError(TEXT_APP_WARNING & WARNING_STRING_UNABLE_TO_REFRESH_SALES_PRICE & ex.Message, 1)
+                    Utils.LogError(TEXT_APP_WARNING & WARNING_STRING_UNABLE_TO_REFRESH_SALES_PRICE & ex.Message, 1)
                 Finally
                     ' Runs on every path out of the inner Try, including the early Exit Sub
                     ' statements.
                     cnt.Dispose()
                 End Try
             Catch ex As Exception
-                LogError(TEXT_APP_ERROR & ERROR_STRING_UNABLE_TO_REFRESH_SALES_PRICING & ex.Message, 1)
+                Utils.LogError(TEXT_APP_ERROR & ERROR_STRING_UNABLE_TO_REFRESH_SALES_PRICING & ex.Message, 1)
             End Try
         End SyncLock
     End Sub

@@ -62,6 +62,8 @@ Partial Public Class Service1
             RefreshLocations(lastTick, "")
             RefreshTaxDetails(lastTick, "")
             RefreshSalesReps(lastTick, "")
+            RefreshCustPriceGroup(lastTick, "")
+            RefreshSalesPrices(lastTick, "")
             RefreshItemLocQty(lastTick, "")
             RefreshShipAgents(lastTick, "")
             RefreshShipMethods(lastTick, "")
@@ -88,6 +90,18 @@ Partial Public Class Service1
             Utils.LogError(ex.Message, 1)
         End Try
     End Sub
+
+    ''' <summary>Adds the condition name &amp; value to url, with joiner, when given, between url and the new part.</summary>
+    Private Shared Function AddURLValue(ByVal url As String, ByVal name As String, ByVal value As String, Optional ByVal joiner As String = "") As String
+        Return url & joiner & name & value
+    End Function
+
+    ''' <summary>The lower date bound of a complete sales price run, the salesPriceStartDate setting.</summary>
+    Private Shared ReadOnly Property GetStartDate As Date
+        Get
+            Return CDate(ConfigurationManager.AppSettings("salesPriceStartDate"))
+        End Get
+    End Property
 
     ''' <summary>The project's named string for key, with args put into its {0}, {1}... places.</summary>
     Public Shared Function GetResourceString(ByVal key As String, ByVal ParamArray args() As Object) As String

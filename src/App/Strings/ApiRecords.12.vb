@@ -47,6 +47,9 @@ Partial Module ApiRecords
         Public Property allowLineDisc As Boolean
         Public Property systemModifiedAt As DateTime
         Public Property haLockItemSalesVEL As Boolean
+        Public Property posted As Boolean
+        Public Property favourite As Boolean
+        Public Property isdefault As Boolean
     End Class
     Public Class SalesPrice
         Public Property itemNo As String
@@ -80,6 +83,21 @@ Partial Module ApiRecords
         Public Property variantCode As String
         Public Property allowLineDisc As Boolean
         Public Property systemModifiedAt As DateTime
+        Public Property created As DateTime
+        Public Property externalitemid As String
+        Public Property imported As Boolean
+        Public Property exported As Boolean
+        Public Property favourite As Boolean
+
+        ''' <summary>True while the price has not ended (no ending date, or one from today on).</summary>
+        Public Shared Function currentPricing(p As PurchasePrice) As Boolean
+            Return p.endingDate = DateTime.MinValue OrElse p.endingDate >= Today
+        End Function
+
+        ''' <summary>True when the price starts after today.</summary>
+        Public Shared Function futurePricing(p As PurchasePrice) As Boolean
+            Return p.startingDate > Today
+        End Function
     End Class
     Public Class PurchaseInvoice
         Public Property id As String
