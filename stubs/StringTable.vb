@@ -2,6 +2,168 @@
 ' files in the build call, each returning String.Empty. The owner drops in the real table.
 Namespace App.Strings
     Friend Module StringTable
+        Function DecodeDefaultSource() As String
+            Return String.Empty
+        End Function
+        Function DecodeSlice11246Len86() As String
+            Return String.Empty
+        End Function
+        Function DecodeSlice14604Len104() As String
+            Return String.Empty
+        End Function
+        Function DecodeSlice15238Len176() As String
+            Return String.Empty
+        End Function
+        Function DecodeSlice1736Len12() As String
+            Return String.Empty
+        End Function
+        Function DecodeSlice19854Len520() As String
+            Return String.Empty
+        End Function
+        Function DecodeSlice2144Len16() As String
+            Return String.Empty
+        End Function
+        Function DecodeSlice24574Len22() As String
+            Return String.Empty
+        End Function
+        Function DecodeSlice28372Len16() As String
+            Return String.Empty
+        End Function
+        Function DecodeSlice3474Len24() As String
+            Return String.Empty
+        End Function
+        Function DecodeSlice39548Len80() As String
+            Return String.Empty
+        End Function
+        Function DecodeSlice40362Len62() As String
+            Return String.Empty
+        End Function
+        Function DecodeSlice40790Len22() As String
+            Return String.Empty
+        End Function
+        Function DecodeSlice4286Len22() As String
+            Return String.Empty
+        End Function
+        Function DecodeSlice44868Len74() As String
+            Return String.Empty
+        End Function
+        Function DecodeSlice46924Len24() As String
+            Return String.Empty
+        End Function
+        Function DecodeSlice47906Len1618() As String
+            Return String.Empty
+        End Function
+        Function DecodeSlice50054Len58() As String
+            Return String.Empty
+        End Function
+        Function DecodeSlice50616Len96() As String
+            Return String.Empty
+        End Function
+        Function DecodeSlice50972Len8() As String
+            Return String.Empty
+        End Function
+        Function DecodeSlice51162Len6() As String
+            Return String.Empty
+        End Function
+        Function DecodeSlice54194Len46() As String
+            Return String.Empty
+        End Function
+        Function DecodeSlice55232Len72() As String
+            Return String.Empty
+        End Function
+        Function DecodeSlice55860Len552() As String
+            Return String.Empty
+        End Function
+        Function DecodeSlice56760Len22() As String
+            Return String.Empty
+        End Function
+        Function DecodeSlice57728Len22() As String
+            Return String.Empty
+        End Function
+        Function DecodeSlice58214Len22() As String
+            Return String.Empty
+        End Function
+        Function DecodeSlice58452Len22() As String
+            Return String.Empty
+        End Function
+        Function DecodeSlice58710Len22() As String
+            Return String.Empty
+        End Function
+        Function DecodeSlice59188Len22() As String
+            Return String.Empty
+        End Function
+        Function DecodeSlice6390Len26() As String
+            Return String.Empty
+        End Function
+        Function DecodeSlice6488Len1542() As String
+            Return String.Empty
+        End Function
+        Function DecodeSlice6546Len14() As String
+            Return String.Empty
+        End Function
+        Function DecodeSlice6790Len16() As String
+            Return String.Empty
+        End Function
+        Function DecodeSlice7024Len10() As String
+            Return String.Empty
+        End Function
+        Function DecodeSlice7060Len18() As String
+            Return String.Empty
+        End Function
+        Function DecodeSlice7296Len12() As String
+            Return String.Empty
+        End Function
+        Function DecodeSlice7334Len18() As String
+            Return String.Empty
+        End Function
+        Function DecodeSlice7382Len22() As String
+            Return String.Empty
+        End Function
+        Function DecodeSlice7422Len10() As String
+            Return String.Empty
+        End Function
+        Function DecodeSlice7460Len20() As String
+            Return String.Empty
+        End Function
+        Function DecodeSlice7512Len16() As String
+            Return String.Empty
+        End Function
+        Function DecodeSlice7560Len14() As String
+            Return String.Empty
+        End Function
+        Function DecodeSlice7602Len10() As String
+            Return String.Empty
+        End Function
+        Function DecodeSlice7686Len24() As String
+            Return String.Empty
+        End Function
+        Function DecodeSlice7738Len10() As String
+            Return String.Empty
+        End Function
+        Function DecodeSlice7768Len12() As String
+            Return String.Empty
+        End Function
+        Function DecodeSlice7812Len24() As String
+            Return String.Empty
+        End Function
+        Function DecodeSlice7864Len20() As String
+            Return String.Empty
+        End Function
+        Function DecodeSlice7916Len16() As String
+            Return String.Empty
+        End Function
+        Function DecodeSlice7958Len22() As String
+            Return String.Empty
+        End Function
+        Function DecodeSlice8014Len16() As String
+            Return String.Empty
+        End Function
+        Function DecodeSlice8030Len208() As String
+            Return String.Empty
+        End Function
+        Function DecodeSlice8030Len220() As String
+            Return String.Empty
+        End Function
         Function DecodeStringAt10296Len52() As String
             Return String.Empty
         End Function
@@ -50,6 +212,9 @@ Namespace App.Strings
         Function DecodeStringAt15672Len32() As String
             Return String.Empty
         End Function
+        Function DecodeStringAt15992Len58() As String
+            Return String.Empty
+        End Function
         Function DecodeStringAt16598Len8() As String
             Return String.Empty
         End Function
@@ -75,6 +240,9 @@ Namespace App.Strings
             Return String.Empty
         End Function
         Function DecodeStringAt2208Len2() As String
+            Return String.Empty
+        End Function
+        Function DecodeStringAt22456Len12() As String
             Return String.Empty
         End Function
         Function DecodeStringAt2400Len16() As String
@@ -110,6 +278,12 @@ Namespace App.Strings
         Function DecodeStringAt28850Len36() As String
             Return String.Empty
         End Function
+        Function DecodeStringAt28886Len38() As String
+            Return String.Empty
+        End Function
+        Function DecodeStringAt28962Len26() As String
+            Return String.Empty
+        End Function
         Function DecodeStringAt2928Len6() As String
             Return String.Empty
         End Function
@@ -117,6 +291,9 @@ Namespace App.Strings
             Return String.Empty
         End Function
         Function DecodeStringAt3028Len10() As String
+            Return String.Empty
+        End Function
+        Function DecodeStringAt30570Len54() As String
             Return String.Empty
         End Function
         Function DecodeStringAt3094Len2() As String
@@ -135,6 +312,9 @@ Namespace App.Strings
             Return String.Empty
         End Function
         Function DecodeStringAt35488Len142() As String
+            Return String.Empty
+        End Function
+        Function DecodeStringAt35654Len32() As String
             Return String.Empty
         End Function
         Function DecodeStringAt36268Len202() As String
@@ -176,10 +356,16 @@ Namespace App.Strings
         Function DecodeStringAt41776Len90() As String
             Return String.Empty
         End Function
+        Function DecodeStringAt42552Len66() As String
+            Return String.Empty
+        End Function
         Function DecodeStringAt438Len20() As String
             Return String.Empty
         End Function
         Function DecodeStringAt44180Len26() As String
+            Return String.Empty
+        End Function
+        Function DecodeStringAt46684Len66() As String
             Return String.Empty
         End Function
         Function DecodeStringAt47272Len168() As String
@@ -215,16 +401,28 @@ Namespace App.Strings
         Function DecodeStringAt54472Len18() As String
             Return String.Empty
         End Function
+        Function DecodeStringAt620Len14() As String
+            Return String.Empty
+        End Function
         Function DecodeStringAt62Len4() As String
             Return String.Empty
         End Function
         Function DecodeStringAt6456Len32() As String
             Return String.Empty
         End Function
+        Function DecodeStringAt7102Len16() As String
+            Return String.Empty
+        End Function
+        Function DecodeStringAt7250Len12() As String
+            Return String.Empty
+        End Function
         Function DecodeStringAt742Len14() As String
             Return String.Empty
         End Function
         Function DecodeStringAt742Len2() As String
+            Return String.Empty
+        End Function
+        Function DecodeStringAt756Len10() As String
             Return String.Empty
         End Function
         Function DecodeStringAt8250Len64() As String
@@ -242,6 +440,12 @@ Namespace App.Strings
         Function ReadAt39786Length80() As String
             Return String.Empty
         End Function
+        Function ReadAt4286Length20() As String
+            Return String.Empty
+        End Function
+        Function ReadAt5136Length12() As String
+            Return String.Empty
+        End Function
         Function ReadAt5148Length82() As String
             Return String.Empty
         End Function
@@ -254,10 +458,16 @@ Namespace App.Strings
         Function ReadAt56810Length20() As String
             Return String.Empty
         End Function
+        Function ReadAt5726Length14() As String
+            Return String.Empty
+        End Function
         Function ReadAt59210Length94() As String
             Return String.Empty
         End Function
         Function ReadAt6248Length24() As String
+            Return String.Empty
+        End Function
+        Function ReadAt6502Length16() As String
             Return String.Empty
         End Function
         Function ReadAt9180Length20() As String

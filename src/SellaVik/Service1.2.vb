@@ -20,11 +20,11 @@ Partial Public Class Service1
         SyncLock LockManager.GetLock(StringTable.DecodeSlice46924Len24())
             Try
                 Dim conn As SqlConnection
-                conn = GetNewOpenDALROLIOConnection()
+                conn = ConnectDB()
                 ' Without a connection the run logs and stops before any API call, so no token is
                 ' requested.
                 If conn Is Nothing Then
-                    LogMessage(StringTable.DecodeStringAt46684Len66(), 1, False, "", "", 1, "", "", "")
+                    LogError(StringTable.DecodeStringAt46684Len66(), 1, False, "", "", 1, "", "", "")
                     Return
                 End If
 
@@ -35,12 +35,12 @@ Partial Public Class Service1
                 ' date condition is then left out and only the filter restricts the query.
                 If lastSyncd Is Nothing OrElse IsDBNull(lastSyncd) OrElse filter <> "" Then
                     isRefresh = True
-                    If isDebug Then LogMessage(StringTable.DecodeSlice11246Len86(), 4, False, "", "", 1, "", "", "")
+                    If verbose Then LogError(StringTable.DecodeSlice11246Len86(), 4, False, "", "", 1, "", "", "")
                 Else
                     ' An incremental run limits both the item query and the stock-list query to
                     ' changes since lastSyncd.
-                    whereClause = StringTable.DecodeStringAt42552Len66() & FormatDateTimeForSOQL(lastSyncd, True, False, True)
-                    whereClauseStockLists = StringTable.DecodeStringAt15992Len58() & FormatDateTimeForSOQL(lastSyncd, True, False, True)
+                    whereClause = StringTable.DecodeStringAt42552Len66() & FormatDate(lastSyncd, True, False, True)
+                    whereClauseStockLists = StringTable.DecodeStringAt15992Len58() & FormatDate(lastSyncd, True, False, True)
                 End If
                 If filter <> "" Then
                     ' The text joining the filter depends on whether a date condition is already
@@ -57,7 +57,7 @@ Partial Public Class Service1
                     Dim updateCommand1 As String
 
                     'create command URL
-                    Dim command As ApiRecords.ApiConnectionSettings = LoadAuthConfig(StringTable.DecodeSlice8030Len208() & whereClause)
+                    Dim command As ApiRecords.ApiConnectionSettings = CreateApiConfig(StringTable.DecodeSlice8030Len208() & whereClause)
 
                     Using client As New HttpClient()
                         ' Each page request may take up to three minutes before it fails with a
@@ -65,14 +65,14 @@ Partial Public Class Service1
                         client.Timeout = TimeSpan.FromMinutes(3)
                         Dim response As HttpResponseMessage = Nothing
 
-                        ' AcquireToken is expected to set globalAuthToken. If it stays Nothing,
+                        ' AcquireToken is expected to set AuthToken. If it stays Nothing,
                         ' the run ends before any write and the Finally closes the connection.
-                        AcquireToken(command)
-                        If globalAuthToken Is Nothing Then Return
+                        CheckAuthToken(command)
+                        If AuthToken Is Nothing Then Return
 
                         ' The token is placed on the client once, so every page of this loop
                         ' reuses it. It is not renewed while paging.
-                        client.DefaultRequestHeaders.Authorization = New AuthenticationHeaderValue(StringTable.DecodeStringAt22456Len12(), globalAuthToken.AccessToken)
+                        client.DefaultRequestHeaders.Authorization = New AuthenticationHeaderValue(StringTable.DecodeStringAt22456Len12(), AuthToken.AccessToken)
                         client.DefaultRequestHeaders.Accept.Add(New MediaTypeWithQualityHeaderValue(StringTable.DecodeStringAt35654Len32()))
 
                         Dim spListHierarchiesToStore As New List(Of ApiRecords.Item)
@@ -86,8 +86,8 @@ Partial Public Class Service1
                         Do
                             ' The log text carries the page size 500 and the number of rows read
                             ' so far.
-                            LogCommandRestRequest(command, StringTable.DecodeSlice8030Len220() & 500 & StringTable.DecodeStringAt31140Len14() & spListHierarchiesToStore.Count & whereClause)
-                            Dim tempUri As New Uri(command.RequestUri(""))
+                            SetQueryString(command, StringTable.DecodeSlice8030Len220() & 500 & StringTable.DecodeStringAt31140Len14() & spListHierarchiesToStore.Count & whereClause)
+                            Dim tempUri As New Uri(command.getURI(""))
 
                             Try
                                 response = client.GetAsync(tempUri).Result
@@ -97,7 +97,7 @@ Partial Public Class Service1
                                 ' this combination is logged. Any other request failure returns
                                 ' with no log entry.
                                 If ex.Message.IndexOf(StringTable.DecodeStringAt30570Len54()) > -1 AndAlso ex.InnerException IsNot Nothing AndAlso ex.InnerException.Message.IndexOf(StringTable.DecodeStringAt28886Len38()) > -1 Then
-                                    LogMessage(StringTable.DecodeSlice50616Len96(), 1, False, "", "", 1, "", "", "")
+                                    LogError(StringTable.DecodeSlice50616Len96(), 1, False, "", "", 1, "", "", "")
                                 End If
                                 ' Returning here discards the rows read so far, so nothing of this
                                 ' run is written. The Finally below still closes the connection.
@@ -122,18 +122,18 @@ Partial Public Class Service1
                                 Catch ex As Exception
                                     ' A body that fails to parse is logged and the loop condition
                                     ' is checked again on the unchanged total.
-                                    LogMessage(StringTable.DecodeSlice56760Len22() & ex.Message, 1, False, "", "", 1, "", "", "")
+                                    LogError(StringTable.DecodeSlice56760Len22() & ex.Message, 1, False, "", "", 1, "", "", "")
                                 End Try
                             Else
                                 ' A non-success status ends the run before any database write. The
                                 ' sync status is not refreshed, so the next run starts from the
                                 ' same point.
-                                LogMessage(StringTable.DecodeSlice58214Len22() & response.ReasonPhrase, 1, False, "", "", 1, "", "", "")
+                                LogError(StringTable.DecodeSlice58214Len22() & response.ReasonPhrase, 1, False, "", "", 1, "", "", "")
                                 Return
                             End If
                         Loop While spListHierarchiesToStore.Count > 0 AndAlso spListHierarchiesToStore.Count Mod 500 = 0           'nothing returned or last batch returned less than 500 - DONE calling the service!
 
-                        If isDebug Then LogMessage(spListHierarchiesToStore.Count & StringTable.DecodeSlice55232Len72(), 4, False, "", "", 1, "", "", "")
+                        If verbose Then LogError(spListHierarchiesToStore.Count & StringTable.DecodeSlice55232Len72(), 4, False, "", "", 1, "", "", "")
 
                         ' All item writes share one transaction. Commit happens only after the
                         ' last row. If an exception escapes before it, disposing the transaction
@@ -210,7 +210,7 @@ Partial Public Class Service1
 
                                     upsertCommand.Transaction = tran
                                     For r As Integer = 0 To spListHierarchiesToStore.Count - 1
-                                        upsertCommand.Parameters(StringTable.DecodeSlice8014Len16()).Value = spListHierarchiesToStore(r).no
+                                        upsertCommand.Parameters(StringTable.DecodeSlice8014Len16()).Value = spListHierarchiesToStore(r).number
 
                                         ' The sales unit falls back to the base unit. The
                                         ' base-unit parameter further down uses the opposite
@@ -232,8 +232,8 @@ Partial Public Class Service1
                                         ' Only the first brand is used. A missing or empty brand
                                         ' name is stored as an empty string, not DBNull, so the
                                         ' concatenation below always works on a string.
-                                        If spListHierarchiesToStore(r).brandsVEL IsNot Nothing AndAlso spListHierarchiesToStore(r).brandsVEL.Count > 0 AndAlso spListHierarchiesToStore(r).brandsVEL(0).name IsNot Nothing AndAlso spListHierarchiesToStore(r).brandsVEL(0).name <> "" Then
-                                            upsertCommand.Parameters(StringTable.DecodeStringAt7250Len12()).Value = spListHierarchiesToStore(r).brandsVEL(0).name
+                                        If spListHierarchiesToStore(r).brandsVEL IsNot Nothing AndAlso spListHierarchiesToStore(r).brandsVEL.Count > 0 AndAlso spListHierarchiesToStore(r).brandsVEL(0).brandName2 IsNot Nothing AndAlso spListHierarchiesToStore(r).brandsVEL(0).brandName2 <> "" Then
+                                            upsertCommand.Parameters(StringTable.DecodeStringAt7250Len12()).Value = spListHierarchiesToStore(r).brandsVEL(0).brandName2
                                         Else
                                             upsertCommand.Parameters(StringTable.DecodeStringAt7250Len12()).Value = ""
                                         End If
@@ -256,8 +256,8 @@ Partial Public Class Service1
                                         ' Size starts as sizeDescription or an empty string. The
                                         ' quantity of the first matching unit of measure is then
                                         ' appended, after the separator when size is not empty.
-                                        If spListHierarchiesToStore(r).sizeDescription IsNot Nothing Then
-                                            upsertCommand.Parameters(StringTable.DecodeSlice7296Len12()).Value = spListHierarchiesToStore(r).sizeDescription
+                                        If spListHierarchiesToStore(r).sizeDescriptionVEL IsNot Nothing Then
+                                            upsertCommand.Parameters(StringTable.DecodeSlice7296Len12()).Value = spListHierarchiesToStore(r).sizeDescriptionVEL
                                         Else
                                             upsertCommand.Parameters(StringTable.DecodeSlice7296Len12()).Value = ""
                                         End If
@@ -302,7 +302,7 @@ Partial Public Class Service1
                                         End Try
 
                                         upsertCommand.Parameters(StringTable.ReadAt4286Length20()).Value = spListHierarchiesToStore(r).unitPrice
-                                        upsertCommand.Parameters(StringTable.DecodeSlice4286Len22()).Value = spListHierarchiesToStore(r).bottomPrice
+                                        upsertCommand.Parameters(StringTable.DecodeSlice4286Len22()).Value = spListHierarchiesToStore(r).bottomPriceVEL
                                         upsertCommand.Parameters(StringTable.ReadAt5726Length14()).Value = spListHierarchiesToStore(r).inventory
                                         upsertCommand.Parameters(StringTable.DecodeSlice7958Len22()).Value = spListHierarchiesToStore(r).salesBlocked
 
@@ -344,23 +344,23 @@ Partial Public Class Service1
                                         Else
                                             upsertCommand.Parameters(StringTable.DecodeSlice2144Len16()).Value = DBNull.Value
                                         End If
-                                        If spListHierarchiesToStore(r).haImageFileName IsNot Nothing Then
-                                            upsertCommand.Parameters(StringTable.DecodeSlice1736Len12()).Value = spListHierarchiesToStore(r).haImageFileName
+                                        If spListHierarchiesToStore(r).haImageFileNameVEL IsNot Nothing Then
+                                            upsertCommand.Parameters(StringTable.DecodeSlice1736Len12()).Value = spListHierarchiesToStore(r).haImageFileNameVEL
                                         Else
                                             upsertCommand.Parameters(StringTable.DecodeSlice1736Len12()).Value = DBNull.Value
                                         End If
-                                        If spListHierarchiesToStore(r).salesOrderRemark IsNot Nothing Then
-                                            upsertCommand.Parameters(StringTable.DecodeSlice7864Len20()).Value = spListHierarchiesToStore(r).salesOrderRemark
+                                        If spListHierarchiesToStore(r).salesOrderRemarkVEL IsNot Nothing Then
+                                            upsertCommand.Parameters(StringTable.DecodeSlice7864Len20()).Value = spListHierarchiesToStore(r).salesOrderRemarkVEL
                                         Else
                                             upsertCommand.Parameters(StringTable.DecodeSlice7864Len20()).Value = DBNull.Value
                                         End If
-                                        If spListHierarchiesToStore(r).storageType IsNot Nothing Then
-                                            upsertCommand.Parameters(StringTable.DecodeSlice7916Len16()).Value = spListHierarchiesToStore(r).storageType
+                                        If spListHierarchiesToStore(r).storageTypeVEL IsNot Nothing Then
+                                            upsertCommand.Parameters(StringTable.DecodeSlice7916Len16()).Value = spListHierarchiesToStore(r).storageTypeVEL
                                         Else
                                             upsertCommand.Parameters(StringTable.DecodeSlice7916Len16()).Value = DBNull.Value
                                         End If
-                                        If spListHierarchiesToStore(r).haSpecDocFileName IsNot Nothing Then
-                                            upsertCommand.Parameters(StringTable.DecodeSlice7024Len10()).Value = spListHierarchiesToStore(r).haSpecDocFileName
+                                        If spListHierarchiesToStore(r).haSpecDocFileNameVEL IsNot Nothing Then
+                                            upsertCommand.Parameters(StringTable.DecodeSlice7024Len10()).Value = spListHierarchiesToStore(r).haSpecDocFileNameVEL
                                         Else
                                             upsertCommand.Parameters(StringTable.DecodeSlice7024Len10()).Value = DBNull.Value
                                         End If
@@ -407,7 +407,7 @@ Partial Public Class Service1
                                                 upsertCommand.CommandText = updateCommand1
                                                 upsertCommand.ExecuteNonQuery()
                                             Else
-                                                LogMessage(StringTable.DecodeSlice59188Len22() & ex.Message, 1, False, "", "", 1, "", "", "")
+                                                LogError(StringTable.DecodeSlice59188Len22() & ex.Message, 1, False, "", "", 1, "", "", "")
                                             End If
                                         End Try
                                     Next
@@ -416,13 +416,13 @@ Partial Public Class Service1
                             ' The sync status is refreshed only after the item rows commit, so a
                             ' run that fails before this leaves the previous sync time in place.
                             tran.Commit()
-                            RefreshStatusTable(StringTable.ReadAt6502Length16(), conn)
-                            If isDebug Then LogMessage(StringTable.DecodeSlice50054Len58(), 4, False, "", "", 1, "", "", "")
+                            RaiseEvent updateDatabaseToShopify(StringTable.ReadAt6502Length16(), conn)
+                            If verbose Then LogError(StringTable.DecodeSlice50054Len58(), 4, False, "", "", 1, "", "", "")
                         End Using
                     End Using
 
                     'create command URL
-                    command = LoadAuthConfig(StringTable.DecodeSlice40362Len62() & whereClauseStockLists)
+                    command = CreateApiConfig(StringTable.DecodeSlice40362Len62() & whereClauseStockLists)
 
                     ' This second phase starts only after the item rows are committed. A failure
                     ' from here on leaves those items and their status update in place.
@@ -432,24 +432,24 @@ Partial Public Class Service1
 
                         ' A token is requested again for the second phase, so a token that expired
                         ' during the item phase is not reused here.
-                        AcquireToken(command)
-                        If globalAuthToken Is Nothing Then Return
+                        CheckAuthToken(command)
+                        If AuthToken Is Nothing Then Return
 
-                        client8.DefaultRequestHeaders.Authorization = New AuthenticationHeaderValue(StringTable.DecodeStringAt22456Len12(), globalAuthToken.AccessToken)
+                        client8.DefaultRequestHeaders.Authorization = New AuthenticationHeaderValue(StringTable.DecodeStringAt22456Len12(), AuthToken.AccessToken)
                         client8.DefaultRequestHeaders.Accept.Add(New MediaTypeWithQualityHeaderValue(StringTable.DecodeStringAt35654Len32()))
 
                         Dim spListHierarchiesToStore8 As New List(Of ApiRecords.Item2)
                         Dim body8 As String
                         Dim tempListOfHierarchies8 As New List(Of ApiRecords.Item2)
                         Do
-                            LogCommandRestRequest(command, StringTable.DecodeSlice44868Len74() & 500 & StringTable.DecodeStringAt31140Len14() & spListHierarchiesToStore8.Count & whereClause)
-                            Dim tempUri8 As New Uri(command.RequestUri(""))
+                            SetQueryString(command, StringTable.DecodeSlice44868Len74() & 500 & StringTable.DecodeStringAt31140Len14() & spListHierarchiesToStore8.Count & whereClauseStockLists)
+                            Dim tempUri8 As New Uri(command.getURI(""))
 
                             Try
                                 response8 = client8.GetAsync(tempUri8).Result
                             Catch ex8 As Exception
                                 If ex8.Message.IndexOf(StringTable.DecodeStringAt30570Len54()) > -1 AndAlso ex8.InnerException IsNot Nothing AndAlso ex8.InnerException.Message.IndexOf(StringTable.DecodeStringAt28886Len38()) > -1 Then
-                                    LogMessage(StringTable.DecodeSlice14604Len104(), 1, False, "", "", 1, "", "", "")
+                                    LogError(StringTable.DecodeSlice14604Len104(), 1, False, "", "", 1, "", "", "")
                                 End If
                                 Return
                             End Try
@@ -468,15 +468,15 @@ Partial Public Class Service1
                                         End If
                                     End If
                                 Catch ex8 As Exception
-                                    LogMessage(StringTable.DecodeSlice40790Len22() & ex8.Message, 1, False, "", "", 1, "", "", "")
+                                    LogError(StringTable.DecodeSlice40790Len22() & ex8.Message, 1, False, "", "", 1, "", "", "")
                                 End Try
                             Else
-                                LogMessage(StringTable.DecodeSlice24574Len22() & response8.ReasonPhrase, 1, False, "", "", 1, "", "", "")
+                                LogError(StringTable.DecodeSlice24574Len22() & response8.ReasonPhrase, 1, False, "", "", 1, "", "", "")
                                 Return
                             End If
                         Loop While spListHierarchiesToStore8.Count > 0 AndAlso spListHierarchiesToStore8.Count Mod 500 = 0           'nothing returned or last batch returned less than 500 - DONE calling the service!
 
-                        If isDebug Then LogMessage(spListHierarchiesToStore8.Count & StringTable.DecodeSlice39548Len80(), 4, False, "", "", 1, "", "", "")
+                        If verbose Then LogError(spListHierarchiesToStore8.Count & StringTable.DecodeSlice39548Len80(), 4, False, "", "", 1, "", "", "")
 
                         ' Stock-list rows get their own transaction. Unlike the item phase, no
                         ' statements run before the rows even on a full refresh.
@@ -523,8 +523,8 @@ Partial Public Class Service1
                                         Else
                                             upsertCommand888.Parameters(StringTable.DecodeSlice3474Len24()).Value = DBNull.Value
                                         End If
-                                        If spListHierarchiesToStore8(r).baseUnit IsNot Nothing Then
-                                            upsertCommand888.Parameters(StringTable.DecodeSlice2144Len16()).Value = spListHierarchiesToStore8(r).baseUnit
+                                        If spListHierarchiesToStore8(r).baseUnitOfMeasure IsNot Nothing Then
+                                            upsertCommand888.Parameters(StringTable.DecodeSlice2144Len16()).Value = spListHierarchiesToStore8(r).baseUnitOfMeasure
                                         Else
                                             upsertCommand888.Parameters(StringTable.DecodeSlice2144Len16()).Value = DBNull.Value
                                         End If
@@ -553,7 +553,7 @@ Partial Public Class Service1
                                                 upsertCommand888.CommandText = updateCommand1
                                                 upsertCommand888.ExecuteNonQuery()
                                             Else
-                                                LogMessage(StringTable.DecodeSlice58710Len22() & ex.Message, 1, False, "", "", 1, "", "", "")
+                                                LogError(StringTable.DecodeSlice58710Len22() & ex.Message, 1, False, "", "", 1, "", "", "")
                                             End If
                                         End Try
                                     Next
@@ -564,9 +564,9 @@ Partial Public Class Service1
                     End Using
                     ' Reached only when the stock-list phase ran to the end. An early Return skips
                     ' this second status refresh.
-                    RefreshStatusTable(StringTable.ReadAt6502Length16(), conn)
+                    RaiseEvent updateDatabaseToShopify(StringTable.ReadAt6502Length16(), conn)
                 Catch ex As Exception
-                    LogMessage(StringTable.DecodeSlice58452Len22() & ex.Message, 1, False, "", "", 1, "", "", "")
+                    LogError(StringTable.DecodeSlice58452Len22() & ex.Message, 1, False, "", "", 1, "", "", "")
                 Finally
                     ' Runs on every exit path, including the Returns above, so the connection
                     ' never outlives the lock.
@@ -575,7 +575,7 @@ Partial Public Class Service1
             Catch ex As Exception
                 ' Catches failures from opening the connection, which happen before the inner Try
                 ' and its Finally.
-                LogMessage(StringTable.DecodeSlice57728Len22() & ex.Message, 1, False, "", "", 1, "", "", "")
+                LogError(StringTable.DecodeSlice57728Len22() & ex.Message, 1, False, "", "", 1, "", "", "")
             End Try
         End SyncLock
 

@@ -41,6 +41,7 @@ Partial Public Class Service1
         Utils.BCcomp = settings("BCcomp")
         Utils.BCinstance = settings("BCinstance")
         Utils.BCapiGroup = settings("BCapiGroup")
+        Utils.BcSkuLocation = settings("BcSkuLocation")
         Utils.verbose = CBool(settings("verbose"))
         Utils.Path1 = System.IO.Path.GetDirectoryName(GetType(Service1).Assembly.Location)
         Utils.myServName = settings("myServName")
@@ -58,6 +59,7 @@ Partial Public Class Service1
         Dim started As Date = Now
         Try
             RefreshCustomers(lastTick, "")
+            RefreshItems(lastTick, "")
             RefreshUOM(lastTick, "")
             RefreshLocations(lastTick, "")
             RefreshTaxDetails(lastTick, "")
@@ -102,6 +104,16 @@ Partial Public Class Service1
             Return CDate(ConfigurationManager.AppSettings("salesPriceStartDate"))
         End Get
     End Property
+
+    ''' <summary>The item's unit of measure whose quantity goes into its size text: the first that holds more than one base unit.</summary>
+    Private Shared Function IsMatchingUnitOfMeasure(ByVal unit As ApiRecords.ItemUnitMeasure) As Boolean
+        Return unit.qtyPerUnitOfMeasure > 1
+    End Function
+
+    ''' <summary>The item's stockkeeping unit whose cost is stored: the one at the BcSkuLocation setting.</summary>
+    Private Shared Function IsMatchingStockkeepingUnit(ByVal unit As ApiRecords.StockKeepingUnit) As Boolean
+        Return unit.locationCode = Utils.BcSkuLocation
+    End Function
 
     ''' <summary>The project's named string for key, with args put into its {0}, {1}... places.</summary>
     Public Shared Function GetResourceString(ByVal key As String, ByVal ParamArray args() As Object) As String
