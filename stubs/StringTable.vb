@@ -167,6 +167,9 @@ Namespace App.Strings
         Function DecodeStringAt10296Len52() As String
             Return String.Empty
         End Function
+        Function DecodeStringAt1048Len10() As String
+            Return String.Empty
+        End Function
         Function DecodeStringAt10746Len32() As String
             Return String.Empty
         End Function
@@ -332,6 +335,9 @@ Namespace App.Strings
         Function DecodeStringAt38632Len108() As String
             Return String.Empty
         End Function
+        Function DecodeStringAt386Len10() As String
+            Return String.Empty
+        End Function
         Function DecodeStringAt38730Len10() As String
             Return String.Empty
         End Function
@@ -407,6 +413,9 @@ Namespace App.Strings
         Function DecodeStringAt62Len4() As String
             Return String.Empty
         End Function
+        Function DecodeStringAt638Len6() As String
+            Return String.Empty
+        End Function
         Function DecodeStringAt6456Len32() As String
             Return String.Empty
         End Function
@@ -434,13 +443,124 @@ Namespace App.Strings
         Function ReadAt10498Length18() As String
             Return String.Empty
         End Function
+        Function ReadAt1124Length22() As String
+            Return String.Empty
+        End Function
         Function ReadAt12376Length20() As String
+            Return String.Empty
+        End Function
+        Function ReadAt14708Length310() As String
+            Return String.Empty
+        End Function
+        Function ReadAt14946Length18() As String
+            Return String.Empty
+        End Function
+        Function ReadAt15002Length16() As String
+            Return String.Empty
+        End Function
+        Function ReadAt20738Length360() As String
+            Return String.Empty
+        End Function
+        Function ReadAt2122Length22() As String
+            Return String.Empty
+        End Function
+        Function ReadAt2346Length16() As String
+            Return String.Empty
+        End Function
+        Function ReadAt27166Length174() As String
+            Return String.Empty
+        End Function
+        Function ReadAt28390Length72() As String
+            Return String.Empty
+        End Function
+        Function ReadAt28462Length44() As String
+            Return String.Empty
+        End Function
+        Function ReadAt28516Length334() As String
+            Return String.Empty
+        End Function
+        Function ReadAt31064Length76() As String
+            Return String.Empty
+        End Function
+        Function ReadAt31800Length24() As String
+            Return String.Empty
+        End Function
+        Function ReadAt32950Length84() As String
+            Return String.Empty
+        End Function
+        Function ReadAt33230Length182() As String
+            Return String.Empty
+        End Function
+        Function ReadAt34358Length124() As String
+            Return String.Empty
+        End Function
+        Function ReadAt37778Length78() As String
+            Return String.Empty
+        End Function
+        Function ReadAt38540Length80() As String
+            Return String.Empty
+        End Function
+        Function ReadAt38540Length92() As String
             Return String.Empty
         End Function
         Function ReadAt39786Length80() As String
             Return String.Empty
         End Function
+        Function ReadAt41340Length114() As String
+            Return String.Empty
+        End Function
+        Function ReadAt41866Length84() As String
+            Return String.Empty
+        End Function
+        Function ReadAt42444Length28() As String
+            Return String.Empty
+        End Function
         Function ReadAt4286Length20() As String
+            Return String.Empty
+        End Function
+        Function ReadAt44418Length22() As String
+            Return String.Empty
+        End Function
+        Function ReadAt44746Length24() As String
+            Return String.Empty
+        End Function
+        Function ReadAt47038Length92() As String
+            Return String.Empty
+        End Function
+        Function ReadAt4772Length336() As String
+            Return String.Empty
+        End Function
+        Function ReadAt4786Length14() As String
+            Return String.Empty
+        End Function
+        Function ReadAt4824Length12() As String
+            Return String.Empty
+        End Function
+        Function ReadAt4854Length14() As String
+            Return String.Empty
+        End Function
+        Function ReadAt4928Length12() As String
+            Return String.Empty
+        End Function
+        Function ReadAt4958Length14() As String
+            Return String.Empty
+        End Function
+        Function ReadAt49812Length42() As String
+            Return String.Empty
+        End Function
+        Function ReadAt4990Length14() As String
+            Return String.Empty
+        End Function
+        Function ReadAt5022Length14() As String
+            Return String.Empty
+        End Function
+        Function ReadAt50262Length24() As String
+            Return String.Empty
+        End Function
+        Function ReadAt50492Length22() As String
+            Return String.Empty
+        End Function
+        Function ReadAt50894Length24() As String
             Return String.Empty
         End Function
         Function ReadAt5136Length12() As String
@@ -449,16 +569,28 @@ Namespace App.Strings
         Function ReadAt5148Length82() As String
             Return String.Empty
         End Function
+        Function ReadAt51760Length64() As String
+            Return String.Empty
+        End Function
         Function ReadAt52408Length180() As String
             Return String.Empty
         End Function
+        Function ReadAt52758Length56() As String
+            Return String.Empty
+        End Function
         Function ReadAt54868Length84() As String
+            Return String.Empty
+        End Function
+        Function ReadAt5610Length52() As String
             Return String.Empty
         End Function
         Function ReadAt56810Length20() As String
             Return String.Empty
         End Function
         Function ReadAt5726Length14() As String
+            Return String.Empty
+        End Function
+        Function ReadAt57456Length22() As String
             Return String.Empty
         End Function
         Function ReadAt59210Length94() As String

@@ -34,7 +34,7 @@ Partial Public Class Service1
                 Dim sqlUpdate As String
                 ' BeginTransaction below needs an open connection, so the connection must come
                 ' back already open.
-                Dim connection As SellaVik.SqlConnection = Utils.GetWarrantyDBConnection()
+                Dim connection As System.Data.SqlClient.SqlConnection = Utils.ConnectDB()
 
                 If connection Is Nothing Then
                     Utils.LogError(StringTable.DecodeStringAt46684Len66(), 1, False, "", "", 1, "", "", "")
@@ -44,11 +44,11 @@ Partial Public Class Service1
                 ' A caller filter always forces a full refresh, even when lastSyncd is set.
                 If lastSyncd Is Nothing OrElse IsDBNull(lastSyncd) OrElse filter <> "" Then
                     bFullRefresh = True
-                    If isCorpOfficeWH() = True Then
+                    If Utils.verbose = True Then
                         Utils.LogError(StringTable.ReadAt41866Length84(), 4, False, "", "", 1, "", "", "")
                     End If
                 Else
-                    sqlFilter = StringTable.DecodeStringAt15992Len58() & getSQLFormattedDate(lastSyncd, True, False, True)
+                    sqlFilter = StringTable.DecodeStringAt15992Len58() & Utils.FormatDate(lastSyncd, True, False, True)
                 End If
 
                 ' A non-empty filter has already forced a full refresh, so sqlFilter is still
@@ -68,10 +68,10 @@ Partial Public Class Service1
 
                         Dim response As HttpResponseMessage = Nothing
 
-                        AcquireToken(apiConfig)
-                        If AuthResult Is Nothing Then Exit Sub
+                        CheckAuthToken(apiConfig)
+                        If AuthToken Is Nothing Then Exit Sub
 
-                        client.DefaultRequestHeaders.Authorization = New Headers.AuthenticationHeaderValue(StringTable.DecodeStringAt22456Len12(), AuthResult.AccessToken)
+                        client.DefaultRequestHeaders.Authorization = New Headers.AuthenticationHeaderValue(StringTable.DecodeStringAt22456Len12(), AuthToken.AccessToken)
                         client.DefaultRequestHeaders.Accept.Add(New Headers.MediaTypeWithQualityHeaderValue(StringTable.DecodeStringAt35654Len32()))
                         Dim requestUri As Uri
                         Dim resultItemUOMs As New List(Of ApiRecords.ItemUnitMeasure)
@@ -85,8 +85,8 @@ Partial Public Class Service1
                         ' request returns an empty array and Exit Do ends it.
                         Do
 
-                            Utils.SetApiEndpoint(apiConfig, StringTable.ReadAt38540Length92() & PageSize & StringTable.DecodeStringAt31140Len14() & resultItemUOMs.Count & sqlFilter)
-                            requestUri = New Uri(apiConfig.BuildUrl(""))
+                            Utils.SetQueryString(apiConfig, StringTable.ReadAt38540Length92() & PageSize & StringTable.DecodeStringAt31140Len14() & resultItemUOMs.Count & sqlFilter)
+                            requestUri = New Uri(apiConfig.getURI(""))
                             'send the request
                             Try
                                 response = client.GetAsync(requestUri).Result
@@ -107,7 +107,7 @@ Partial Public Class Service1
 
                                 Try
                                     If responseMessage <> "" Then
-                                        resultItemUOMsTemp = JsonConvert.DeserializeObject(Of List(Of ApiRecords.ItemUnitMeasure))(JArray.Parse(responseMessage).ToString())
+                                        resultItemUOMsTemp = JsonConvert.DeserializeObject(Of List(Of ApiRecords.ItemUnitMeasure))(Utils.LoadJsonArray(responseMessage).ToString())
 
                                         If resultItemUOMsTemp.Count > 0 Then
                                             resultItemUOMs.AddRange(resultItemUOMsTemp)
@@ -127,18 +127,18 @@ Partial Public Class Service1
                             End If
                         Loop While resultItemUOMs.Count > 0 AndAlso resultItemUOMs.Count Mod PageSize = 0
 
-                        If isCorpOfficeWH() = True Then
+                        If Utils.verbose = True Then
                             Utils.LogError(resultItemUOMs.Count & StringTable.ReadAt31064Length76(), 4, False, "", "", 1, "", "", "")
                         End If
 
-                        Using transactionLocal As SellaVik.SqlTransaction = connection.BeginTransaction()
+                        Using transactionLocal As System.Data.SqlClient.SqlTransaction = connection.BeginTransaction()
 
                             'Empty the tables if this was a full database refresh
                             If bFullRefresh Then
 
                                 ' This statement is not guarded. If it fails, the whole refresh
                                 ' aborts through the outer handler.
-                                Using sqlCommand As New SellaVik.SqlCommand(StringTable.ReadAt28462Length44(), connection)
+                                Using sqlCommand As New System.Data.SqlClient.SqlCommand(StringTable.ReadAt28462Length44(), connection)
                                     sqlCommand.Transaction = transactionLocal
                                     sqlCommand.ExecuteNonQuery()
                                 End Using
@@ -146,7 +146,7 @@ Partial Public Class Service1
                                 ' Errors from this second statement are ignored, and the refresh
                                 ' goes on.
                                 Try
-                                    Using sqlCommand1 As New SellaVik.SqlCommand(StringTable.ReadAt27166Length174(), connection)
+                                    Using sqlCommand1 As New System.Data.SqlClient.SqlCommand(StringTable.ReadAt27166Length174(), connection)
                                         sqlCommand1.Transaction = transactionLocal
                                         sqlCommand1.ExecuteNonQuery()
                                     End Using
@@ -168,7 +168,7 @@ Partial Public Class Service1
                                     sqlUsed = sqlUpdate
                                 End If
 
-                                Using sqlCommand2 As New SellaVik.SqlCommand(sqlUsed, connection)
+                                Using sqlCommand2 As New System.Data.SqlClient.SqlCommand(sqlUsed, connection)
 
                                     sqlCommand2.Parameters.Add(StringTable.DecodeStringAt386Len10(), SqlDbType.NVarChar)
                                     sqlCommand2.Parameters.Add(StringTable.DecodeStringAt638Len6(), SqlDbType.NVarChar)
@@ -229,9 +229,9 @@ Partial Public Class Service1
                             ' committed. It runs outside this transaction.
                             transactionLocal.Commit()
 
-                            SyncCompanionTable(StringTable.ReadAt4786Length14(), connection)
+                            RaiseEvent updateDatabaseToShopify(StringTable.ReadAt4786Length14(), connection)
 
-                            If isCorpOfficeWH() = True Then
+                            If Utils.verbose = True Then
                                 Utils.LogError(StringTable.ReadAt52758Length56(), 4, False, "", "", 1, "", "", "")
                             End If
 
@@ -239,7 +239,7 @@ Partial Public Class Service1
 
                     End Using
 
-                    SyncCompanionTable(StringTable.ReadAt4786Length14(), connection)
+                    RaiseEvent updateDatabaseToShopify(StringTable.ReadAt4786Length14(), connection)
 
                 Catch ex As Exception
                     Utils.LogError(StringTable.ReadAt50894Length24() & ex.Message, 1, False, "", "", 1, "", "", "")
@@ -272,7 +272,7 @@ Partial Public Class Service1
                 Dim sqlUsed As String
                 Dim sqlIUpdate As String
                 Dim sqlUpdate As String
-                Dim connection As SellaVik.SqlConnection = Utils.GetWarrantyDBConnection()
+                Dim connection As System.Data.SqlClient.SqlConnection = Utils.ConnectDB()
 
                 If connection Is Nothing Then
                     Utils.LogError(StringTable.DecodeStringAt46684Len66(), 1, False, "", "", 1, "", "", "")
@@ -281,11 +281,11 @@ Partial Public Class Service1
 
                 If lastSyncd Is Nothing OrElse IsDBNull(lastSyncd) OrElse filter <> "" Then
                     bFullRefresh = True
-                    If isCorpOfficeWH() = True Then
+                    If Utils.verbose = True Then
                         Utils.LogError(StringTable.ReadAt47038Length92(), 4, False, "", "", 1, "", "", "")
                     End If
                 Else
-                    sqlFilter = StringTable.DecodeStringAt15992Len58() & getSQLFormattedDate(lastSyncd, True, False, True)
+                    sqlFilter = StringTable.DecodeStringAt15992Len58() & Utils.FormatDate(lastSyncd, True, False, True)
                 End If
 
                 If filter <> "" Then
@@ -304,10 +304,10 @@ Partial Public Class Service1
 
                         Dim response As HttpResponseMessage = Nothing
 
-                        AcquireToken(apiConfig)
-                        If AuthResult Is Nothing Then Exit Sub
+                        CheckAuthToken(apiConfig)
+                        If AuthToken Is Nothing Then Exit Sub
 
-                        client.DefaultRequestHeaders.Authorization = New Headers.AuthenticationHeaderValue(StringTable.DecodeStringAt22456Len12(), AuthResult.AccessToken)
+                        client.DefaultRequestHeaders.Authorization = New Headers.AuthenticationHeaderValue(StringTable.DecodeStringAt22456Len12(), AuthToken.AccessToken)
                         client.DefaultRequestHeaders.Accept.Add(New Headers.MediaTypeWithQualityHeaderValue(StringTable.DecodeStringAt35654Len32()))
                         Dim requestUri As Uri
                         Dim resultPaymentMethods As New List(Of ApiRecords.CustomerRecord)
@@ -319,8 +319,8 @@ Partial Public Class Service1
                         ' far, and the loop stops on a short or empty page.
                         Do
 
-                            Utils.SetApiEndpoint(apiConfig, StringTable.ReadAt32950Length84() & PageSize & StringTable.DecodeStringAt31140Len14() & resultPaymentMethods.Count & sqlFilter)
-                            requestUri = New Uri(apiConfig.BuildUrl(""))
+                            Utils.SetQueryString(apiConfig, StringTable.ReadAt32950Length84() & PageSize & StringTable.DecodeStringAt31140Len14() & resultPaymentMethods.Count & sqlFilter)
+                            requestUri = New Uri(apiConfig.getURI(""))
                             'send the request
                             Try
                                 response = client.GetAsync(requestUri).Result
@@ -341,7 +341,7 @@ Partial Public Class Service1
 
                                 Try
                                     If responseMessage <> "" Then
-                                        resultPaymentMethodsTemp = JsonConvert.DeserializeObject(Of List(Of ApiRecords.CustomerRecord))(JArray.Parse(responseMessage).ToString())
+                                        resultPaymentMethodsTemp = JsonConvert.DeserializeObject(Of List(Of ApiRecords.CustomerRecord))(Utils.LoadJsonArray(responseMessage).ToString())
 
                                         If resultPaymentMethodsTemp.Count > 0 Then
                                             resultPaymentMethods.AddRange(resultPaymentMethodsTemp)
@@ -359,26 +359,26 @@ Partial Public Class Service1
                             End If
                         Loop While resultPaymentMethods.Count > 0 AndAlso resultPaymentMethods.Count Mod PageSize = 0
 
-                        If isCorpOfficeWH() = True Then
+                        If Utils.verbose = True Then
                             Utils.LogError(resultPaymentMethods.Count & StringTable.ReadAt37778Length78(), 4, False, "", "", 1, "", "", "")
                         End If
 
                         ' Disposing without Commit rolls back the deletes and inserts below.
-                        Using transactionLocal As SellaVik.SqlTransaction = connection.BeginTransaction()
+                        Using transactionLocal As System.Data.SqlClient.SqlTransaction = connection.BeginTransaction()
 
                             'Empty the tables if this was a full database refresh
                             If bFullRefresh Then
 
                                 ' This statement is not guarded. If it fails, the whole refresh
                                 ' aborts and rolls back.
-                                Using sqlCommand As New SellaVik.SqlCommand(StringTable.ReadAt5610Length52(), connection)
+                                Using sqlCommand As New System.Data.SqlClient.SqlCommand(StringTable.ReadAt5610Length52(), connection)
                                     sqlCommand.Transaction = transactionLocal
                                     sqlCommand.ExecuteNonQuery()
                                 End Using
 
                                 ' Errors from this second statement are ignored.
                                 Try
-                                    Using sqlCommand1 As New SellaVik.SqlCommand(StringTable.ReadAt33230Length182(), connection)
+                                    Using sqlCommand1 As New System.Data.SqlClient.SqlCommand(StringTable.ReadAt33230Length182(), connection)
                                         sqlCommand1.Transaction = transactionLocal
                                         sqlCommand1.ExecuteNonQuery()
                                     End Using
@@ -398,7 +398,7 @@ Partial Public Class Service1
                                     sqlUsed = sqlUpdate
                                 End If
 
-                                Using sqlCommand2 As New SellaVik.SqlCommand(sqlUsed, connection)
+                                Using sqlCommand2 As New System.Data.SqlClient.SqlCommand(sqlUsed, connection)
 
                                     sqlCommand2.Parameters.Add(StringTable.ReadAt15002Length16(), SqlDbType.NVarChar)
                                     sqlCommand2.Parameters.Add(StringTable.DecodeStringAt1048Len10(), SqlDbType.NVarChar)
@@ -421,8 +421,8 @@ Partial Public Class Service1
                                             sqlCommand2.Parameters(StringTable.DecodeStringAt1048Len10()).Value = DBNull.Value
                                         End If
 
-                                        sqlCommand2.Parameters(StringTable.ReadAt14946Length18()).Value = resultPaymentMethods(i).IsCredit
-                                        sqlCommand2.Parameters(StringTable.ReadAt2346Length16()).Value = resultPaymentMethods(i).IsChecking
+                                        sqlCommand2.Parameters(StringTable.ReadAt14946Length18()).Value = resultPaymentMethods(i).haIsCredit
+                                        sqlCommand2.Parameters(StringTable.ReadAt2346Length16()).Value = resultPaymentMethods(i).haIsChecking
                                         sqlCommand2.Parameters(StringTable.DecodeStringAt438Len20()).Value = resultPaymentMethods(i).SystemModifiedAt
 
                                         Try
@@ -455,9 +455,9 @@ Partial Public Class Service1
                             ' The companion sync runs after commit, outside the transaction.
                             transactionLocal.Commit()
 
-                            SyncCompanionTable(StringTable.ReadAt1124Length22(), connection)
+                            RaiseEvent updateDatabaseToShopify(StringTable.ReadAt1124Length22(), connection)
 
-                            If isCorpOfficeWH() = True Then
+                            If Utils.verbose = True Then
                                 Utils.LogError(StringTable.ReadAt51760Length64(), 4, False, "", "", 1, "", "", "")
                             End If
 
@@ -465,7 +465,7 @@ Partial Public Class Service1
 
                     End Using
 
-                    SyncCompanionTable(StringTable.ReadAt1124Length22(), connection)
+                    RaiseEvent updateDatabaseToShopify(StringTable.ReadAt1124Length22(), connection)
 
                 Catch ex As Exception
                     Utils.LogError(StringTable.ReadAt44418Length22() & ex.Message, 1, False, "", "", 1, "", "", "")

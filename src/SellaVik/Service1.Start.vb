@@ -66,6 +66,8 @@ Partial Public Class Service1
             RefreshSalesReps(lastTick, "")
             RefreshCustPriceGroup(lastTick, "")
             RefreshSalesPrices(lastTick, "")
+            RefreshItemUOM(lastTick, "")
+            RefreshPaymentMethods(lastTick, "")
             RefreshItemLocQty(lastTick, "")
             RefreshShipAgents(lastTick, "")
             RefreshShipMethods(lastTick, "")
