@@ -212,6 +212,9 @@ Namespace App.Strings
         Function DecodeStringAt14386Len28() As String
             Return String.Empty
         End Function
+        Function DecodeStringAt1516Len10() As String
+            Return String.Empty
+        End Function
         Function DecodeStringAt15672Len32() As String
             Return String.Empty
         End Function
@@ -273,6 +276,9 @@ Namespace App.Strings
             Return String.Empty
         End Function
         Function DecodeStringAt27850Len20() As String
+            Return String.Empty
+        End Function
+        Function DecodeStringAt2818Len10() As String
             Return String.Empty
         End Function
         Function DecodeStringAt2880Len248() As String
@@ -440,13 +446,37 @@ Namespace App.Strings
         Function DecodeStringAt9046Len16() As String
             Return String.Empty
         End Function
+        Function ReadAt10086Length20() As String
+            Return String.Empty
+        End Function
+        Function ReadAt10108Length14() As String
+            Return String.Empty
+        End Function
+        Function ReadAt10126Length20() As String
+            Return String.Empty
+        End Function
+        Function ReadAt10148Length22() As String
+            Return String.Empty
+        End Function
+        Function ReadAt10242Length14() As String
+            Return String.Empty
+        End Function
         Function ReadAt10498Length18() As String
+            Return String.Empty
+        End Function
+        Function ReadAt10870Length52() As String
             Return String.Empty
         End Function
         Function ReadAt1124Length22() As String
             Return String.Empty
         End Function
         Function ReadAt12376Length20() As String
+            Return String.Empty
+        End Function
+        Function ReadAt12788Length78() As String
+            Return String.Empty
+        End Function
+        Function ReadAt14226Length22() As String
             Return String.Empty
         End Function
         Function ReadAt14708Length310() As String
@@ -458,16 +488,37 @@ Namespace App.Strings
         Function ReadAt15002Length16() As String
             Return String.Empty
         End Function
+        Function ReadAt17032Length104() As String
+            Return String.Empty
+        End Function
+        Function ReadAt1830Length188() As String
+            Return String.Empty
+        End Function
+        Function ReadAt1854Length22() As String
+            Return String.Empty
+        End Function
+        Function ReadAt1986Length16() As String
+            Return String.Empty
+        End Function
         Function ReadAt20738Length360() As String
             Return String.Empty
         End Function
         Function ReadAt2122Length22() As String
             Return String.Empty
         End Function
+        Function ReadAt21830Length62() As String
+            Return String.Empty
+        End Function
+        Function ReadAt21830Length74() As String
+            Return String.Empty
+        End Function
         Function ReadAt2346Length16() As String
             Return String.Empty
         End Function
         Function ReadAt27166Length174() As String
+            Return String.Empty
+        End Function
+        Function ReadAt27870Length92() As String
             Return String.Empty
         End Function
         Function ReadAt28390Length72() As String
@@ -479,10 +530,25 @@ Namespace App.Strings
         Function ReadAt28516Length334() As String
             Return String.Empty
         End Function
+        Function ReadAt28924Length38() As String
+            Return String.Empty
+        End Function
+        Function ReadAt29400Length24() As String
+            Return String.Empty
+        End Function
+        Function ReadAt30546Length24() As String
+            Return String.Empty
+        End Function
         Function ReadAt31064Length76() As String
             Return String.Empty
         End Function
         Function ReadAt31800Length24() As String
+            Return String.Empty
+        End Function
+        Function ReadAt31944Length134() As String
+            Return String.Empty
+        End Function
+        Function ReadAt32238Length62() As String
             Return String.Empty
         End Function
         Function ReadAt32950Length84() As String
@@ -492,6 +558,12 @@ Namespace App.Strings
             Return String.Empty
         End Function
         Function ReadAt34358Length124() As String
+            Return String.Empty
+        End Function
+        Function ReadAt35182Length22() As String
+            Return String.Empty
+        End Function
+        Function ReadAt36956Length822() As String
             Return String.Empty
         End Function
         Function ReadAt37778Length78() As String
@@ -512,16 +584,34 @@ Namespace App.Strings
         Function ReadAt41866Length84() As String
             Return String.Empty
         End Function
+        Function ReadAt41984Length180() As String
+            Return String.Empty
+        End Function
         Function ReadAt42444Length28() As String
             Return String.Empty
         End Function
+        Function ReadAt42472Length24() As String
+            Return String.Empty
+        End Function
         Function ReadAt4286Length20() As String
+            Return String.Empty
+        End Function
+        Function ReadAt42936Length50() As String
+            Return String.Empty
+        End Function
+        Function ReadAt43258Length118() As String
             Return String.Empty
         End Function
         Function ReadAt44418Length22() As String
             Return String.Empty
         End Function
         Function ReadAt44746Length24() As String
+            Return String.Empty
+        End Function
+        Function ReadAt45020Length238() As String
+            Return String.Empty
+        End Function
+        Function ReadAt45418Length24() As String
             Return String.Empty
         End Function
         Function ReadAt47038Length92() As String
@@ -548,6 +638,9 @@ Namespace App.Strings
         Function ReadAt49812Length42() As String
             Return String.Empty
         End Function
+        Function ReadAt49900Length22() As String
+            Return String.Empty
+        End Function
         Function ReadAt4990Length14() As String
             Return String.Empty
         End Function
@@ -563,6 +656,9 @@ Namespace App.Strings
         Function ReadAt50894Length24() As String
             Return String.Empty
         End Function
+        Function ReadAt51274Length64() As String
+            Return String.Empty
+        End Function
         Function ReadAt5136Length12() As String
             Return String.Empty
         End Function
@@ -575,13 +671,28 @@ Namespace App.Strings
         Function ReadAt52408Length180() As String
             Return String.Empty
         End Function
+        Function ReadAt52672Length74() As String
+            Return String.Empty
+        End Function
+        Function ReadAt52672Length86() As String
+            Return String.Empty
+        End Function
         Function ReadAt52758Length56() As String
+            Return String.Empty
+        End Function
+        Function ReadAt53004Length22() As String
             Return String.Empty
         End Function
         Function ReadAt54868Length84() As String
             Return String.Empty
         End Function
+        Function ReadAt55770Length90() As String
+            Return String.Empty
+        End Function
         Function ReadAt5610Length52() As String
+            Return String.Empty
+        End Function
+        Function ReadAt56782Length28() As String
             Return String.Empty
         End Function
         Function ReadAt56810Length20() As String
@@ -593,6 +704,9 @@ Namespace App.Strings
         Function ReadAt57456Length22() As String
             Return String.Empty
         End Function
+        Function ReadAt58092Length76() As String
+            Return String.Empty
+        End Function
         Function ReadAt59210Length94() As String
             Return String.Empty
         End Function
@@ -602,7 +716,52 @@ Namespace App.Strings
         Function ReadAt6502Length16() As String
             Return String.Empty
         End Function
+        Function ReadAt8832Length182() As String
+            Return String.Empty
+        End Function
         Function ReadAt9180Length20() As String
+            Return String.Empty
+        End Function
+        Function ReadAt9476Length780() As String
+            Return String.Empty
+        End Function
+        Function ReadAt9490Length20() As String
+            Return String.Empty
+        End Function
+        Function ReadAt9580Length12() As String
+            Return String.Empty
+        End Function
+        Function ReadAt9620Length12() As String
+            Return String.Empty
+        End Function
+        Function ReadAt9658Length10() As String
+            Return String.Empty
+        End Function
+        Function ReadAt9696Length12() As String
+            Return String.Empty
+        End Function
+        Function ReadAt9732Length8() As String
+            Return String.Empty
+        End Function
+        Function ReadAt9766Length10() As String
+            Return String.Empty
+        End Function
+        Function ReadAt9804Length12() As String
+            Return String.Empty
+        End Function
+        Function ReadAt9846Length8() As String
+            Return String.Empty
+        End Function
+        Function ReadAt9882Length12() As String
+            Return String.Empty
+        End Function
+        Function ReadAt9924Length18() As String
+            Return String.Empty
+        End Function
+        Function ReadAt9974Length20() As String
+            Return String.Empty
+        End Function
+        Function ReadNameParameter() As String
             Return String.Empty
         End Function
     End Module

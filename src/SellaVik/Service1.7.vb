@@ -25,9 +25,9 @@ Partial Public Class Service1
                 Dim insertSeedQuery As String
                 Dim updateSeedQuery As String
 
-                Dim Connection As SqlConnection = Utils.OpenConnection()
+                Dim Connection As SqlConnection = Utils.ConnectDB()
                 If Connection Is Nothing Then
-                    Utils.LogEvent(StringTable.DecodeStringAt46684Len66(), 1, False, "", "", 1, "", "", "")
+                    Utils.LogError(StringTable.DecodeStringAt46684Len66(), 1, False, "", "", 1, "", "", "")
                     Return
                 End If
 
@@ -36,9 +36,9 @@ Partial Public Class Service1
                 ' clause is only built when no filter is present.
                 If Not lastSyncd.HasValue OrElse IsDBNull(lastSyncd) OrElse filter <> "" Then
                     syncOffline = True
-                    If LogTrace Then Utils.LogEvent(StringTable.ReadAt55770Length90(), 4, False, "", "", 1, "", "", "")
+                    If Utils.verbose Then Utils.LogError(StringTable.ReadAt55770Length90(), 4, False, "", "", 1, "", "", "")
                 Else
-                    lastSyncText = StringTable.DecodeStringAt15992Len58() & General.SqlizeValue(lastSyncd, True, False, True)
+                    lastSyncText = StringTable.DecodeStringAt15992Len58() & Utils.FormatDate(lastSyncd, True, False, True)
                 End If
 
                 ' The filter is appended to the text that CreateApiConfig and every page query
@@ -55,13 +55,13 @@ Partial Public Class Service1
 
                             Dim Response As HttpResponseMessage = Nothing
 
-                            AcquireToken(Request)
+                            CheckAuthToken(Request)
 
                             ' Returning here writes nothing, but the Finally still closes the
                             ' connection.
-                            If TokenResult Is Nothing Then Return
+                            If AuthToken Is Nothing Then Return
 
-                            client.DefaultRequestHeaders.Authorization = New AuthenticationHeaderValue(StringTable.DecodeStringAt22456Len12(), TokenResult.AccessToken)
+                            client.DefaultRequestHeaders.Authorization = New AuthenticationHeaderValue(StringTable.DecodeStringAt22456Len12(), AuthToken.AccessToken)
 
                             client.DefaultRequestHeaders.Accept.Add(New MediaTypeWithQualityHeaderValue(StringTable.DecodeStringAt35654Len32()))
 
@@ -75,9 +75,9 @@ Partial Public Class Service1
                                 ' asks for the slice that follows. For example, the third request
                                 ' goes out with PageSize 500 and offset 1000. The query is rebuilt
                                 ' every pass, which replaces the one given to CreateApiConfig.
-                                Utils.SetRequestQuery(Request, StringTable.ReadAt52672Length86() & CStr(PageSize) & StringTable.DecodeStringAt31140Len14() & CStr(Results.Count) & lastSyncText)
+                                Utils.SetQueryString(Request, StringTable.ReadAt52672Length86() & CStr(PageSize) & StringTable.DecodeStringAt31140Len14() & CStr(Results.Count) & lastSyncText)
 
-                                RequestUri = New Uri(Request.GetUrl(""))
+                                RequestUri = New Uri(Request.getURI(""))
 
                                 Try
                                     Response = client.GetAsync(RequestUri).Result
@@ -88,7 +88,7 @@ Partial Public Class Service1
                                     ' failure whose outer and inner messages match both texts is
                                     ' logged.
                                     If ex.Message.IndexOf(StringTable.DecodeStringAt30570Len54()) > -1 AndAlso ex.InnerException IsNot Nothing AndAlso ex.InnerException.Message.IndexOf(StringTable.DecodeStringAt28886Len38()) > -1 Then
-                                        Utils.LogEvent(StringTable.ReadAt43258Length118(), 1, False, "", "", 1, "", "", "")
+                                        Utils.LogError(StringTable.ReadAt43258Length118(), 1, False, "", "", 1, "", "", "")
                                     End If
 
                                     Return
@@ -99,7 +99,7 @@ Partial Public Class Service1
 
                                     Try
                                         If ResponseContent <> "" Then
-                                            PageResults = JsonConvert.DeserializeObject(Of List(Of ApiRecords.CustomerCard))(ParseJsonArray(ResponseContent).ToString())
+                                            PageResults = JsonConvert.DeserializeObject(Of List(Of ApiRecords.CustomerCard))(Utils.LoadJsonArray(ResponseContent).ToString())
 
                                             ' An empty array means the previous page was the last
                                             ' one, even when it was a full page.
@@ -124,13 +124,13 @@ Partial Public Class Service1
 
                                 ' This is reached only for a non-success status. The run ends here
                                 ' with no rows written and no sync recorded.
-                                Utils.LogEvent(StringTable.ReadAt45418Length24() & Response.ReasonPhrase, 1, False, "", "", 1, "", "", "")
+                                Utils.LogError(StringTable.ReadAt45418Length24() & Response.ReasonPhrase, 1, False, "", "", 1, "", "", "")
                                 Return
                             Loop While Results.Count > 0 AndAlso Results.Count Mod PageSize = 0
 
                             ' Zero results still reach the transaction. In full mode the pre-write
                             ' commands run even when no rows follow.
-                            If LogTrace Then Utils.LogEvent(CStr(Results.Count) & StringTable.ReadAt58092Length76(), 4, False, "", "", 1, "", "", "")
+                            If Utils.verbose Then Utils.LogError(CStr(Results.Count) & StringTable.ReadAt58092Length76(), 4, False, "", "", 1, "", "", "")
 
                             Using Transaction As SqlTransaction = Connection.BeginTransaction()
 
@@ -326,7 +326,7 @@ Partial Public Class Service1
                                                     cmdUpsertShipTos.CommandText = updateSeedQuery
                                                     cmdUpsertShipTos.ExecuteNonQuery()
                                                 Else
-                                                    Utils.LogEvent(StringTable.ReadAt42472Length24() & ex.Message, 1, False, "", "", 1, "", "", "")
+                                                    Utils.LogError(StringTable.ReadAt42472Length24() & ex.Message, 1, False, "", "", 1, "", "", "")
                                                 End If
                                             End Try
                                         Next
@@ -340,9 +340,9 @@ Partial Public Class Service1
                                 ' fetches the same changes again.
                                 Transaction.Commit()
 
-                                UpdateLastSyncd(StringTable.ReadAt9490Length20(), Connection)
+                                RaiseEvent updateDatabaseToShopify(StringTable.ReadAt9490Length20(), Connection)
 
-                                If LogTrace Then Utils.LogEvent(StringTable.ReadAt32238Length62(), 4, False, "", "", 1, "", "", "")
+                                If Utils.verbose Then Utils.LogError(StringTable.ReadAt32238Length62(), 4, False, "", "", 1, "", "", "")
 
                             End Using
 
@@ -350,10 +350,10 @@ Partial Public Class Service1
 
                         ' This runs only after the HttpClient block completes. Every early Return
                         ' above skips it.
-                        RecordSyncCompleted(StringTable.ReadAt9490Length20(), Connection)
+                        RaiseEvent updateDatabaseFromShopify(StringTable.ReadAt9490Length20(), Connection)
 
                     Catch ex As Exception
-                        Utils.LogEvent(StringTable.ReadAt30546Length24() & ex.Message, 1, False, "", "", 1, "", "", "")
+                        Utils.LogError(StringTable.ReadAt30546Length24() & ex.Message, 1, False, "", "", 1, "", "", "")
                     End Try
 
                 Finally
@@ -365,7 +365,7 @@ Partial Public Class Service1
             Catch ex As Exception
                 ' This catches failures outside the inner Try, including a failure of Close
                 ' itself.
-                Utils.LogEvent(StringTable.ReadAt29400Length24() & ex.Message, 1, False, "", "", 1, "", "", "")
+                Utils.LogError(StringTable.ReadAt29400Length24() & ex.Message, 1, False, "", "", 1, "", "", "")
             End Try
 
         End SyncLock
@@ -386,9 +386,9 @@ Partial Public Class Service1
                 Dim insertSeedQuery As String
                 Dim updateSeedQuery As String
 
-                Dim Connection As SqlConnection = Utils.OpenConnection()
+                Dim Connection As SqlConnection = Utils.ConnectDB()
                 If Connection Is Nothing Then
-                    Utils.LogEvent(StringTable.DecodeStringAt46684Len66(), 1, False, "", "", 1, "", "", "")
+                    Utils.LogError(StringTable.DecodeStringAt46684Len66(), 1, False, "", "", 1, "", "", "")
                     Return
                 End If
 
@@ -396,9 +396,9 @@ Partial Public Class Service1
                 ' full sync.
                 If Not lastSyncd.HasValue OrElse IsDBNull(lastSyncd) OrElse filter <> "" Then
                     syncOffline = True
-                    If LogTrace Then Utils.LogEvent(StringTable.ReadAt27870Length92(), 4, False, "", "", 1, "", "", "")
+                    If Utils.verbose Then Utils.LogError(StringTable.ReadAt27870Length92(), 4, False, "", "", 1, "", "", "")
                 Else
-                    lastSyncText = StringTable.DecodeStringAt42552Len66() & General.SqlizeValue(lastSyncd, True, False, True)
+                    lastSyncText = StringTable.DecodeStringAt42552Len66() & Utils.FormatDate(lastSyncd, True, False, True)
                 End If
 
                 If filter <> "" Then lastSyncText = CStr(lastSyncText & IIf(lastSyncText <> "", StringTable.DecodeStringAt5230Len10() & filter, StringTable.DecodeStringAt2192Len18() & filter))
@@ -409,18 +409,18 @@ Partial Public Class Service1
 
                         ' An empty filter value is set on the request before paging. The ship-to
                         ' refresh makes no such call.
-                        Utils.SetRequestFilter(Request, "")
+                        Utils.SetQueryString(Request, "")
 
                         Using client As New HttpClient()
                             client.Timeout = TimeSpan.FromMinutes(3)
 
                             Dim Response As HttpResponseMessage = Nothing
 
-                            AcquireToken(Request)
+                            CheckAuthToken(Request)
 
-                            If TokenResult Is Nothing Then Return
+                            If AuthToken Is Nothing Then Return
 
-                            client.DefaultRequestHeaders.Authorization = New AuthenticationHeaderValue(StringTable.DecodeStringAt22456Len12(), TokenResult.AccessToken)
+                            client.DefaultRequestHeaders.Authorization = New AuthenticationHeaderValue(StringTable.DecodeStringAt22456Len12(), AuthToken.AccessToken)
 
                             client.DefaultRequestHeaders.Accept.Add(New MediaTypeWithQualityHeaderValue(StringTable.DecodeStringAt35654Len32()))
 
@@ -432,16 +432,16 @@ Partial Public Class Service1
                             Do
                                 ' The offset equals the count already gathered, and paging stops
                                 ' under the same PageSize multiple rule as the ship-to loop.
-                                Utils.SetRequestQuery(Request, StringTable.ReadAt21830Length74() & CStr(PageSize) & StringTable.DecodeStringAt31140Len14() & CStr(Results.Count) & lastSyncText)
+                                Utils.SetQueryString(Request, StringTable.ReadAt21830Length74() & CStr(PageSize) & StringTable.DecodeStringAt31140Len14() & CStr(Results.Count) & lastSyncText)
 
-                                RequestUri = New Uri(Request.GetUrl(""))
+                                RequestUri = New Uri(Request.getURI(""))
 
                                 Try
                                     Response = client.GetAsync(RequestUri).Result
 
                                 Catch ex As Exception
                                     If ex.Message.IndexOf(StringTable.DecodeStringAt30570Len54()) > -1 AndAlso ex.InnerException IsNot Nothing AndAlso ex.InnerException.Message.IndexOf(StringTable.DecodeStringAt28886Len38()) > -1 Then
-                                        Utils.LogEvent(StringTable.ReadAt17032Length104(), 1, False, "", "", 1, "", "", "")
+                                        Utils.LogError(StringTable.ReadAt17032Length104(), 1, False, "", "", 1, "", "", "")
                                     End If
 
                                     Return
@@ -452,7 +452,7 @@ Partial Public Class Service1
 
                                     Try
                                         If ResponseContent <> "" Then
-                                            PageResults = JsonConvert.DeserializeObject(Of List(Of ApiRecords.PaymentTerm))(ParseJsonArray(ResponseContent).ToString())
+                                            PageResults = JsonConvert.DeserializeObject(Of List(Of ApiRecords.PaymentTerm))(Utils.LoadJsonArray(ResponseContent).ToString())
 
                                             If PageResults.Count > 0 Then
                                                 Results.AddRange(PageResults)
@@ -470,11 +470,11 @@ Partial Public Class Service1
 
                                 ' This is reached only for a non-success status, and it ends the
                                 ' run with nothing written.
-                                Utils.LogEvent(StringTable.ReadAt14226Length22() & Response.ReasonPhrase, 1, False, "", "", 1, "", "", "")
+                                Utils.LogError(StringTable.ReadAt14226Length22() & Response.ReasonPhrase, 1, False, "", "", 1, "", "", "")
                                 Return
                             Loop While Results.Count > 0 AndAlso Results.Count Mod PageSize = 0
 
-                            If LogTrace Then Utils.LogEvent(CStr(Results.Count) & StringTable.ReadAt12788Length78(), 4, False, "", "", 1, "", "", "")
+                            If Utils.verbose Then Utils.LogError(CStr(Results.Count) & StringTable.ReadAt12788Length78(), 4, False, "", "", 1, "", "", "")
 
                             Using Transaction As SqlTransaction = Connection.BeginTransaction()
 
@@ -538,7 +538,7 @@ Partial Public Class Service1
                                                     cmdUpsertPaymentTerms.CommandText = updateSeedQuery
                                                     cmdUpsertPaymentTerms.ExecuteNonQuery()
                                                 Else
-                                                    Utils.LogEvent(StringTable.ReadAt53004Length22() & ex.Message, 1, False, "", "", 1, "", "", "")
+                                                    Utils.LogError(StringTable.ReadAt53004Length22() & ex.Message, 1, False, "", "", 1, "", "", "")
                                                 End If
                                             End Try
                                         Next
@@ -550,18 +550,18 @@ Partial Public Class Service1
                                 ' The last-sync mark advances only after this commit succeeds.
                                 Transaction.Commit()
 
-                                UpdateLastSyncd(StringTable.ReadAt1854Length22(), Connection)
+                                RaiseEvent updateDatabaseToShopify(StringTable.ReadAt1854Length22(), Connection)
 
-                                If LogTrace Then Utils.LogEvent(StringTable.ReadAt51274Length64(), 4, False, "", "", 1, "", "", "")
+                                If Utils.verbose Then Utils.LogError(StringTable.ReadAt51274Length64(), 4, False, "", "", 1, "", "", "")
 
                             End Using
 
                         End Using
 
-                        RecordSyncCompleted(StringTable.ReadAt1854Length22(), Connection)
+                        RaiseEvent updateDatabaseFromShopify(StringTable.ReadAt1854Length22(), Connection)
 
                     Catch ex As Exception
-                        Utils.LogEvent(StringTable.ReadAt49900Length22() & ex.Message, 1, False, "", "", 1, "", "", "")
+                        Utils.LogError(StringTable.ReadAt49900Length22() & ex.Message, 1, False, "", "", 1, "", "", "")
                     End Try
 
                 Finally
@@ -569,7 +569,7 @@ Partial Public Class Service1
                 End Try
 
             Catch ex As Exception
-                Utils.LogEvent(StringTable.ReadAt35182Length22() & ex.Message, 1, False, "", "", 1, "", "", "")
+                Utils.LogError(StringTable.ReadAt35182Length22() & ex.Message, 1, False, "", "", 1, "", "", "")
             End Try
 
         End SyncLock

@@ -68,6 +68,8 @@ Partial Public Class Service1
             RefreshSalesPrices(lastTick, "")
             RefreshItemUOM(lastTick, "")
             RefreshPaymentMethods(lastTick, "")
+            RefreshShipTos(lastTick, "")
+            RefreshPaymentTerms(lastTick, "")
             RefreshItemLocQty(lastTick, "")
             RefreshShipAgents(lastTick, "")
             RefreshShipMethods(lastTick, "")
