@@ -179,6 +179,9 @@ Namespace App.Strings
         Function DecodeStringAt11332Len32() As String
             Return String.Empty
         End Function
+        Function DecodeStringAt1146Len22() As String
+            Return String.Empty
+        End Function
         Function DecodeStringAt1168Len10() As String
             Return String.Empty
         End Function
@@ -200,6 +203,9 @@ Namespace App.Strings
         Function DecodeStringAt12332Len16() As String
             Return String.Empty
         End Function
+        Function DecodeStringAt12494Len294() As String
+            Return String.Empty
+        End Function
         Function DecodeStringAt13314Len32() As String
             Return String.Empty
         End Function
@@ -215,6 +221,9 @@ Namespace App.Strings
         Function DecodeStringAt1516Len10() As String
             Return String.Empty
         End Function
+        Function DecodeStringAt15472Len24() As String
+            Return String.Empty
+        End Function
         Function DecodeStringAt15672Len32() As String
             Return String.Empty
         End Function
@@ -224,10 +233,16 @@ Namespace App.Strings
         Function DecodeStringAt16598Len8() As String
             Return String.Empty
         End Function
+        Function DecodeStringAt17008Len24() As String
+            Return String.Empty
+        End Function
         Function DecodeStringAt1748Len2() As String
             Return String.Empty
         End Function
         Function DecodeStringAt18808Len24() As String
+            Return String.Empty
+        End Function
+        Function DecodeStringAt2040Len14() As String
             Return String.Empty
         End Function
         Function DecodeStringAt20536Len66() As String
@@ -236,10 +251,19 @@ Namespace App.Strings
         Function DecodeStringAt20726Len12() As String
             Return String.Empty
         End Function
+        Function DecodeStringAt21382Len180() As String
+            Return String.Empty
+        End Function
         Function DecodeStringAt2160Len18() As String
             Return String.Empty
         End Function
         Function DecodeStringAt21614Len12() As String
+            Return String.Empty
+        End Function
+        Function DecodeStringAt21702Len64() As String
+            Return String.Empty
+        End Function
+        Function DecodeStringAt21730Len22() As String
             Return String.Empty
         End Function
         Function DecodeStringAt2192Len18() As String
@@ -248,7 +272,13 @@ Namespace App.Strings
         Function DecodeStringAt2208Len2() As String
             Return String.Empty
         End Function
+        Function DecodeStringAt22180Len50() As String
+            Return String.Empty
+        End Function
         Function DecodeStringAt22456Len12() As String
+            Return String.Empty
+        End Function
+        Function DecodeStringAt22468Len24() As String
             Return String.Empty
         End Function
         Function DecodeStringAt2400Len16() As String
@@ -263,7 +293,13 @@ Namespace App.Strings
         Function DecodeStringAt24736Len18() As String
             Return String.Empty
         End Function
+        Function DecodeStringAt24776Len84() As String
+            Return String.Empty
+        End Function
         Function DecodeStringAt27072Len26() As String
+            Return String.Empty
+        End Function
+        Function DecodeStringAt27098Len24() As String
             Return String.Empty
         End Function
         Function DecodeStringAt27610Len168() As String
@@ -296,6 +332,9 @@ Namespace App.Strings
         Function DecodeStringAt2928Len6() As String
             Return String.Empty
         End Function
+        Function DecodeStringAt29722Len198() As String
+            Return String.Empty
+        End Function
         Function DecodeStringAt2992Len8() As String
             Return String.Empty
         End Function
@@ -303,6 +342,9 @@ Namespace App.Strings
             Return String.Empty
         End Function
         Function DecodeStringAt30570Len54() As String
+            Return String.Empty
+        End Function
+        Function DecodeStringAt30646Len120() As String
             Return String.Empty
         End Function
         Function DecodeStringAt3094Len2() As String
@@ -318,6 +360,18 @@ Namespace App.Strings
             Return String.Empty
         End Function
         Function DecodeStringAt32078Len160() As String
+            Return String.Empty
+        End Function
+        Function DecodeStringAt32548Len112() As String
+            Return String.Empty
+        End Function
+        Function DecodeStringAt34206Len140() As String
+            Return String.Empty
+        End Function
+        Function DecodeStringAt34206Len152() As String
+            Return String.Empty
+        End Function
+        Function DecodeStringAt35276Len212() As String
             Return String.Empty
         End Function
         Function DecodeStringAt35488Len142() As String
@@ -356,6 +410,9 @@ Namespace App.Strings
         Function DecodeStringAt40758Len32() As String
             Return String.Empty
         End Function
+        Function DecodeStringAt40812Len182() As String
+            Return String.Empty
+        End Function
         Function DecodeStringAt41194Len110() As String
             Return String.Empty
         End Function
@@ -368,19 +425,40 @@ Namespace App.Strings
         Function DecodeStringAt41776Len90() As String
             Return String.Empty
         End Function
+        Function DecodeStringAt41950Len34() As String
+            Return String.Empty
+        End Function
+        Function DecodeStringAt42164Len52() As String
+            Return String.Empty
+        End Function
         Function DecodeStringAt42552Len66() As String
             Return String.Empty
         End Function
         Function DecodeStringAt438Len20() As String
             Return String.Empty
         End Function
+        Function DecodeStringAt44094Len86() As String
+            Return String.Empty
+        End Function
         Function DecodeStringAt44180Len26() As String
+            Return String.Empty
+        End Function
+        Function DecodeStringAt44770Len62() As String
             Return String.Empty
         End Function
         Function DecodeStringAt46684Len66() As String
             Return String.Empty
         End Function
         Function DecodeStringAt47272Len168() As String
+            Return String.Empty
+        End Function
+        Function DecodeStringAt47778Len16() As String
+            Return String.Empty
+        End Function
+        Function DecodeStringAt50536Len68() As String
+            Return String.Empty
+        End Function
+        Function DecodeStringAt50536Len80() As String
             Return String.Empty
         End Function
         Function DecodeStringAt50712Len80() As String
@@ -413,6 +491,33 @@ Namespace App.Strings
         Function DecodeStringAt54472Len18() As String
             Return String.Empty
         End Function
+        Function DecodeStringAt54680Len92() As String
+            Return String.Empty
+        End Function
+        Function DecodeStringAt55034Len24() As String
+            Return String.Empty
+        End Function
+        Function DecodeStringAt5520Len20() As String
+            Return String.Empty
+        End Function
+        Function DecodeStringAt5520Len90() As String
+            Return String.Empty
+        End Function
+        Function DecodeStringAt55304Len38() As String
+            Return String.Empty
+        End Function
+        Function DecodeStringAt56830Len24() As String
+            Return String.Empty
+        End Function
+        Function DecodeStringAt57666Len24() As String
+            Return String.Empty
+        End Function
+        Function DecodeStringAt59164Len24() As String
+            Return String.Empty
+        End Function
+        Function DecodeStringAt6026Len8() As String
+            Return String.Empty
+        End Function
         Function DecodeStringAt620Len14() As String
             Return String.Empty
         End Function
@@ -423,6 +528,12 @@ Namespace App.Strings
             Return String.Empty
         End Function
         Function DecodeStringAt6456Len32() As String
+            Return String.Empty
+        End Function
+        Function DecodeStringAt648Len8() As String
+            Return String.Empty
+        End Function
+        Function DecodeStringAt660Len10() As String
             Return String.Empty
         End Function
         Function DecodeStringAt7102Len16() As String

@@ -22,10 +22,10 @@ Partial Public Class Service1
                 Dim itemExpQtyTSQL As String
                 ' BeginTransaction requires an open connection, so this relies on
                 ' GetDatabaseConnection returning an open one, or Nothing.
-                Dim itemExpQtyConn As SqlConnection = Utils.GetDatabaseConnection()
+                Dim itemExpQtyConn As SqlConnection = Utils.ConnectDB()
 
                 If itemExpQtyConn Is Nothing Then
-                    Utils.AddLogNotification(CStr(StringTable.DecodeStringAt46684Len66()), EventLogEntryType.Error, False, "", "", 1, "", "", "")
+                    Utils.LogError(CStr(StringTable.DecodeStringAt46684Len66()), EventLogEntryType.Error, False, "", "", 1, "", "", "")
                     Exit Sub
                 End If
 
@@ -33,11 +33,11 @@ Partial Public Class Service1
                 ' incremental date clause is only built when there is no filter.
                 If lastSyncd Is Nothing OrElse IsDBNull(lastSyncd) OrElse filter <> "" Then
                     itemExpQtyReplace = True
-                    If GetLoggingVerbose() Then
-                        Utils.AddLogNotification(CStr(StringTable.DecodeStringAt5520Len90()), EventLogEntryType.Information, False, "", "", 1, "", "", "")
+                    If Utils.verbose Then
+                        Utils.LogError(CStr(StringTable.DecodeStringAt5520Len90()), EventLogEntryType.Information, False, "", "", 1, "", "", "")
                     End If
                 Else
-                    itemExpQtyFilter = CStr(StringTable.DecodeStringAt42552Len66()) & SafeDateToString(lastSyncd, True, False, True)
+                    itemExpQtyFilter = CStr(StringTable.DecodeStringAt42552Len66()) & Utils.FormatDate(lastSyncd, True, False, True)
                 End If
 
                 ' Two different prefixes are used here. One joins the caller's filter to an
@@ -55,12 +55,12 @@ Partial Public Class Service1
                         itemExpQtyHttpClient.Timeout = TimeSpan.FromMinutes(3)
                         Dim itemExpQtyResponseMessage As Net.Http.HttpResponseMessage = Nothing
 
-                        AuthenticateRequest(itemExpQtyApiConfig)
+                        CheckAuthToken(itemExpQtyApiConfig)
 
                         ' If no token is available, the run ends before any request is sent or
                         ' data is changed.
-                        If AccessTokenResult Is Nothing Then Exit Sub
-                        itemExpQtyHttpClient.DefaultRequestHeaders.Authorization = New AuthenticationHeaderValue(CStr(StringTable.DecodeStringAt22456Len12()), AccessTokenResult.AccessToken)
+                        If AuthToken Is Nothing Then Exit Sub
+                        itemExpQtyHttpClient.DefaultRequestHeaders.Authorization = New AuthenticationHeaderValue(CStr(StringTable.DecodeStringAt22456Len12()), AuthToken.AccessToken)
                         itemExpQtyHttpClient.DefaultRequestHeaders.Accept.Add(New MediaTypeWithQualityHeaderValue(CStr(StringTable.DecodeStringAt35654Len32())))
                         Dim apiURI As Uri
                         Dim itemExpQtys As New List(Of ApiRecords.PurchaseInvoice)
@@ -71,8 +71,8 @@ Partial Public Class Service1
                             ' request asks for the page right after the rows already held.
                             ' PageSize is used both here and in the loop's end test, so the two
                             ' always agree.
-                            Utils.SetApiQuery(itemExpQtyApiConfig, CStr(StringTable.DecodeStringAt34206Len152()) & CStr(PageSize) & CStr(StringTable.DecodeStringAt31140Len14()) & CStr(itemExpQtys.Count) & itemExpQtyFilter)
-                            apiURI = New Uri(itemExpQtyApiConfig.GetRequestUrl(""))
+                            Utils.SetQueryString(itemExpQtyApiConfig, CStr(StringTable.DecodeStringAt34206Len152()) & CStr(PageSize) & CStr(StringTable.DecodeStringAt31140Len14()) & CStr(itemExpQtys.Count) & itemExpQtyFilter)
+                            apiURI = New Uri(itemExpQtyApiConfig.getURI(""))
 
                             Try
                                 itemExpQtyResponseMessage = itemExpQtyHttpClient.GetAsync(apiURI).Result
@@ -80,7 +80,7 @@ Partial Public Class Service1
                                 If ex_ItemExpQty.Message.IndexOf(CStr(StringTable.DecodeStringAt30570Len54())) > -1 AndAlso
                                             ex_ItemExpQty.InnerException IsNot Nothing AndAlso
                                             ex_ItemExpQty.InnerException.Message.IndexOf(CStr(StringTable.DecodeStringAt28886Len38())) > -1 Then
-                                    Utils.AddLogNotification(CStr(StringTable.DecodeStringAt30646Len120()), EventLogEntryType.Error, False, "", "", 1, "", "", "")
+                                    Utils.LogError(CStr(StringTable.DecodeStringAt30646Len120()), EventLogEntryType.Error, False, "", "", 1, "", "", "")
                                 End If
                                 ' Every request exception ends the run before the database is
                                 ' touched. Only one particular message pair is logged; any other
@@ -96,7 +96,7 @@ Partial Public Class Service1
                                     ' rows. The loop condition is then tested against the rows
                                     ' already gathered.
                                     If itemExpQtyResponseMsg <> "" Then
-                                        itemExpQtyItems = JsonConvert.DeserializeObject(Of List(Of ApiRecords.PurchaseInvoice))(ProcessJson(itemExpQtyResponseMsg).ToString())
+                                        itemExpQtyItems = JsonConvert.DeserializeObject(Of List(Of ApiRecords.PurchaseInvoice))(Utils.LoadJsonArray(itemExpQtyResponseMsg).ToString())
                                         If itemExpQtyItems.Count > 0 Then
                                             itemExpQtys.AddRange(itemExpQtyItems)
                                         Else
@@ -110,13 +110,13 @@ Partial Public Class Service1
                                 ' A failed status exits before any database work, so an incomplete
                                 ' set of pages is never written and the last-sync time does not
                                 ' move.
-                                Utils.AddLogNotification(CStr(StringTable.DecodeStringAt27098Len24()) & itemExpQtyResponseMessage.ReasonPhrase, EventLogEntryType.Error, False, "", "", 1, "", "", "")
+                                Utils.LogError(CStr(StringTable.DecodeStringAt27098Len24()) & itemExpQtyResponseMessage.ReasonPhrase, EventLogEntryType.Error, False, "", "", 1, "", "", "")
                                 Exit Sub
                             End If
                         Loop While itemExpQtys.Count > 0 AndAlso itemExpQtys.Count Mod PageSize = 0
 
-                        If GetLoggingVerbose() Then
-                            Utils.AddLogNotification(CStr(itemExpQtys.Count) & CStr(StringTable.DecodeStringAt24776Len84()), EventLogEntryType.Information, False, "", "", 1, "", "", "")
+                        If Utils.verbose Then
+                            Utils.LogError(CStr(itemExpQtys.Count) & CStr(StringTable.DecodeStringAt24776Len84()), EventLogEntryType.Information, False, "", "", 1, "", "", "")
                         End If
 
                         Dim itemExpQtyTrans As SqlTransaction
@@ -128,7 +128,7 @@ Partial Public Class Service1
                         Try
 
                             If itemExpQtyReplace Then
-                                Using itemExpQtyCmdDel As New SellaVik.SqlCommand(CStr(StringTable.DecodeStringAt22180Len50()), itemExpQtyConn)
+                                Using itemExpQtyCmdDel As New System.Data.SqlClient.SqlCommand(CStr(StringTable.DecodeStringAt22180Len50()), itemExpQtyConn)
                                     itemExpQtyCmdDel.Transaction = itemExpQtyTrans
                                     itemExpQtyCmdDel.ExecuteNonQuery()
                                 End Using
@@ -136,7 +136,7 @@ Partial Public Class Service1
                                 ' Errors from this second delete are swallowed, so they do not
                                 ' stop the replace.
                                 Try
-                                    Using itemExpQtyDefaultCmdDel As New SellaVik.SqlCommand(CStr(StringTable.DecodeStringAt21382Len180()), itemExpQtyConn)
+                                    Using itemExpQtyDefaultCmdDel As New System.Data.SqlClient.SqlCommand(CStr(StringTable.DecodeStringAt21382Len180()), itemExpQtyConn)
                                         itemExpQtyDefaultCmdDel.Transaction = itemExpQtyTrans
                                         itemExpQtyDefaultCmdDel.ExecuteNonQuery()
                                     End Using
@@ -147,7 +147,7 @@ Partial Public Class Service1
                             If itemExpQtys.Count > 0 Then
                                 itemExpQtyTSQL = CStr(StringTable.DecodeStringAt12494Len294())
 
-                                Using itemExpQtyCmdIns As New SellaVik.SqlCommand(itemExpQtyTSQL, itemExpQtyConn)
+                                Using itemExpQtyCmdIns As New System.Data.SqlClient.SqlCommand(itemExpQtyTSQL, itemExpQtyConn)
                                     itemExpQtyCmdIns.Parameters.Add(CStr(StringTable.DecodeStringAt386Len10()), SqlDbType.NVarChar)
                                     itemExpQtyCmdIns.Parameters.Add(CStr(StringTable.DecodeStringAt638Len6()), SqlDbType.NVarChar)
                                     itemExpQtyCmdIns.Parameters.Add(CStr(StringTable.DecodeStringAt2992Len8()), SqlDbType.NVarChar)
@@ -163,13 +163,13 @@ Partial Public Class Service1
                                         ' document number is set once and shared by all of that
                                         ' invoice's lines.
                                         If itemExpQtys(TransCount).purchaseInvoiceLinesvel IsNot Nothing Then
-                                            itemExpQtyCmdIns.Parameters(CStr(StringTable.DecodeStringAt2992Len8())).Value = itemExpQtys(TransCount).documentNumber
+                                            itemExpQtyCmdIns.Parameters(CStr(StringTable.DecodeStringAt2992Len8())).Value = itemExpQtys(TransCount).number
                                             For LineCount = 0 To itemExpQtys(TransCount).purchaseInvoiceLinesvel.Count - 1
                                                 itemExpQtyCmdIns.Parameters(CStr(StringTable.DecodeStringAt638Len6())).Value = itemExpQtys(TransCount).purchaseInvoiceLinesvel(LineCount).unitOfMeasureCode
                                                 itemExpQtyCmdIns.Parameters(CStr(StringTable.DecodeStringAt386Len10())).Value = itemExpQtys(TransCount).purchaseInvoiceLinesvel(LineCount).lineObjectNumber
                                                 itemExpQtyCmdIns.Parameters(CStr(StringTable.DecodeStringAt660Len10())).Value = itemExpQtys(TransCount).purchaseInvoiceLinesvel(LineCount).sequence
-                                                itemExpQtyCmdIns.Parameters(CStr(StringTable.DecodeStringAt6026Len8())).Value = itemExpQtys(TransCount).purchaseInvoiceLinesvel(LineCount).receiptLocationCode
-                                                itemExpQtyCmdIns.Parameters(CStr(StringTable.DecodeStringAt2040Len14())).Value = itemExpQtys(TransCount).purchaseInvoiceLinesvel(LineCount).receiptQuantity
+                                                itemExpQtyCmdIns.Parameters(CStr(StringTable.DecodeStringAt6026Len8())).Value = itemExpQtys(TransCount).purchaseInvoiceLinesvel(LineCount).locationCode
+                                                itemExpQtyCmdIns.Parameters(CStr(StringTable.DecodeStringAt2040Len14())).Value = itemExpQtys(TransCount).purchaseInvoiceLinesvel(LineCount).quantity
                                                 ' A receipt date equal to this fixed date is stored
                                                 ' as a substitute value instead of the date itself.
                                                 If itemExpQtys(TransCount).purchaseInvoiceLinesvel(LineCount).expectedReceiptDate = CDate(CStr(StringTable.DecodeStringAt47778Len16())) Then
@@ -185,7 +185,7 @@ Partial Public Class Service1
                                                     itemExpQtyCmdIns.ExecuteNonQuery()
                                                 Catch ex_ItemExpQty As Exception
                                                     If Not ex_ItemExpQty.Message.Contains(CStr(StringTable.DecodeStringAt28962Len26())) Then
-                                                        Utils.AddLogNotification(CStr(StringTable.DecodeStringAt59164Len24()) & ex_ItemExpQty.Message, EventLogEntryType.Error, False, "", "", 1, "", "", "")
+                                                        Utils.LogError(CStr(StringTable.DecodeStringAt59164Len24()) & ex_ItemExpQty.Message, EventLogEntryType.Error, False, "", "", 1, "", "", "")
                                                     End If
                                                 End Try
                                             Next
@@ -199,9 +199,9 @@ Partial Public Class Service1
                             ' The last-sync time is only updated after a successful commit. Paths
                             ' that exit early, or that throw before this point, leave it
                             ' unchanged, so the next run fetches the same range again.
-                            Call UpdLastSyncd(CStr(StringTable.DecodeStringAt5520Len20()), itemExpQtyConn)
-                            If GetLoggingVerbose() Then
-                                Utils.AddLogNotification(CStr(StringTable.DecodeStringAt44770Len62()), EventLogEntryType.Information, False, "", "", 1, "", "", "")
+                            RaiseEvent updateDatabaseToShopify(CStr(StringTable.DecodeStringAt5520Len20()), itemExpQtyConn)
+                            If Utils.verbose Then
+                                Utils.LogError(CStr(StringTable.DecodeStringAt44770Len62()), EventLogEntryType.Information, False, "", "", 1, "", "", "")
                             End If
                         Finally
                             If itemExpQtyTrans IsNot Nothing Then itemExpQtyTrans.Dispose()
@@ -209,16 +209,16 @@ Partial Public Class Service1
                     End Using
                     ' This runs again after the client is disposed. It is skipped by every Exit
                     ' Sub and by any exception raised inside the Using block.
-                    Call UpdLastSyncd(CStr(StringTable.DecodeStringAt5520Len20()), itemExpQtyConn)
+                    RaiseEvent updateDatabaseToShopify(CStr(StringTable.DecodeStringAt5520Len20()), itemExpQtyConn)
                 Catch ex_ItemExpQty As Exception
-                    Utils.AddLogNotification(CStr(StringTable.DecodeStringAt56830Len24()) & ex_ItemExpQty.Message, EventLogEntryType.Error, False, "", "", 1, "", "", "")
+                    Utils.LogError(CStr(StringTable.DecodeStringAt56830Len24()) & ex_ItemExpQty.Message, EventLogEntryType.Error, False, "", "", 1, "", "", "")
                 Finally
                     itemExpQtyConn.Close()
                 End Try
 
 
             Catch ex As Exception
-                Utils.AddLogNotification(CStr(StringTable.DecodeStringAt57666Len24()) & ex.Message, EventLogEntryType.Error, False, "", "", 1, "", "", "")
+                Utils.LogError(CStr(StringTable.DecodeStringAt57666Len24()) & ex.Message, EventLogEntryType.Error, False, "", "", 1, "", "", "")
             End Try
         End SyncLock
     End Sub
@@ -236,20 +236,20 @@ Partial Public Class Service1
                 Dim itemVariantTSQL As String
                 Dim itemVariantInsTSQL As String
                 Dim itemVariantUpdTSQL As String
-                Dim itemVariantConn As SqlConnection = Utils.GetDatabaseConnection()
+                Dim itemVariantConn As SqlConnection = Utils.ConnectDB()
 
                 If itemVariantConn Is Nothing Then
-                    Utils.AddLogNotification(CStr(StringTable.DecodeStringAt46684Len66()), EventLogEntryType.Error, False, "", "", 1, "", "", "")
+                    Utils.LogError(CStr(StringTable.DecodeStringAt46684Len66()), EventLogEntryType.Error, False, "", "", 1, "", "", "")
                     Exit Sub
                 End If
 
                 If lastSyncd Is Nothing OrElse IsDBNull(lastSyncd) OrElse filter <> "" Then
                     itemVariantReplace = True
-                    If GetLoggingVerbose() Then
-                        Utils.AddLogNotification(CStr(StringTable.DecodeStringAt54680Len92()), EventLogEntryType.Information, False, "", "", 1, "", "", "")
+                    If Utils.verbose Then
+                        Utils.LogError(CStr(StringTable.DecodeStringAt54680Len92()), EventLogEntryType.Information, False, "", "", 1, "", "", "")
                     End If
                 Else
-                    itemVariantFilter = CStr(StringTable.DecodeStringAt15992Len58()) & SafeDateToString(lastSyncd, True, False, True)
+                    itemVariantFilter = CStr(StringTable.DecodeStringAt15992Len58()) & Utils.FormatDate(lastSyncd, True, False, True)
                 End If
 
                 If filter <> "" Then
@@ -263,18 +263,18 @@ Partial Public Class Service1
                         itemVariantHttpClient.Timeout = TimeSpan.FromMinutes(3)
                         Dim itemVariantResponseMessage As Net.Http.HttpResponseMessage = Nothing
 
-                        AuthenticateRequest(itemVariantApiConfig)
+                        CheckAuthToken(itemVariantApiConfig)
 
-                        If AccessTokenResult Is Nothing Then Exit Sub
-                        itemVariantHttpClient.DefaultRequestHeaders.Authorization = New AuthenticationHeaderValue(CStr(StringTable.DecodeStringAt22456Len12()), AccessTokenResult.AccessToken)
+                        If AuthToken Is Nothing Then Exit Sub
+                        itemVariantHttpClient.DefaultRequestHeaders.Authorization = New AuthenticationHeaderValue(CStr(StringTable.DecodeStringAt22456Len12()), AuthToken.AccessToken)
                         itemVariantHttpClient.DefaultRequestHeaders.Accept.Add(New MediaTypeWithQualityHeaderValue(CStr(StringTable.DecodeStringAt35654Len32())))
                         Dim apiURI As Uri
                         Dim itemVariantCodes As New List(Of ApiRecords.ItemDescription)
                         Dim itemVariantResponseMsg As String
                         Dim itemVariantValueItems As New List(Of ApiRecords.ItemDescription)
                         Do
-                            Utils.SetApiQuery(itemVariantApiConfig, CStr(StringTable.DecodeStringAt50536Len80()) & CStr(PageSize) & CStr(StringTable.DecodeStringAt31140Len14()) & CStr(itemVariantCodes.Count) & itemVariantFilter)
-                            apiURI = New Uri(itemVariantApiConfig.GetRequestUrl(""))
+                            Utils.SetQueryString(itemVariantApiConfig, CStr(StringTable.DecodeStringAt50536Len80()) & CStr(PageSize) & CStr(StringTable.DecodeStringAt31140Len14()) & CStr(itemVariantCodes.Count) & itemVariantFilter)
+                            apiURI = New Uri(itemVariantApiConfig.getURI(""))
 
                             Try
                                 itemVariantResponseMessage = itemVariantHttpClient.GetAsync(apiURI).Result
@@ -282,7 +282,7 @@ Partial Public Class Service1
                                 If ex_ItemVariantCode.Message.IndexOf(CStr(StringTable.DecodeStringAt30570Len54())) > -1 AndAlso
                                             ex_ItemVariantCode.InnerException IsNot Nothing AndAlso
                                             ex_ItemVariantCode.InnerException.Message.IndexOf(CStr(StringTable.DecodeStringAt28886Len38())) > -1 Then
-                                    Utils.AddLogNotification(CStr(StringTable.DecodeStringAt32548Len112()), EventLogEntryType.Error, False, "", "", 1, "", "", "")
+                                    Utils.LogError(CStr(StringTable.DecodeStringAt32548Len112()), EventLogEntryType.Error, False, "", "", 1, "", "", "")
                                 End If
                                 Exit Sub
                             End Try
@@ -291,7 +291,7 @@ Partial Public Class Service1
 
                                 Try
                                     If itemVariantResponseMsg <> "" Then
-                                        itemVariantValueItems = JsonConvert.DeserializeObject(Of List(Of ApiRecords.ItemDescription))(ProcessJson(itemVariantResponseMsg).ToString())
+                                        itemVariantValueItems = JsonConvert.DeserializeObject(Of List(Of ApiRecords.ItemDescription))(Utils.LoadJsonArray(itemVariantResponseMsg).ToString())
                                         If itemVariantValueItems.Count > 0 Then
                                             itemVariantCodes.AddRange(itemVariantValueItems)
                                         Else
@@ -302,15 +302,15 @@ Partial Public Class Service1
                                 Catch ex_ItemVariantCode As Exception
                                 End Try
                             Else
-                                Utils.AddLogNotification(CStr(StringTable.DecodeStringAt55034Len24()) & itemVariantResponseMessage.ReasonPhrase, EventLogEntryType.Error, False, "", "", 1, "", "", "")
+                                Utils.LogError(CStr(StringTable.DecodeStringAt55034Len24()) & itemVariantResponseMessage.ReasonPhrase, EventLogEntryType.Error, False, "", "", 1, "", "", "")
                                 Exit Sub
                             End If
                         Loop While itemVariantCodes.Count > 0 AndAlso itemVariantCodes.Count Mod PageSize = 0
 
-                        If GetLoggingVerbose() Then
+                        If Utils.verbose Then
                             ' The count covers every row gathered across all pages, before
                             ' anything is written.
-                            Utils.AddLogNotification(CStr(itemVariantCodes.Count) & CStr(StringTable.DecodeStringAt44094Len86()), EventLogEntryType.Information, False, "", "", 1, "", "", "")
+                            Utils.LogError(CStr(itemVariantCodes.Count) & CStr(StringTable.DecodeStringAt44094Len86()), EventLogEntryType.Information, False, "", "", 1, "", "", "")
                         End If
 
                         Dim itemVariantTrans As SqlTransaction
@@ -319,13 +319,13 @@ Partial Public Class Service1
                         Try
 
                             If itemVariantReplace Then
-                                Using itemVariantCmdDel As New SellaVik.SqlCommand(CStr(StringTable.DecodeStringAt42164Len52()), itemVariantConn)
+                                Using itemVariantCmdDel As New System.Data.SqlClient.SqlCommand(CStr(StringTable.DecodeStringAt42164Len52()), itemVariantConn)
                                     itemVariantCmdDel.Transaction = itemVariantTrans
                                     itemVariantCmdDel.ExecuteNonQuery()
                                 End Using
 
                                 Try
-                                    Using itemVariantDefaultCmdDel As New SellaVik.SqlCommand(CStr(StringTable.DecodeStringAt40812Len182()), itemVariantConn)
+                                    Using itemVariantDefaultCmdDel As New System.Data.SqlClient.SqlCommand(CStr(StringTable.DecodeStringAt40812Len182()), itemVariantConn)
                                         itemVariantDefaultCmdDel.Transaction = itemVariantTrans
                                         itemVariantDefaultCmdDel.ExecuteNonQuery()
                                     End Using
@@ -345,7 +345,7 @@ Partial Public Class Service1
                                     itemVariantTSQL = itemVariantUpdTSQL
                                 End If
 
-                                Using itemVariantCmdIns As New SellaVik.SqlCommand(itemVariantTSQL, itemVariantConn)
+                                Using itemVariantCmdIns As New System.Data.SqlClient.SqlCommand(itemVariantTSQL, itemVariantConn)
                                     itemVariantCmdIns.Parameters.Add(CStr(StringTable.DecodeStringAt386Len10()), SqlDbType.NVarChar)
                                     itemVariantCmdIns.Parameters.Add(CStr(StringTable.DecodeStringAt648Len8()), SqlDbType.NVarChar)
                                     itemVariantCmdIns.Parameters.Add(CStr(StringTable.DecodeStringAt1048Len10()), SqlDbType.NVarChar)
@@ -359,13 +359,13 @@ Partial Public Class Service1
                                         itemVariantCmdIns.Parameters(CStr(StringTable.DecodeStringAt386Len10())).Value = itemVariantCodes(TransCount).Description
                                         ' A missing item or variant is stored as the default
                                         ' string value rather than as a database null.
-                                        If itemVariantCodes(TransCount).Item IsNot Nothing Then
-                                            itemVariantCmdIns.Parameters(CStr(StringTable.DecodeStringAt1048Len10())).Value = itemVariantCodes(TransCount).Item
+                                        If itemVariantCodes(TransCount).itemNumber IsNot Nothing Then
+                                            itemVariantCmdIns.Parameters(CStr(StringTable.DecodeStringAt1048Len10())).Value = itemVariantCodes(TransCount).itemNumber
                                         Else
                                             itemVariantCmdIns.Parameters(CStr(StringTable.DecodeStringAt1048Len10())).Value = GetDefaultStrVal()
                                         End If
-                                        If itemVariantCodes(TransCount).ItemVariant IsNot Nothing Then
-                                            itemVariantCmdIns.Parameters(CStr(StringTable.DecodeStringAt7250Len12())).Value = itemVariantCodes(TransCount).ItemVariant
+                                        If itemVariantCodes(TransCount).description2 IsNot Nothing Then
+                                            itemVariantCmdIns.Parameters(CStr(StringTable.DecodeStringAt7250Len12())).Value = itemVariantCodes(TransCount).description2
                                         Else
                                             itemVariantCmdIns.Parameters(CStr(StringTable.DecodeStringAt7250Len12())).Value = GetDefaultStrVal()
                                         End If
@@ -390,7 +390,7 @@ Partial Public Class Service1
                                                 ' dispose, and the last-sync time is not updated.
                                                 itemVariantCmdIns.ExecuteNonQuery()
                                             Else
-                                                Utils.AddLogNotification(CStr(StringTable.DecodeStringAt22468Len24()) & ex_ItemVariantCode.Message, EventLogEntryType.Error, False, "", "", 1, "", "", "")
+                                                Utils.LogError(CStr(StringTable.DecodeStringAt22468Len24()) & ex_ItemVariantCode.Message, EventLogEntryType.Error, False, "", "", 1, "", "", "")
                                             End If
                                         End Try
                                     Next
@@ -399,24 +399,24 @@ Partial Public Class Service1
 
                             itemVariantTrans.Commit()
 
-                            Call UpdLastSyncd(CStr(StringTable.DecodeStringAt21730Len22()), itemVariantConn)
-                            If GetLoggingVerbose() Then
-                                Utils.AddLogNotification(CStr(StringTable.DecodeStringAt21702Len64()), EventLogEntryType.Information, False, "", "", 1, "", "", "")
+                            RaiseEvent updateDatabaseToShopify(CStr(StringTable.DecodeStringAt21730Len22()), itemVariantConn)
+                            If Utils.verbose Then
+                                Utils.LogError(CStr(StringTable.DecodeStringAt21702Len64()), EventLogEntryType.Information, False, "", "", 1, "", "", "")
                             End If
                         Finally
                             If itemVariantTrans IsNot Nothing Then itemVariantTrans.Dispose()
                         End Try
                     End Using
-                    Call UpdLastSyncd(CStr(StringTable.DecodeStringAt21730Len22()), itemVariantConn)
+                    RaiseEvent updateDatabaseToShopify(CStr(StringTable.DecodeStringAt21730Len22()), itemVariantConn)
                 Catch ex_ItemVariantCode As Exception
-                    Utils.AddLogNotification(CStr(StringTable.DecodeStringAt17008Len24()) & ex_ItemVariantCode.Message, EventLogEntryType.Error, False, "", "", 1, "", "", "")
+                    Utils.LogError(CStr(StringTable.DecodeStringAt17008Len24()) & ex_ItemVariantCode.Message, EventLogEntryType.Error, False, "", "", 1, "", "", "")
                 Finally
                     itemVariantConn.Close()
                 End Try
 
 
             Catch ex As Exception
-                Utils.AddLogNotification(CStr(StringTable.DecodeStringAt15472Len24()) & ex.Message, EventLogEntryType.Error, False, "", "", 1, "", "", "")
+                Utils.LogError(CStr(StringTable.DecodeStringAt15472Len24()) & ex.Message, EventLogEntryType.Error, False, "", "", 1, "", "", "")
             End Try
         End SyncLock
     End Sub

@@ -70,6 +70,8 @@ Partial Public Class Service1
             RefreshPaymentMethods(lastTick, "")
             RefreshShipTos(lastTick, "")
             RefreshPaymentTerms(lastTick, "")
+            RefreshItemExpQty(lastTick, "")
+            RefreshItemVariants(lastTick, "")
             RefreshItemLocQty(lastTick, "")
             RefreshShipAgents(lastTick, "")
             RefreshShipMethods(lastTick, "")
@@ -117,6 +119,11 @@ Partial Public Class Service1
     ''' <summary>The item's stockkeeping unit whose cost is stored: the one at the BcSkuLocation setting.</summary>
     Private Shared Function IsMatchingStockkeepingUnit(ByVal unit As ApiRecords.StockKeepingUnit) As Boolean
         Return unit.locationCode = Utils.BcSkuLocation
+    End Function
+
+    ''' <summary>The text stored for a missing item or variant: an empty one.</summary>
+    Private Shared Function GetDefaultStrVal() As String
+        Return ""
     End Function
 
     ''' <summary>The project's named string for key, with args put into its {0}, {1}... places.</summary>
