@@ -167,10 +167,16 @@ Namespace App.Strings
         Function DecodeStringAt10296Len52() As String
             Return String.Empty
         End Function
+        Function DecodeStringAt1034Len10() As String
+            Return String.Empty
+        End Function
         Function DecodeStringAt1048Len10() As String
             Return String.Empty
         End Function
         Function DecodeStringAt10746Len32() As String
+            Return String.Empty
+        End Function
+        Function DecodeStringAt10778Len52() As String
             Return String.Empty
         End Function
         Function DecodeStringAt11090Len32() As String
@@ -183,6 +189,12 @@ Namespace App.Strings
             Return String.Empty
         End Function
         Function DecodeStringAt1168Len10() As String
+            Return String.Empty
+        End Function
+        Function DecodeStringAt1178Len558() As String
+            Return String.Empty
+        End Function
+        Function DecodeStringAt1202Len22() As String
             Return String.Empty
         End Function
         Function DecodeStringAt12084Len32() As String
@@ -206,6 +218,9 @@ Namespace App.Strings
         Function DecodeStringAt12494Len294() As String
             Return String.Empty
         End Function
+        Function DecodeStringAt1252Len16() As String
+            Return String.Empty
+        End Function
         Function DecodeStringAt13314Len32() As String
             Return String.Empty
         End Function
@@ -215,10 +230,19 @@ Namespace App.Strings
         Function DecodeStringAt14272Len26() As String
             Return String.Empty
         End Function
+        Function DecodeStringAt14298Len24() As String
+            Return String.Empty
+        End Function
         Function DecodeStringAt14386Len28() As String
             Return String.Empty
         End Function
+        Function DecodeStringAt14414Len86() As String
+            Return String.Empty
+        End Function
         Function DecodeStringAt1516Len10() As String
+            Return String.Empty
+        End Function
+        Function DecodeStringAt1530Len16() As String
             Return String.Empty
         End Function
         Function DecodeStringAt15472Len24() As String
@@ -227,7 +251,13 @@ Namespace App.Strings
         Function DecodeStringAt15672Len32() As String
             Return String.Empty
         End Function
+        Function DecodeStringAt1598Len16() As String
+            Return String.Empty
+        End Function
         Function DecodeStringAt15992Len58() As String
+            Return String.Empty
+        End Function
+        Function DecodeStringAt1642Len18() As String
             Return String.Empty
         End Function
         Function DecodeStringAt16598Len8() As String
@@ -248,7 +278,13 @@ Namespace App.Strings
         Function DecodeStringAt20536Len66() As String
             Return String.Empty
         End Function
+        Function DecodeStringAt20602Len124() As String
+            Return String.Empty
+        End Function
         Function DecodeStringAt20726Len12() As String
+            Return String.Empty
+        End Function
+        Function DecodeStringAt2098Len24() As String
             Return String.Empty
         End Function
         Function DecodeStringAt21382Len180() As String
@@ -281,13 +317,28 @@ Namespace App.Strings
         Function DecodeStringAt22468Len24() As String
             Return String.Empty
         End Function
+        Function DecodeStringAt22998Len80() As String
+            Return String.Empty
+        End Function
+        Function DecodeStringAt22998Len92() As String
+            Return String.Empty
+        End Function
+        Function DecodeStringAt23582Len482() As String
+            Return String.Empty
+        End Function
         Function DecodeStringAt2400Len16() As String
+            Return String.Empty
+        End Function
+        Function DecodeStringAt24064Len24() As String
             Return String.Empty
         End Function
         Function DecodeStringAt2418Len10() As String
             Return String.Empty
         End Function
         Function DecodeStringAt24326Len74() As String
+            Return String.Empty
+        End Function
+        Function DecodeStringAt24672Len64() As String
             Return String.Empty
         End Function
         Function DecodeStringAt24736Len18() As String
@@ -311,6 +362,9 @@ Namespace App.Strings
         Function DecodeStringAt27692Len8() As String
             Return String.Empty
         End Function
+        Function DecodeStringAt27778Len24() As String
+            Return String.Empty
+        End Function
         Function DecodeStringAt27850Len20() As String
             Return String.Empty
         End Function
@@ -330,6 +384,9 @@ Namespace App.Strings
             Return String.Empty
         End Function
         Function DecodeStringAt2928Len6() As String
+            Return String.Empty
+        End Function
+        Function DecodeStringAt29448Len92() As String
             Return String.Empty
         End Function
         Function DecodeStringAt29722Len198() As String
@@ -356,19 +413,40 @@ Namespace App.Strings
         Function DecodeStringAt3128Len14() As String
             Return String.Empty
         End Function
+        Function DecodeStringAt31320Len48() As String
+            Return String.Empty
+        End Function
         Function DecodeStringAt31482Len84() As String
+            Return String.Empty
+        End Function
+        Function DecodeStringAt31874Len24() As String
             Return String.Empty
         End Function
         Function DecodeStringAt32078Len160() As String
             Return String.Empty
         End Function
+        Function DecodeStringAt32426Len24() As String
+            Return String.Empty
+        End Function
         Function DecodeStringAt32548Len112() As String
+            Return String.Empty
+        End Function
+        Function DecodeStringAt32806Len122() As String
+            Return String.Empty
+        End Function
+        Function DecodeStringAt33518Len98() As String
+            Return String.Empty
+        End Function
+        Function DecodeStringAt33684Len58() As String
             Return String.Empty
         End Function
         Function DecodeStringAt34206Len140() As String
             Return String.Empty
         End Function
         Function DecodeStringAt34206Len152() As String
+            Return String.Empty
+        End Function
+        Function DecodeStringAt34742Len24() As String
             Return String.Empty
         End Function
         Function DecodeStringAt35276Len212() As String
@@ -386,10 +464,22 @@ Namespace App.Strings
         Function DecodeStringAt3648Len22() As String
             Return String.Empty
         End Function
+        Function DecodeStringAt3762Len302() As String
+            Return String.Empty
+        End Function
+        Function DecodeStringAt3776Len16() As String
+            Return String.Empty
+        End Function
+        Function DecodeStringAt3818Len10() As String
+            Return String.Empty
+        End Function
         Function DecodeStringAt38196Len20() As String
             Return String.Empty
         End Function
         Function DecodeStringAt38328Len20() As String
+            Return String.Empty
+        End Function
+        Function DecodeStringAt3848Len10() As String
             Return String.Empty
         End Function
         Function DecodeStringAt38632Len108() As String
@@ -399,6 +489,9 @@ Namespace App.Strings
             Return String.Empty
         End Function
         Function DecodeStringAt38730Len10() As String
+            Return String.Empty
+        End Function
+        Function DecodeStringAt3980Len12() As String
             Return String.Empty
         End Function
         Function DecodeStringAt40332Len30() As String
@@ -443,10 +536,19 @@ Namespace App.Strings
         Function DecodeStringAt44180Len26() As String
             Return String.Empty
         End Function
+        Function DecodeStringAt44206Len24() As String
+            Return String.Empty
+        End Function
         Function DecodeStringAt44770Len62() As String
             Return String.Empty
         End Function
+        Function DecodeStringAt4660Len112() As String
+            Return String.Empty
+        End Function
         Function DecodeStringAt46684Len66() As String
+            Return String.Empty
+        End Function
+        Function DecodeStringAt47164Len16() As String
             Return String.Empty
         End Function
         Function DecodeStringAt47272Len168() As String
@@ -455,10 +557,16 @@ Namespace App.Strings
         Function DecodeStringAt47778Len16() As String
             Return String.Empty
         End Function
+        Function DecodeStringAt484Len10() As String
+            Return String.Empty
+        End Function
         Function DecodeStringAt50536Len68() As String
             Return String.Empty
         End Function
         Function DecodeStringAt50536Len80() As String
+            Return String.Empty
+        End Function
+        Function DecodeStringAt506Len20() As String
             Return String.Empty
         End Function
         Function DecodeStringAt50712Len80() As String
@@ -488,6 +596,12 @@ Namespace App.Strings
         Function DecodeStringAt5298Len4() As String
             Return String.Empty
         End Function
+        Function DecodeStringAt530Len16() As String
+            Return String.Empty
+        End Function
+        Function DecodeStringAt53200Len316() As String
+            Return String.Empty
+        End Function
         Function DecodeStringAt54472Len18() As String
             Return String.Empty
         End Function
@@ -506,13 +620,25 @@ Namespace App.Strings
         Function DecodeStringAt55304Len38() As String
             Return String.Empty
         End Function
+        Function DecodeStringAt55628Len30() As String
+            Return String.Empty
+        End Function
         Function DecodeStringAt56830Len24() As String
+            Return String.Empty
+        End Function
+        Function DecodeStringAt56854Len176() As String
             Return String.Empty
         End Function
         Function DecodeStringAt57666Len24() As String
             Return String.Empty
         End Function
+        Function DecodeStringAt58168Len46() As String
+            Return String.Empty
+        End Function
         Function DecodeStringAt59164Len24() As String
+            Return String.Empty
+        End Function
+        Function DecodeStringAt600Len16() As String
             Return String.Empty
         End Function
         Function DecodeStringAt6026Len8() As String
@@ -551,10 +677,22 @@ Namespace App.Strings
         Function DecodeStringAt756Len10() As String
             Return String.Empty
         End Function
+        Function DecodeStringAt790Len78() As String
+            Return String.Empty
+        End Function
         Function DecodeStringAt8250Len64() As String
             Return String.Empty
         End Function
+        Function DecodeStringAt8650Len182() As String
+            Return String.Empty
+        End Function
         Function DecodeStringAt9046Len16() As String
+            Return String.Empty
+        End Function
+        Function DecodeStringAt9396Len68() As String
+            Return String.Empty
+        End Function
+        Function DecodeStringAt9396Len80() As String
             Return String.Empty
         End Function
         Function ReadAt10086Length20() As String

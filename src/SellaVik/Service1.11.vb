@@ -19,11 +19,11 @@ Namespace SellaVik
                 Dim qryStr As String = ""
                 Try
                     Dim query, insquery, updquery As String
-                    Dim connection As SqlConnection = Utils.SQLConnection()
+                    Dim connection As SqlConnection = Utils.ConnectDB()
                     ' This check sits outside the Try/Finally below, so there is no connection to
                     ' close on this path.
                     If connection Is Nothing Then
-                        WriteToEventLog(StringTable.DecodeStringAt46684Len66(), EventLogEntryType.Error, False, "", "", 1, "", "", "")
+                        Utils.LogError(StringTable.DecodeStringAt46684Len66(), EventLogEntryType.Error, False, "", "", 1, "", "", "")
                         Return
                     End If
 
@@ -32,9 +32,9 @@ Namespace SellaVik
                         ' A non-empty filter always forces a full refresh, even when lastSyncd has
                         ' a value.
                         fullRefresh = True
-                        If DebugMode Then WriteToEventLog(StringTable.DecodeStringAt14414Len86(), EventLogEntryType.Information, False, "", "", 1, "", "", "")
+                        If Utils.verbose Then Utils.LogError(StringTable.DecodeStringAt14414Len86(), EventLogEntryType.Information, False, "", "", 1, "", "", "")
                     Else
-                        qryStr = String.Concat(StringTable.DecodeStringAt15992Len58(), CleanDate(lastSyncd, True, False, True))
+                        qryStr = String.Concat(StringTable.DecodeStringAt15992Len58(), Utils.FormatDate(lastSyncd, True, False, True))
                     End If
 
                     ' A non-empty filter has already sent execution through the full-refresh
@@ -44,7 +44,7 @@ Namespace SellaVik
 
                     Try
                         Try
-                            Dim api As ApiRecords.ApiConnectionSettings = New ApiRecords.ApiConnectionSettings(String.Concat(StringTable.DecodeStringAt9396Len68(), qryStr))
+                            Dim api As ApiRecords.ApiConnectionSettings = Utils.CreateApiConfig(String.Concat(StringTable.DecodeStringAt9396Len68(), qryStr))
                             Using client As HttpClient = New HttpClient
                                 ' The timeout applies to each page request separately, not to the
                                 ' whole download.
@@ -52,14 +52,14 @@ Namespace SellaVik
                                 Dim response As HttpResponseMessage = Nothing
 
                                 'Fetch auth token and set bearer token for API connection requests
-                                FetchAuthToken(api)
+                                CheckAuthToken(api)
                                 ' When no token is available the method returns before any request
                                 ' and before the transaction, so the table is left as it was. The
                                 ' Finally below still closes the connection.
-                                If AuthToken() Is Nothing Then
+                                If AuthToken Is Nothing Then
                                     Return
                                 End If
-                                client.DefaultRequestHeaders.Authorization = New AuthenticationHeaderValue(StringTable.DecodeStringAt22456Len12(), AuthToken().ToString)
+                                client.DefaultRequestHeaders.Authorization = New AuthenticationHeaderValue(StringTable.DecodeStringAt22456Len12(), AuthToken.AccessToken)
                                 client.DefaultRequestHeaders.Accept.Add(New MediaTypeWithQualityHeaderValue(StringTable.DecodeStringAt35654Len32()))
 
                                 Dim requestUri As Uri
@@ -70,8 +70,8 @@ Namespace SellaVik
                                     ' The skip value is the number of rows already collected, so
                                     ' each request asks for the next page. Example: after two full
                                     ' pages the skip is 1000.
-                                    Utils.AddQueryOption(api, String.Concat(StringTable.DecodeStringAt9396Len80(), CleanNumber(PageSize), StringTable.DecodeStringAt31140Len14(), CleanNumber(comments.Count), qryStr))
-                                    requestUri = New Uri(api.BuildUrl(""))
+                                    Utils.SetQueryString(api, String.Concat(StringTable.DecodeStringAt9396Len80(), CStr(PageSize), StringTable.DecodeStringAt31140Len14(), CStr(comments.Count), qryStr))
+                                    requestUri = New Uri(api.getURI(""))
 
                                     Try
                                         response = client.GetAsync(requestUri).Result
@@ -81,7 +81,7 @@ Namespace SellaVik
                                         ' error returns silently. Either way nothing fetched so
                                         ' far is written.
                                         If ex.Message.IndexOf(StringTable.DecodeStringAt30570Len54()) > -1 AndAlso ex.InnerException IsNot Nothing AndAlso ex.InnerException.Message.IndexOf(StringTable.DecodeStringAt28886Len38()) > -1 Then
-                                            WriteToEventLog(StringTable.DecodeStringAt4660Len112(), EventLogEntryType.Error, False, "", "", 1, "", "", "")
+                                            Utils.LogError(StringTable.DecodeStringAt4660Len112(), EventLogEntryType.Error, False, "", "", 1, "", "", "")
                                         End If
                                         Return
                                     End Try
@@ -94,7 +94,7 @@ Namespace SellaVik
                                             ' An empty body adds nothing. With no rows collected,
                                             ' the loop test then ends the loop.
                                             If content <> "" Then
-                                                tmp = JsonConvert.DeserializeObject(Of List(Of ApiRecords.CommentLine))(CleanFormatting(content))
+                                                tmp = JsonConvert.DeserializeObject(Of List(Of ApiRecords.CommentLine))(Utils.LoadJsonArray(content).ToString())
                                                 ' An empty page after full ones ends the download.
                                                 ' This covers a total that is an exact multiple of
                                                 ' PageSize, such as 1000 rows needing a third, empty
@@ -108,13 +108,13 @@ Namespace SellaVik
                                         Catch ex As Exception
                                         End Try
                                     Else
-                                        WriteToEventLog(String.Concat(StringTable.DecodeStringAt2098Len24(), response.ReasonPhrase), EventLogEntryType.Error, False, "", "", 1, "", "", "")
+                                        Utils.LogError(String.Concat(StringTable.DecodeStringAt2098Len24(), response.ReasonPhrase), EventLogEntryType.Error, False, "", "", 1, "", "", "")
                                         Return
                                     End If
                                 Loop Until comments.Count = 0 OrElse comments.Count Mod PageSize <> 0
 
                                 'Log count of records fetched if debug mode enabled.
-                                If DebugMode Then WriteToEventLog(String.Concat(CleanNumber(comments.Count), StringTable.DecodeStringAt790Len78()), EventLogEntryType.Information, False, "", "", 1, "", "", "")
+                                If Utils.verbose Then Utils.LogError(String.Concat(CStr(comments.Count), StringTable.DecodeStringAt790Len78()), EventLogEntryType.Information, False, "", "", 1, "", "", "")
 
                                 'Run in transaction: on success commit, else roll back.
                                 Using _Transaction As SqlTransaction = connection.BeginTransaction()
@@ -157,26 +157,26 @@ Namespace SellaVik
                                             myCmd.Transaction = _Transaction
 
                                             For i As Integer = 0 To comments.Count - 1
-                                                myCmd.Parameters(StringTable.DecodeStringAt3980Len12()).Value = comments(i).DocumentType
+                                                myCmd.Parameters(StringTable.DecodeStringAt3980Len12()).Value = comments(i).tableName
                                                 myCmd.Parameters(StringTable.DecodeStringAt2818Len10()).Value = comments(i).DocumentNo
                                                 myCmd.Parameters(StringTable.DecodeStringAt660Len10()).Value = comments(i).LineNo
                                                 ' CDate parses the fixed text with the current
                                                 ' culture. A CommentDate equal to that date is
                                                 ' stored as NULL instead.
-                                                If comments(i).CommentDate = CDate(StringTable.DecodeStringAt47778Len16()) Then
+                                                If comments(i).DocumentDate = CDate(StringTable.DecodeStringAt47778Len16()) Then
                                                     myCmd.Parameters(StringTable.DecodeStringAt3818Len10()).Value = DBNull.Value
                                                 Else
-                                                    myCmd.Parameters(StringTable.DecodeStringAt3818Len10()).Value = comments(i).CommentDate
+                                                    myCmd.Parameters(StringTable.DecodeStringAt3818Len10()).Value = comments(i).DocumentDate
                                                 End If
                                                 If comments(i).Comment IsNot Nothing Then
                                                     myCmd.Parameters(StringTable.DecodeStringAt3848Len10()).Value = comments(i).Comment
                                                 Else
                                                     myCmd.Parameters(StringTable.DecodeStringAt3848Len10()).Value = DBNull.Value
                                                 End If
-                                                If comments(i).LastModifiedDateTime = CDate(StringTable.DecodeStringAt47778Len16()) Then
+                                                If comments(i).systemModifiedAt = CDate(StringTable.DecodeStringAt47778Len16()) Then
                                                     myCmd.Parameters(StringTable.DecodeStringAt438Len20()).Value = DBNull.Value
                                                 Else
-                                                    myCmd.Parameters(StringTable.DecodeStringAt438Len20()).Value = comments(i).LastModifiedDateTime
+                                                    myCmd.Parameters(StringTable.DecodeStringAt438Len20()).Value = comments(i).systemModifiedAt
                                                 End If
                                                 Try
                                                     'Execute query command, if no rows were updated then insert
@@ -194,24 +194,24 @@ Namespace SellaVik
                                                         myCmd.CommandText = updquery
                                                         myCmd.ExecuteNonQuery()
                                                     Else
-                                                        WriteToEventLog(String.Concat(StringTable.DecodeStringAt34742Len24(), ex.Message), EventLogEntryType.Error, False, "", "", 1, "", "", "")
+                                                        Utils.LogError(String.Concat(StringTable.DecodeStringAt34742Len24(), ex.Message), EventLogEntryType.Error, False, "", "", 1, "", "", "")
                                                     End If
                                                 End Try
                                             Next
                                         End Using
                                     End If
                                     ' Commit is reached only if no exception escaped the loop, and
-                                    ' OnDataChanged is raised only after the data is committed.
+                                    ' updateDatabaseToShopify is raised only after the data is committed.
                                     _Transaction.Commit()
-                                    OnDataChanged(StringTable.DecodeStringAt3776Len16(), connection) 'Notify of table update.
-                                    If DebugMode Then WriteToEventLog(StringTable.DecodeStringAt33684Len58(), EventLogEntryType.Information, False, "", "", 1, "", "", "")
+                                    RaiseEvent updateDatabaseToShopify(StringTable.DecodeStringAt3776Len16(), connection) 'Notify of table update.
+                                    If Utils.verbose Then Utils.LogError(StringTable.DecodeStringAt33684Len58(), EventLogEntryType.Information, False, "", "", 1, "", "", "")
                                 End Using
                             End Using
                             ' Reached only after the client is disposed and the commit has
                             ' succeeded. Every early Return and every caught exception skips it.
-                            OnTransactionComplete(StringTable.DecodeStringAt3776Len16(), connection) 'Notify of transaction complete to reset systemversion.
+                            RaiseEvent updateDatabaseFromShopify(StringTable.DecodeStringAt3776Len16(), connection) 'Notify of transaction complete to reset systemversion.
                         Catch ex As Exception
-                            WriteToEventLog(String.Concat(StringTable.DecodeStringAt32426Len24(), ex.Message), EventLogEntryType.Error, False, "", "", 1, "", "", "")
+                            Utils.LogError(String.Concat(StringTable.DecodeStringAt32426Len24(), ex.Message), EventLogEntryType.Error, False, "", "", 1, "", "", "")
                         End Try
                     Finally
                         ' Runs on every path out of the inner block, including the early Returns,
@@ -220,7 +220,7 @@ Namespace SellaVik
                     End Try
                 Catch ex As Exception
                     ' Catches what escapes the inner block, including a failure of Close itself.
-                    WriteToEventLog(String.Concat(StringTable.DecodeStringAt31874Len24(), ex.Message), EventLogEntryType.Error, False, "", "", 1, "", "", "")
+                    Utils.LogError(String.Concat(StringTable.DecodeStringAt31874Len24(), ex.Message), EventLogEntryType.Error, False, "", "", 1, "", "", "")
                 End Try
             End SyncLock
         End Sub
@@ -236,37 +236,37 @@ Namespace SellaVik
                 Dim qryStr As String = ""
                 Try
                     Dim query, insquery, updquery As String
-                    Dim connection As SqlConnection = Utils.SQLConnection()
+                    Dim connection As SqlConnection = Utils.ConnectDB()
                     If connection Is Nothing Then
-                        WriteToEventLog(StringTable.DecodeStringAt46684Len66(), EventLogEntryType.Error, False, "", "", 1, "", "", "")
+                        Utils.LogError(StringTable.DecodeStringAt46684Len66(), EventLogEntryType.Error, False, "", "", 1, "", "", "")
                         Return
                     End If
 
                     'If lastSyncd is Nothing or a filter is set then do a full refresh, else filter on modified date.
                     If Not lastSyncd.HasValue OrElse IsNothing(lastSyncd) OrElse filter <> "" Then
                         fullRefresh = True
-                        If DebugMode Then WriteToEventLog(StringTable.DecodeStringAt29448Len92(), EventLogEntryType.Information, False, "", "", 1, "", "", "")
+                        If Utils.verbose Then Utils.LogError(StringTable.DecodeStringAt29448Len92(), EventLogEntryType.Information, False, "", "", 1, "", "", "")
                     Else
-                        qryStr = String.Concat(StringTable.DecodeStringAt15992Len58(), CleanDate(lastSyncd, True, False, True))
+                        qryStr = String.Concat(StringTable.DecodeStringAt15992Len58(), Utils.FormatDate(lastSyncd, True, False, True))
                     End If
 
                     If filter <> "" Then qryStr = qryStr & IIf(qryStr <> "", String.Concat(StringTable.DecodeStringAt5230Len10(), filter), String.Concat(StringTable.DecodeStringAt2192Len18(), filter))
 
                     Try
                         Try
-                            Dim api As ApiRecords.ApiConnectionSettings = New ApiRecords.ApiConnectionSettings(String.Concat(StringTable.DecodeStringAt22998Len80(), qryStr))
+                            Dim api As ApiRecords.ApiConnectionSettings = Utils.CreateApiConfig(String.Concat(StringTable.DecodeStringAt22998Len80(), qryStr))
                             Using client As HttpClient = New HttpClient
                                 client.Timeout = TimeSpan.FromMinutes(3)
                                 Dim response As HttpResponseMessage = Nothing
 
                                 'Fetch auth token and set bearer token for API connection requests
-                                FetchAuthToken(api)
+                                CheckAuthToken(api)
                                 ' When no token is available the method returns before any request
                                 ' and before the transaction, so the table is left as it was.
-                                If AuthToken() Is Nothing Then
+                                If AuthToken Is Nothing Then
                                     Return
                                 End If
-                                client.DefaultRequestHeaders.Authorization = New AuthenticationHeaderValue(StringTable.DecodeStringAt22456Len12(), AuthToken().ToString)
+                                client.DefaultRequestHeaders.Authorization = New AuthenticationHeaderValue(StringTable.DecodeStringAt22456Len12(), AuthToken.AccessToken)
                                 client.DefaultRequestHeaders.Accept.Add(New MediaTypeWithQualityHeaderValue(StringTable.DecodeStringAt35654Len32()))
 
                                 Dim requestUri As Uri
@@ -276,14 +276,14 @@ Namespace SellaVik
                                 Do
                                     ' The skip value is the number of rows already collected.
                                     ' Example: after one full page the skip is 500.
-                                    Utils.AddQueryOption(api, String.Concat(StringTable.DecodeStringAt22998Len92(), CleanNumber(PageSize), StringTable.DecodeStringAt31140Len14(), CleanNumber(salesLineDiscount.Count), qryStr))
-                                    requestUri = New Uri(api.BuildUrl(""))
+                                    Utils.SetQueryString(api, String.Concat(StringTable.DecodeStringAt22998Len92(), CStr(PageSize), StringTable.DecodeStringAt31140Len14(), CStr(salesLineDiscount.Count), qryStr))
+                                    requestUri = New Uri(api.getURI(""))
 
                                     Try
                                         response = client.GetAsync(requestUri).Result
                                     Catch ex As Exception
                                         If ex.Message.IndexOf(StringTable.DecodeStringAt30570Len54()) > -1 AndAlso ex.InnerException IsNot Nothing AndAlso ex.InnerException.Message.IndexOf(StringTable.DecodeStringAt28886Len38()) > -1 Then
-                                            WriteToEventLog(StringTable.DecodeStringAt20602Len124(), EventLogEntryType.Error, False, "", "", 1, "", "", "")
+                                            Utils.LogError(StringTable.DecodeStringAt20602Len124(), EventLogEntryType.Error, False, "", "", 1, "", "", "")
                                         End If
                                         Return
                                     End Try
@@ -294,7 +294,7 @@ Namespace SellaVik
                                         content = response.Content.ReadAsStringAsync().Result
                                         Try
                                             If content <> "" Then
-                                                tmp = JsonConvert.DeserializeObject(Of List(Of ApiRecords.SalesLineDiscount))(CleanFormatting(content))
+                                                tmp = JsonConvert.DeserializeObject(Of List(Of ApiRecords.SalesLineDiscount))(Utils.LoadJsonArray(content).ToString())
                                                 ' An empty page after full ones ends the download
                                                 ' when the total is an exact multiple of PageSize.
                                                 If tmp.Count > 0 Then
@@ -306,13 +306,13 @@ Namespace SellaVik
                                         Catch ex As Exception
                                         End Try
                                     Else
-                                        WriteToEventLog(String.Concat(StringTable.DecodeStringAt14298Len24(), response.ReasonPhrase), EventLogEntryType.Error, False, "", "", 1, "", "", "")
+                                        Utils.LogError(String.Concat(StringTable.DecodeStringAt14298Len24(), response.ReasonPhrase), EventLogEntryType.Error, False, "", "", 1, "", "", "")
                                         Return
                                     End If
                                 Loop Until salesLineDiscount.Count = 0 OrElse salesLineDiscount.Count Mod PageSize <> 0
 
                                 'Log count of records fetched if debug mode enabled.
-                                If DebugMode Then WriteToEventLog(String.Concat(CleanNumber(salesLineDiscount.Count), StringTable.DecodeStringAt33518Len98()), EventLogEntryType.Information, False, "", "", 1, "", "", "")
+                                If Utils.verbose Then Utils.LogError(String.Concat(CStr(salesLineDiscount.Count), StringTable.DecodeStringAt33518Len98()), EventLogEntryType.Information, False, "", "", 1, "", "", "")
 
                                 'Run in transaction: on success commit, else roll back.
                                 Using _Transaction As SqlTransaction = connection.BeginTransaction()
@@ -378,8 +378,8 @@ Namespace SellaVik
                                                 ' including rows that end up updated rather than
                                                 ' inserted.
                                                 myCmd.Parameters(StringTable.DecodeStringAt1530Len16()).Value = startLineID + i
-                                                If salesLineDiscount(i).RecordType IsNot Nothing Then
-                                                    myCmd.Parameters(StringTable.DecodeStringAt756Len10()).Value = salesLineDiscount(i).RecordType
+                                                If salesLineDiscount(i).DiscountType IsNot Nothing Then
+                                                    myCmd.Parameters(StringTable.DecodeStringAt756Len10()).Value = salesLineDiscount(i).DiscountType
                                                 Else
                                                     myCmd.Parameters(StringTable.DecodeStringAt756Len10()).Value = DBNull.Value
                                                 End If
@@ -448,7 +448,7 @@ Namespace SellaVik
                                                         myCmd.CommandText = updquery
                                                         myCmd.ExecuteNonQuery()
                                                     Else
-                                                        WriteToEventLog(String.Concat(StringTable.DecodeStringAt27778Len24(), ex.Message), EventLogEntryType.Error, False, "", "", 1, "", "", "")
+                                                        Utils.LogError(String.Concat(StringTable.DecodeStringAt27778Len24(), ex.Message), EventLogEntryType.Error, False, "", "", 1, "", "", "")
                                                     End If
                                                 End Try
                                             Next
@@ -456,17 +456,17 @@ Namespace SellaVik
                                     End If
 
                                     ' Commit is reached only if no exception escaped the loop, and
-                                    ' OnDataChanged is raised only after the data is committed.
+                                    ' updateDatabaseToShopify is raised only after the data is committed.
                                     _Transaction.Commit()
-                                    OnDataChanged(StringTable.DecodeStringAt1202Len22(), connection) 'Notify of table update.
-                                    If DebugMode Then WriteToEventLog(StringTable.DecodeStringAt24672Len64(), EventLogEntryType.Information, False, "", "", 1, "", "", "")
+                                    RaiseEvent updateDatabaseToShopify(StringTable.DecodeStringAt1202Len22(), connection) 'Notify of table update.
+                                    If Utils.verbose Then Utils.LogError(StringTable.DecodeStringAt24672Len64(), EventLogEntryType.Information, False, "", "", 1, "", "", "")
                                 End Using
                             End Using
                             ' Reached only after the client is disposed and the commit has
                             ' succeeded. Every early Return and every caught exception skips it.
-                            OnTransactionComplete(StringTable.DecodeStringAt1202Len22(), connection) 'Notify of transaction complete to reset systemversion.
+                            RaiseEvent updateDatabaseFromShopify(StringTable.DecodeStringAt1202Len22(), connection) 'Notify of transaction complete to reset systemversion.
                         Catch ex As Exception
-                            WriteToEventLog(String.Concat(StringTable.DecodeStringAt44206Len24(), ex.Message), EventLogEntryType.Error, False, "", "", 1, "", "", "")
+                            Utils.LogError(String.Concat(StringTable.DecodeStringAt44206Len24(), ex.Message), EventLogEntryType.Error, False, "", "", 1, "", "", "")
                         End Try
                     Finally
                         ' Runs on every path out of the inner block, including the early Returns,
@@ -474,7 +474,7 @@ Namespace SellaVik
                         connection.Close()
                     End Try
                 Catch ex As Exception
-                    WriteToEventLog(String.Concat(StringTable.DecodeStringAt24064Len24(), ex.Message), EventLogEntryType.Error, False, "", "", 1, "", "", "")
+                    Utils.LogError(String.Concat(StringTable.DecodeStringAt24064Len24(), ex.Message), EventLogEntryType.Error, False, "", "", 1, "", "", "")
                 End Try
             End SyncLock
         End Sub

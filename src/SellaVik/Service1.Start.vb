@@ -72,6 +72,8 @@ Partial Public Class Service1
             RefreshPaymentTerms(lastTick, "")
             RefreshItemExpQty(lastTick, "")
             RefreshItemVariants(lastTick, "")
+            RefreshComments(lastTick, "")
+            RefreshSalesLineDiscount(lastTick, "")
             RefreshItemLocQty(lastTick, "")
             RefreshShipAgents(lastTick, "")
             RefreshShipMethods(lastTick, "")
