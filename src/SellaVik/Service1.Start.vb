@@ -70,14 +70,14 @@ Partial Public Class Service1
             RefreshPaymentMethods(lastTick, "")
             RefreshShipTos(lastTick, "")
             RefreshPaymentTerms(lastTick, "")
-            RefreshItemExpQty(lastTick, "")
-            RefreshItemVariants(lastTick, "")
-            RefreshComments(lastTick, "")
-            RefreshSalesLineDiscount(lastTick, "")
             RefreshItemLocQty(lastTick, "")
             RefreshShipAgents(lastTick, "")
             RefreshShipMethods(lastTick, "")
             RefreshReasonCodes(lastTick, "")
+            RefreshItemExpQty(lastTick, "")
+            RefreshItemVariants(lastTick, "")
+            RefreshComments(lastTick, "")
+            RefreshSalesLineDiscount(lastTick, "")
             InsertDocs()
             lastTick = started
         Finally
