@@ -38,7 +38,7 @@ Partial Public Class Service1
                         LogError("Refreshing All UOMs", 4, False, "", "", 1, "", "", "")
                     End If
                 Else
-                    OdataParams = "&$filter=ModifiedOn gt DateTime'" & FormatDate(lastSyncd, True, False, True)
+                    OdataParams = "&$filter=lastModifiedDateTime gt " & FormatDate(lastSyncd, True, False, True)
                 End If
 
                 'include filter if exists
@@ -273,7 +273,7 @@ Partial Public Class Service1
                             LogError("Refreshing All Locations", 4, False, "", "", 1, "", "", "")
                         End If
                     Else
-                        OdataParams = "&$filter=ModifiedOn gt DateTime'" & FormatDate(lastSyncd, True, False, True)
+                        OdataParams = "&$filter=systemModifiedAt gt " & FormatDate(lastSyncd, True, False, True)
                     End If
 
                     'include filter if exists

@@ -54,7 +54,7 @@ Partial Public Class Service1
 
                     Try
 
-                        Dim apiSettings As ApiConnectionSettings = Utils.CreateApiConfig("tax-codes/etc/etc?" & lastSyncdFilter)
+                        Dim apiSettings As ApiConnectionSettings = Utils.CreateApiConfig("taxCodes?" & lastSyncdFilter)
 
                         Using client As HttpClient = New HttpClient()
                             client.Timeout = TimeSpan.FromMinutes(3)
@@ -307,7 +307,7 @@ Partial Public Class Service1
                     End If
                     Try
 
-                        Dim apiSettings As ApiConnectionSettings = Utils.CreateApiConfig("api/users?" & lastSyncdFilter)
+                        Dim apiSettings As ApiConnectionSettings = Utils.CreateApiConfig("users?" & lastSyncdFilter)
                         Using client As HttpClient = New HttpClient()
                             client.Timeout = TimeSpan.FromMinutes(3)
 

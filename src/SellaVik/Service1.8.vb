@@ -36,7 +36,7 @@ Partial Public Class Service1
                         Utils.LogError(GetResourceString("save_all_message"), 4, False, "", "", 1, "", "", "")
                     End If
                 Else
-                    where = GetResourceString("having_clause") & Utils.FormatDate(lastSyncd, True, False, True)
+                    where = GetResourceString("item_loc_qty_clause") & Utils.FormatDate(lastSyncd, True, False, True)
                 End If
 
                 If filter <> "" Then

@@ -287,23 +287,29 @@ Namespace SellaVik
 		''' <summary>
 		''' Formats a date (a Date, a date text, Nothing or DBNull) as text: with the time when withTime,
 		''' in a file-name safe form when forFileName, in UTC with a Z for an OData filter when forOData,
-		''' and otherwise in the ISO form SQL Server reads. Nothing or DBNull gives "".
+		''' and otherwise in the ISO form SQL Server reads, always with the invariant culture. Nothing or DBNull gives "".
 		''' </summary>
 		Public Shared Function FormatDate(ByVal value As Object, ByVal withTime As Boolean, ByVal forFileName As Boolean, Optional ByVal forOData As Boolean = False) As String
 			If value Is Nothing OrElse IsDBNull(value) Then Return ""
 			Dim d As Date = CDate(value)
-			If forFileName Then Return d.ToString(If(withTime, "yyyyMMdd_HHmmss", "yyyyMMdd"))
-			If forOData AndAlso withTime Then Return d.ToUniversalTime().ToString("yyyy-MM-ddTHH:mm:ssZ")
-			Return d.ToString(If(withTime, "yyyy-MM-ddTHH:mm:ss", "yyyy-MM-dd"))
+			Dim culture = Globalization.CultureInfo.InvariantCulture
+			If forFileName Then Return d.ToString(If(withTime, "yyyyMMdd_HHmmss", "yyyyMMdd"), culture)
+			If forOData AndAlso withTime Then Return d.ToUniversalTime().ToString("yyyy-MM-ddTHH:mm:ssZ", culture)
+			Return d.ToString(If(withTime, "yyyy-MM-ddTHH:mm:ss", "yyyy-MM-dd"), culture)
 		End Function
 
 		''' <summary>
-		''' Sets the page query of a request: keeps the entity part of apiEndpoint (up to its first "?" or
-		''' "&amp;") and puts "?" and the query after it, so a filter in the endpoint is sent only once.
+		''' Sets the page query of a request. A query that begins with "$" goes after the entity part of
+		''' apiEndpoint (up to its first "?" or "&amp;"), so a filter in the endpoint is sent only once; any
+		''' other query begins with its own entity and replaces apiEndpoint whole; "" leaves the entity.
 		''' </summary>
 		Friend Shared Sub SetQueryString(ByVal settings As ApiRecords.ApiConnectionSettings, ByVal query As String)
 			Dim entity As String = settings.apiEndpoint.Split("?"c, "&"c)(0)
-			settings.apiEndpoint = If(query = "", entity, entity & "?" & query)
+			If query <> "" AndAlso Not query.StartsWith("$") Then
+				settings.apiEndpoint = query
+			Else
+				settings.apiEndpoint = If(query = "", entity, entity & "?" & query)
+			End If
 		End Sub
 
 		Private Shared dbPassword As String
