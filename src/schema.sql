@@ -84,6 +84,8 @@ CREATE TABLE HandDocHeader (
     ExternalDocNo NVARCHAR(35) NULL,
     DocDate DATETIME NULL,
     Status NVARCHAR(20) NOT NULL,
+    ERPDocNo NVARCHAR(20) NULL,
+    SentAt DATETIME NULL,
     PRIMARY KEY (DocNo, UserName)
 );
 

@@ -14,16 +14,15 @@ Namespace SellaVik
     Public Class DataFlowManager
 
         ''' <summary>
-        ''' Sends each pending handheld document, with its lines, as the matching API document. Only
-        ''' the fields set here are flagged, so only they are sent. A document whose attempts
-        ''' reached the limit is skipped; one with no lines is marked failed; a sent one gets the
-        ''' API's number and the sent status; a failure is logged to SQL with the document, and the
-        ''' document stays pending for the next run.
+        ''' Sends each pending handheld document, with its lines, as the matching API document built
+        ''' by DocumentBody. A document whose attempts reached the limit is skipped; one with no lines
+        ''' is marked failed in HandDocHeader; a sent one gets the API's number, the time and the sent
+        ''' status there; a failure is logged to SQL with the document, and the document stays pending
+        ''' for the next run.
         ''' </summary>
         Public Shared Sub InsertDocumentsToCache(ByVal service As Service1)
             Dim conn As SqlConnection = Utils.ConnectDB()
             Try
-                Dim table As String = Service1.GetResourceString("HANDDOC_TABLE")
                 Dim docs As New DataTable
                 Using da As New SqlDataAdapter(Service1.GetResourceString("HANDDOC_PENDING"), conn)
                     da.Fill(docs)
@@ -35,55 +34,27 @@ Namespace SellaVik
                 For Each doc As DataRow In docs.Rows
                     Dim docno As String = CStr(doc("DocNo")), user As String = CStr(doc("UserName")), doctype As String = CStr(doc("DocType"))
                     If Utils.AttemptLimitReached(docno, user, conn) Then Continue For
-                    If Utils.NoLines(docno, doctype, user, table, conn) Then
-                        Utils.HandAppsStatus("", docno, doctype, user, Service1.GetResourceString("HANDDOC_FAILED"), table, False, conn)
-                        Continue For
-                    End If
 
                     Dim body As String = ""
                     Try
-                        Dim header As Object, lineType As Type, linesName, dateName As String
-                        Select Case doctype
-                            Case Service1.GetResourceString("DOCTYPE_ORDER")
-                                header = New ApiRecords.SalesOrder : lineType = GetType(ApiRecords.SalesOrderLine) : linesName = "salesOrderLinesvel" : dateName = "orderDate"
-                            Case Service1.GetResourceString("DOCTYPE_INVOICE")
-                                header = New ApiRecords.SalesInvoice : lineType = GetType(ApiRecords.InvoiceLineRecord) : linesName = "salesInvoiceLinesvel" : dateName = "invoiceDate"
-                            Case Service1.GetResourceString("DOCTYPE_CREDITMEMO")
-                                header = New ApiRecords.SalesCreditMemo : lineType = GetType(ApiRecords.SalesLine) : linesName = "salesCreditMemoLinesvel" : dateName = "creditMemoDate"
-                            Case Else
-                                header = New ApiRecords.SalesOrderHeader : lineType = GetType(ApiRecords.SalesOrderLine2) : linesName = "salesQuoteLinesvel" : dateName = "documentDate"
-                        End Select
-                        SetFlagged(header, "customerNumber", doc("CustomerNo"))
-                        SetFlagged(header, "externalDocumentNumber", doc("ExternalDocNo"))
-                        SetFlagged(header, dateName, Utils.FormatDate(doc("DocDate"), False, False))
-                        SetFlagged(header, "haSyncStampVEl", docno)
-
-                        Dim lines As IList = CType(Activator.CreateInstance(GetType(List(Of )).MakeGenericType(lineType)), IList)
                         Dim lineRows As New DataTable
                         Using da As New SqlDataAdapter(Service1.GetResourceString("HANDDOC_LINES"), conn)
                             da.SelectCommand.Parameters.AddWithValue("@DocNo", docno)
                             da.SelectCommand.Parameters.AddWithValue("@UserName", user)
                             da.Fill(lineRows)
                         End Using
-                        For Each row As DataRow In lineRows.Rows
-                            Dim line As Object = Activator.CreateInstance(lineType)
-                            SetFlagged(line, "sequence", CInt(row("LineNumber")))
-                            SetFlagged(line, "lineType", Service1.GetResourceString("LINETYPE_ITEM"))
-                            SetFlagged(line, "lineObjectNumber", row("ItemNo"))
-                            SetFlagged(line, "unitOfMeasureCode", row("UnitOfMeasure"))
-                            SetFlagged(line, "quantity", CDec(row("Quantity")))
-                            SetFlagged(line, "unitPrice", CDec(row("UnitPrice")))
-                            lines.Add(line)
-                        Next
-                        SetFlagged(header, linesName, lines)
+                        If lineRows.Rows.Count = 0 Then
+                            MarkDocument(docno, user, Service1.GetResourceString("HANDDOC_FAILED"), Nothing, conn)
+                            Continue For
+                        End If
 
-                        body = JsonConvert.SerializeObject(header)
+                        body = DocumentBody(doc, lineRows)
                         Using client As New HttpClient()
                             client.DefaultRequestHeaders.Authorization = New AuthenticationHeaderValue("Bearer", Service1.AuthToken.AccessToken)
                             Dim response As HttpResponseMessage = client.PostAsync(Utils.CreateApiConfig(Service1.GetResourceString("DOCENDPOINT_" & doctype)).getURI(""), New StringContent(body, Encoding.UTF8, "application/json")).Result
                             Dim text As String = response.Content.ReadAsStringAsync().Result
                             If Not response.IsSuccessStatusCode Then Throw New HttpRequestException(response.ReasonPhrase & " - " & text)
-                            Utils.HandAppsStatus(CStr(JObject.Parse(text)("number")), docno, doctype, user, Service1.GetResourceString("HANDDOC_SENT"), table, False, conn)
+                            MarkDocument(docno, user, Service1.GetResourceString("HANDDOC_SENT"), CStr(JObject.Parse(text)("number")), conn)
                         End Using
                     Catch ex As Exception
                         Utils.LogError(Service1.GetResourceString("HANDDOC_ERROR", docno, ex.Message), 1, True, docno, "", 0, user, doctype, body)
@@ -94,6 +65,54 @@ Namespace SellaVik
             Finally
                 conn.Close()
             End Try
+        End Sub
+
+        ''' <summary>
+        ''' The JSON of a HandDocHeader row with its HandDocLine rows, as the API document of its type.
+        ''' Only the fields set here are flagged, so only they are sent; a NULL column is left unset.
+        ''' </summary>
+        Friend Shared Function DocumentBody(ByVal doc As DataRow, ByVal lineRows As DataTable) As String
+            Dim header As Object, lineType As Type, linesName, dateName As String
+            Select Case CStr(doc("DocType"))
+                Case Service1.GetResourceString("DOCTYPE_ORDER")
+                    header = New ApiRecords.SalesOrder : lineType = GetType(ApiRecords.SalesOrderLine) : linesName = "salesOrderLinesvel" : dateName = "orderDate"
+                Case Service1.GetResourceString("DOCTYPE_INVOICE")
+                    header = New ApiRecords.SalesInvoice : lineType = GetType(ApiRecords.InvoiceLineRecord) : linesName = "salesInvoiceLinesvel" : dateName = "invoiceDate"
+                Case Service1.GetResourceString("DOCTYPE_CREDITMEMO")
+                    header = New ApiRecords.SalesCreditMemo : lineType = GetType(ApiRecords.SalesLine) : linesName = "salesCreditMemoLinesvel" : dateName = "creditMemoDate"
+                Case Else
+                    header = New ApiRecords.SalesOrderHeader : lineType = GetType(ApiRecords.SalesOrderLine2) : linesName = "salesQuoteLinesvel" : dateName = "documentDate"
+            End Select
+            SetFlagged(header, "customerNumber", doc("CustomerNo"))
+            SetFlagged(header, "externalDocumentNumber", doc("ExternalDocNo"))
+            If Not IsDBNull(doc("DocDate")) Then SetFlagged(header, dateName, Utils.FormatDate(doc("DocDate"), False, False))
+            SetFlagged(header, "haSyncStampVEl", doc("DocNo"))
+
+            Dim lines As IList = CType(Activator.CreateInstance(GetType(List(Of )).MakeGenericType(lineType)), IList)
+            For Each row As DataRow In lineRows.Rows
+                Dim line As Object = Activator.CreateInstance(lineType)
+                SetFlagged(line, "sequence", CInt(row("LineNumber")))
+                SetFlagged(line, "lineType", Service1.GetResourceString("LINETYPE_ITEM"))
+                SetFlagged(line, "lineObjectNumber", row("ItemNo"))
+                SetFlagged(line, "unitOfMeasureCode", row("UnitOfMeasure"))
+                SetFlagged(line, "quantity", CDec(row("Quantity")))
+                SetFlagged(line, "unitPrice", CDec(row("UnitPrice")))
+                lines.Add(line)
+            Next
+            SetFlagged(header, linesName, lines)
+            Return JsonConvert.SerializeObject(header)
+        End Function
+
+        ''' <summary>Sets a HandDocHeader row's status and, for a sent one, the API's number and the time it was sent.</summary>
+        Private Shared Sub MarkDocument(ByVal docno As String, ByVal user As String, ByVal status As String, ByVal number As String, ByVal conn As SqlConnection)
+            Using cmd As New SqlCommand(Service1.GetResourceString("HANDDOC_MARK"), conn)
+                cmd.Parameters.AddWithValue("@Status", status)
+                cmd.Parameters.AddWithValue("@ERPDocNo", If(number, CObj(DBNull.Value)))
+                cmd.Parameters.AddWithValue("@SentAt", If(number Is Nothing, CObj(DBNull.Value), Now))
+                cmd.Parameters.AddWithValue("@DocNo", docno)
+                cmd.Parameters.AddWithValue("@UserName", user)
+                cmd.ExecuteNonQuery()
+            End Using
         End Sub
 
         ''' <summary>
@@ -139,9 +158,10 @@ Namespace SellaVik
             End Try
         End Function
 
-        ''' <summary>Sets a record's field and its Specified flag, where it has one, so the field is sent.</summary>
+        ''' <summary>Sets a record's field and its Specified flag, where it has one, so the field is sent; a NULL is left unset.</summary>
         Private Shared Sub SetFlagged(ByVal record As Object, ByVal name As String, ByVal value As Object)
-            record.GetType().GetProperty(name).SetValue(record, If(IsDBNull(value), Nothing, value))
+            If IsDBNull(value) Then Return
+            record.GetType().GetProperty(name).SetValue(record, value)
             Dim flag = record.GetType().GetProperty(name & "Specified")
             If flag IsNot Nothing Then flag.SetValue(record, True)
         End Sub
