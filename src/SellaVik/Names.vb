@@ -159,11 +159,7 @@ Namespace SellaVik
         Private Const CONST_MINIMUM_SQL_DATE As String = "1753-01-01"
         Private Const TABLE_CONST_SALESPRICINGS As String = "SalesPrice"
 
-        ''' <summary>The time SaveSettingValue records as a table's last sync: now.</summary>
-        Private ReadOnly Property CLIENT_ID As Date
-            Get
-                Return Now
-            End Get
-        End Property
+        ''' <summary>The time SaveSettingValue records as a table's last sync: the start of the running tick.</summary>
+        Private Property CLIENT_ID As Date
     End Class
 End Namespace

@@ -16,8 +16,6 @@ Partial Public Class Service1
     ''' <summary>One MSAL application for the process, so its cache serves a token until it expires.</summary>
     Private Shared authApp As IConfidentialClientApplication
     Private WithEvents tickTimer As New System.Timers.Timer With {.AutoReset = False}
-    ''' <summary>The start time of the previous tick; Nothing before the first, so that one is a full run.</summary>
-    Private lastTick As Date?
 
     Public Sub New()
         AddHandler updateDatabaseToShopify, AddressOf SaveSettingValue
@@ -56,30 +54,40 @@ Partial Public Class Service1
     End Sub
 
     Private Sub tickTimer_Elapsed(ByVal sender As Object, ByVal e As System.Timers.ElapsedEventArgs) Handles tickTimer.Elapsed
-        Dim started As Date = Now
+        CLIENT_ID = Now
         Try
-            RefreshCustomers(lastTick, "")
-            RefreshItems(lastTick, "")
-            RefreshUOM(lastTick, "")
-            RefreshLocations(lastTick, "")
-            RefreshTaxDetails(lastTick, "")
-            RefreshSalesReps(lastTick, "")
-            RefreshCustPriceGroup(lastTick, "")
-            RefreshSalesPrices(lastTick, "")
-            RefreshItemUOM(lastTick, "")
-            RefreshPaymentMethods(lastTick, "")
-            RefreshShipTos(lastTick, "")
-            RefreshPaymentTerms(lastTick, "")
-            RefreshItemLocQty(lastTick, "")
-            RefreshShipAgents(lastTick, "")
-            RefreshShipMethods(lastTick, "")
-            RefreshReasonCodes(lastTick, "")
-            RefreshItemExpQty(lastTick, "")
-            RefreshItemVariants(lastTick, "")
-            RefreshComments(lastTick, "")
-            RefreshSalesLineDiscount(lastTick, "")
+            ' Each refresh gets the sync time stored under the key it records itself under; none
+            ' stored makes its run a full one.
+            Dim synced As New Dictionary(Of String, Date?)
+            Dim conn As SqlConnection = Utils.ConnectDB()
+            Using cmd As New SqlCommand(GetResourceString("sync_status_select"), conn), reader As SqlDataReader = cmd.ExecuteReader()
+                While reader.Read()
+                    If Not reader.IsDBNull(1) Then synced(reader.GetString(0)) = reader.GetDateTime(1)
+                End While
+            End Using
+            conn.Close()
+            Dim stored As Func(Of String, Date?) = Function(key) If(synced.ContainsKey(key), synced(key), Nothing)
+            RefreshCustomers(stored(GetResourceString("CUST_OBJECT")), "")
+            RefreshItems(stored(StringTable.ReadAt6502Length16()), "")
+            RefreshUOM(stored(EntityRefreshNames.UOMMaster), "")
+            RefreshLocations(stored(EntityRefreshNames.LocationMaster), "")
+            RefreshTaxDetails(stored(StringTable.ReadAt10498Length18()), "")
+            RefreshSalesReps(stored(StringTable.ReadAt12376Length20()), "")
+            RefreshCustPriceGroup(stored(StringTable.ReadAt6248Length24()), "")
+            RefreshSalesPrices(stored(TABLE_CONST_SALESPRICINGS), "")
+            RefreshItemUOM(stored(StringTable.ReadAt4786Length14()), "")
+            RefreshPaymentMethods(stored(StringTable.ReadAt1124Length22()), "")
+            RefreshShipTos(stored(StringTable.ReadAt9490Length20()), "")
+            RefreshPaymentTerms(stored(StringTable.ReadAt1854Length22()), "")
+            RefreshItemLocQty(stored(GetResourceString("item_qoh_tb_name")), "")
+            RefreshShipAgents(stored(GetResourceString("ship_agent_tb_name")), "")
+            RefreshShipMethods(stored(My.Resources.I_RShipMethods), "")
+            RefreshReasonCodes(stored(My.Resources.I_RReasonCodes), "")
+            RefreshItemExpQty(stored(StringTable.DecodeStringAt5520Len20()), "")
+            RefreshItemVariants(stored(StringTable.DecodeStringAt21730Len22()), "")
+            RefreshComments(stored(StringTable.DecodeStringAt3776Len16()), "")
+            RefreshSalesLineDiscount(stored(StringTable.DecodeStringAt1202Len22()), "")
             InsertDocs()
-            lastTick = started
         Finally
             tickTimer.Start()
         End Try
