@@ -81,20 +81,21 @@ Partial Public Class Service1
                                             ex_ItemExpQty.InnerException IsNot Nothing AndAlso
                                             ex_ItemExpQty.InnerException.Message.IndexOf(CStr(StringTable.DecodeStringAt28886Len38())) > -1 Then
                                     Utils.LogError(CStr(StringTable.DecodeStringAt30646Len120()), EventLogEntryType.Error, False, "", "", 1, "", "", "")
+                                Else
+                                    Utils.LogError(CStr(StringTable.DecodeStringAt27098Len24()) & ex_ItemExpQty.GetBaseException().Message, EventLogEntryType.Error, False, "", "", 1, "", "", "")
                                 End If
                                 ' Every request exception ends the run before the database is
-                                ' touched. Only one particular message pair is logged; any other
-                                ' failure exits without a log entry. The outer Finally still
-                                ' closes the connection.
+                                ' touched. One particular message pair has a log entry of its own;
+                                ' any other failure is logged with its reason. The outer Finally
+                                ' still closes the connection.
                                 Exit Sub
                             End Try
                             If itemExpQtyResponseMessage.IsSuccessStatusCode Then
                                 itemExpQtyResponseMsg = itemExpQtyResponseMessage.Content.ReadAsStringAsync().Result
 
                                 Try
-                                    ' A page whose body is empty or fails to deserialize adds no
-                                    ' rows. The loop condition is then tested against the rows
-                                    ' already gathered.
+                                    ' A page whose body is empty or fails to deserialize is logged
+                                    ' and ends the run, as a failed status does.
                                     If itemExpQtyResponseMsg <> "" Then
                                         itemExpQtyItems = JsonConvert.DeserializeObject(Of List(Of ApiRecords.PurchaseInvoice))(Utils.LoadJsonArray(itemExpQtyResponseMsg).ToString())
                                         If itemExpQtyItems.Count > 0 Then
@@ -103,8 +104,13 @@ Partial Public Class Service1
                                             Exit Do
                                         End If
 
+                                    Else
+                                        Utils.LogError(CStr(StringTable.DecodeStringAt27098Len24()) & itemExpQtyResponseMessage.ReasonPhrase, EventLogEntryType.Error, False, "", "", 1, "", "", "")
+                                        Exit Sub
                                     End If
                                 Catch ex_ItemExpQty As Exception
+                                    Utils.LogError(CStr(StringTable.DecodeStringAt27098Len24()) & ex_ItemExpQty.Message, EventLogEntryType.Error, False, "", "", 1, "", "", "")
+                                    Exit Sub
                                 End Try
                             Else
                                 ' A failed status exits before any database work, so an incomplete
@@ -283,6 +289,8 @@ Partial Public Class Service1
                                             ex_ItemVariantCode.InnerException IsNot Nothing AndAlso
                                             ex_ItemVariantCode.InnerException.Message.IndexOf(CStr(StringTable.DecodeStringAt28886Len38())) > -1 Then
                                     Utils.LogError(CStr(StringTable.DecodeStringAt32548Len112()), EventLogEntryType.Error, False, "", "", 1, "", "", "")
+                                Else
+                                    Utils.LogError(CStr(StringTable.DecodeStringAt55034Len24()) & ex_ItemVariantCode.GetBaseException().Message, EventLogEntryType.Error, False, "", "", 1, "", "", "")
                                 End If
                                 Exit Sub
                             End Try
@@ -298,8 +306,13 @@ Partial Public Class Service1
                                             Exit Do
                                         End If
 
+                                    Else
+                                        Utils.LogError(CStr(StringTable.DecodeStringAt55034Len24()) & itemVariantResponseMessage.ReasonPhrase, EventLogEntryType.Error, False, "", "", 1, "", "", "")
+                                        Exit Sub
                                     End If
                                 Catch ex_ItemVariantCode As Exception
+                                    Utils.LogError(CStr(StringTable.DecodeStringAt55034Len24()) & ex_ItemVariantCode.Message, EventLogEntryType.Error, False, "", "", 1, "", "", "")
+                                    Exit Sub
                                 End Try
                             Else
                                 Utils.LogError(CStr(StringTable.DecodeStringAt55034Len24()) & itemVariantResponseMessage.ReasonPhrase, EventLogEntryType.Error, False, "", "", 1, "", "", "")

@@ -76,12 +76,14 @@ Namespace SellaVik
                                     Try
                                         response = client.GetAsync(requestUri).Result
                                     Catch ex As Exception
-                                        ' Only a failure whose message and inner message both
-                                        ' match the fixed texts is logged. Every other request
-                                        ' error returns silently. Either way nothing fetched so
-                                        ' far is written.
+                                        ' A failure whose message and inner message both match the
+                                        ' fixed texts has a log entry of its own. Every other request
+                                        ' error is logged with its reason. Either way nothing
+                                        ' fetched so far is written.
                                         If ex.Message.IndexOf(StringTable.DecodeStringAt30570Len54()) > -1 AndAlso ex.InnerException IsNot Nothing AndAlso ex.InnerException.Message.IndexOf(StringTable.DecodeStringAt28886Len38()) > -1 Then
                                             Utils.LogError(StringTable.DecodeStringAt4660Len112(), EventLogEntryType.Error, False, "", "", 1, "", "", "")
+                                        Else
+                                            Utils.LogError(String.Concat(StringTable.DecodeStringAt2098Len24(), ex.GetBaseException().Message), EventLogEntryType.Error, False, "", "", 1, "", "", "")
                                         End If
                                         Return
                                     End Try
@@ -91,8 +93,8 @@ Namespace SellaVik
                                     If response.IsSuccessStatusCode Then
                                         content = response.Content.ReadAsStringAsync().Result
                                         Try
-                                            ' An empty body adds nothing. With no rows collected,
-                                            ' the loop test then ends the loop.
+                                            ' An empty body, or one that fails to parse, is logged
+                                            ' and ends the run, as a non-success status does.
                                             If content <> "" Then
                                                 tmp = JsonConvert.DeserializeObject(Of List(Of ApiRecords.CommentLine))(Utils.LoadJsonArray(content).ToString())
                                                 ' An empty page after full ones ends the download.
@@ -104,8 +106,13 @@ Namespace SellaVik
                                                 Else
                                                     Exit Do
                                                 End If
+                                            Else
+                                                Utils.LogError(String.Concat(StringTable.DecodeStringAt2098Len24(), response.ReasonPhrase), EventLogEntryType.Error, False, "", "", 1, "", "", "")
+                                                Return
                                             End If
                                         Catch ex As Exception
+                                            Utils.LogError(String.Concat(StringTable.DecodeStringAt2098Len24(), ex.Message), EventLogEntryType.Error, False, "", "", 1, "", "", "")
+                                            Return
                                         End Try
                                     Else
                                         Utils.LogError(String.Concat(StringTable.DecodeStringAt2098Len24(), response.ReasonPhrase), EventLogEntryType.Error, False, "", "", 1, "", "", "")
@@ -284,6 +291,8 @@ Namespace SellaVik
                                     Catch ex As Exception
                                         If ex.Message.IndexOf(StringTable.DecodeStringAt30570Len54()) > -1 AndAlso ex.InnerException IsNot Nothing AndAlso ex.InnerException.Message.IndexOf(StringTable.DecodeStringAt28886Len38()) > -1 Then
                                             Utils.LogError(StringTable.DecodeStringAt20602Len124(), EventLogEntryType.Error, False, "", "", 1, "", "", "")
+                                        Else
+                                            Utils.LogError(String.Concat(StringTable.DecodeStringAt14298Len24(), ex.GetBaseException().Message), EventLogEntryType.Error, False, "", "", 1, "", "", "")
                                         End If
                                         Return
                                     End Try
@@ -302,8 +311,13 @@ Namespace SellaVik
                                                 Else
                                                     Exit Do
                                                 End If
+                                            Else
+                                                Utils.LogError(String.Concat(StringTable.DecodeStringAt14298Len24(), response.ReasonPhrase), EventLogEntryType.Error, False, "", "", 1, "", "", "")
+                                                Return
                                             End If
                                         Catch ex As Exception
+                                            Utils.LogError(String.Concat(StringTable.DecodeStringAt14298Len24(), ex.Message), EventLogEntryType.Error, False, "", "", 1, "", "", "")
+                                            Return
                                         End Try
                                     Else
                                         Utils.LogError(String.Concat(StringTable.DecodeStringAt14298Len24(), response.ReasonPhrase), EventLogEntryType.Error, False, "", "", 1, "", "", "")

@@ -93,11 +93,13 @@ Partial Public Class Service1
                                 response = client.GetAsync(tempUri).Result
                             Catch ex As Exception
                                 ' GetAsync(...).Result wraps failures in an AggregateException, so
-                                ' the message and the inner exception are checked together. Only
-                                ' this combination is logged. Any other request failure returns
-                                ' with no log entry.
+                                ' the message and the inner exception are checked together. This
+                                ' combination has a log entry of its own; any other request
+                                ' failure is logged with its reason.
                                 If ex.Message.IndexOf(StringTable.DecodeStringAt30570Len54()) > -1 AndAlso ex.InnerException IsNot Nothing AndAlso ex.InnerException.Message.IndexOf(StringTable.DecodeStringAt28886Len38()) > -1 Then
                                     LogError(StringTable.DecodeSlice50616Len96(), 1, False, "", "", 1, "", "", "")
+                                Else
+                                    LogError(StringTable.DecodeSlice56760Len22() & ex.GetBaseException().Message, 1, False, "", "", 1, "", "", "")
                                 End If
                                 ' Returning here discards the rows read so far, so nothing of this
                                 ' run is written. The Finally below still closes the connection.
@@ -118,11 +120,15 @@ Partial Public Class Service1
                                             ' earlier pages are still written.
                                             Exit Do                 'return empty if unexpected body
                                         End If
+                                    Else
+                                        LogError(StringTable.DecodeSlice58214Len22() & response.ReasonPhrase, 1, False, "", "", 1, "", "", "")
+                                        Return
                                     End If
                                 Catch ex As Exception
-                                    ' A body that fails to parse is logged and the loop condition
-                                    ' is checked again on the unchanged total.
+                                    ' A body that fails to parse is logged and, like an empty body,
+                                    ' ends the run before any database write.
                                     LogError(StringTable.DecodeSlice56760Len22() & ex.Message, 1, False, "", "", 1, "", "", "")
+                                    Return
                                 End Try
                             Else
                                 ' A non-success status ends the run before any database write. The
@@ -450,6 +456,8 @@ Partial Public Class Service1
                             Catch ex8 As Exception
                                 If ex8.Message.IndexOf(StringTable.DecodeStringAt30570Len54()) > -1 AndAlso ex8.InnerException IsNot Nothing AndAlso ex8.InnerException.Message.IndexOf(StringTable.DecodeStringAt28886Len38()) > -1 Then
                                     LogError(StringTable.DecodeSlice14604Len104(), 1, False, "", "", 1, "", "", "")
+                                Else
+                                    LogError(StringTable.DecodeSlice40790Len22() & ex8.GetBaseException().Message, 1, False, "", "", 1, "", "", "")
                                 End If
                                 Return
                             End Try
@@ -466,9 +474,13 @@ Partial Public Class Service1
                                         Else
                                             Exit Do                 'return empty if unexpected body
                                         End If
+                                    Else
+                                        LogError(StringTable.DecodeSlice24574Len22() & response8.ReasonPhrase, 1, False, "", "", 1, "", "", "")
+                                        Return
                                     End If
                                 Catch ex8 As Exception
                                     LogError(StringTable.DecodeSlice40790Len22() & ex8.Message, 1, False, "", "", 1, "", "", "")
+                                    Return
                                 End Try
                             Else
                                 LogError(StringTable.DecodeSlice24574Len22() & response8.ReasonPhrase, 1, False, "", "", 1, "", "", "")

@@ -89,11 +89,13 @@ Partial Public Class Service1
 
                             Try
                                 ' Any request exception ends the refresh before the database is
-                                ' touched. Only the no-connection case is logged.
+                                ' touched. The no-connection case has a log entry of its own.
                                 myResponse = httpClient.GetAsync(fullUri).Result
                             Catch ex As Exception
                                 If ex.Message.IndexOf(EXCEPTION_BASE_UNABLE_TO_CONNECT) > -1 AndAlso ex.InnerException IsNot Nothing AndAlso ex.InnerException.Message.IndexOf(EXCEPTION_HIGHER_NO_CONNECTION) > -1 Then
                                     LogError("Unable to refresh from internet - no or bad connection", 1, False, "", "", 1, "", "", "")
+                                Else
+                                    LogError("UOM Refresh response is not valid - " & ex.GetBaseException().Message, 1, False, "", "", 1, "", "", "")
                                 End If
 
                                 Return
@@ -113,9 +115,14 @@ Partial Public Class Service1
                                             ' total is a multiple of 500.
                                             Exit Do
                                         End If
+                                    Else
+                                        LogError("UOM Refresh response is not valid - " & myResponse.ReasonPhrase, 1, False, "", "", 1, "", "", "")
+                                        Exit Sub
                                     End If
 
                                 Catch ex As Exception
+                                    LogError("UOM Refresh response is not valid - " & ex.Message, 1, False, "", "", 1, "", "", "")
+                                    Exit Sub
                                 End Try
                             Else
                                 'response failure
@@ -319,6 +326,8 @@ Partial Public Class Service1
                                 Catch ex As Exception
                                     If ex.Message.IndexOf(EXCEPTION_BASE_UNABLE_TO_CONNECT) > -1 AndAlso ex.InnerException IsNot Nothing AndAlso ex.InnerException.Message.IndexOf(EXCEPTION_HIGHER_NO_CONNECTION) > -1 Then
                                         LogError("Unable to refresh from internet - no or bad connection", 1, False, "", "", 1, "", "", "")
+                                    Else
+                                        LogError(EntityRefreshNames.LocationMaster & " fail - " & ex.GetBaseException().Message, 1, False, "", "", 1, "", "", "")
                                     End If
 
                                     Return
@@ -336,10 +345,14 @@ Partial Public Class Service1
                                             Else
                                                 Exit Do
                                             End If
+                                        Else
+                                            LogError("Location Refresh response is not valid - " & myResponse.ReasonPhrase, 1, False, "", "", 1, "", "", "")
+                                            Exit Sub
                                         End If
 
                                     Catch ex As Exception
                                         LogError(EntityRefreshNames.LocationMaster & " fail - " & ex.Message, 1, False, "", "", 1, "", "", "")
+                                        Exit Sub
                                     End Try
                                 Else
                                     'response failure

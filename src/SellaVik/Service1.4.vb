@@ -89,8 +89,8 @@ Partial Public Class Service1
                                 Try
                                     ' The call blocks on the result, so a failure arrives wrapped,
                                     ' with the cancellation from the 3-minute timeout as the inner
-                                    ' exception. Only that timeout case is logged. Any request
-                                    ' failure ends the run before the tables are touched.
+                                    ' exception. That timeout case has a log entry of its own. Any
+                                    ' request failure ends the run before the tables are touched.
                                     response = (client.GetAsync(FinalURL)).Result
                                 Catch e As Exception
                                     If e.Message.IndexOf("despatch") > -1 Then
@@ -99,6 +99,8 @@ Partial Public Class Service1
                                                 Utils.LogError(ERROR_TAX_DETAIL_TIMEOUT, 1, False, "", "", 1, "", "", "")
                                             End If
                                         End If
+                                    Else
+                                        Utils.LogError(ERROR_REFRESHING_TAX_DETAILS_KEY & e.GetBaseException().Message, 1, False, "", "", 1, "", "", "")
                                     End If
                                     Exit Sub
                                 End Try
@@ -108,8 +110,8 @@ Partial Public Class Service1
                                 If response.IsSuccessStatusCode Then
                                     nextItems = response.Content.ReadAsStringAsync().Result
                                     Try
-                                        ' An empty body adds nothing, and the loop condition then
-                                        ' decides whether to request again.
+                                        ' An empty body, or one that fails to parse, is logged and
+                                        ' ends the run, as a non-success status does.
                                         If nextItems <> "" Then
                                             itemsList = JsonConvert.DeserializeObject(Of List(Of TaxDetail))(Utils.LoadJsonArray(nextItems).ToString())
                                             If itemsList.Count > 0 Then
@@ -117,8 +119,13 @@ Partial Public Class Service1
                                             Else
                                                 Exit Do
                                             End If
+                                        Else
+                                            Utils.LogError(ERROR_REFRESHING_TAX_DETAILS_KEY & response.ReasonPhrase, 1, False, "", "", 1, "", "", "")
+                                            Exit Sub
                                         End If
                                     Catch ex2 As Exception
+                                        Utils.LogError(ERROR_REFRESHING_TAX_DETAILS_KEY & ex2.Message, 1, False, "", "", 1, "", "", "")
+                                        Exit Sub
                                     End Try
 
                                 Else
@@ -342,6 +349,8 @@ Partial Public Class Service1
                                                 Utils.LogError(ERROR_SALES_REPS_PAGE_TIMEOUT, 1, False, "", "", 1, "", "", "")
                                             End If
                                         End If
+                                    Else
+                                        Utils.LogError(ERROR_REFRESHING_USERS_KEY & e.GetBaseException().Message, 1, False, "", "", 1, "", "", "")
                                     End If
                                     Exit Sub
                                 End Try
@@ -355,8 +364,13 @@ Partial Public Class Service1
                                             Else
                                                 Exit Do
                                             End If
+                                        Else
+                                            Utils.LogError(ERROR_REFRESHING_USERS_KEY & response.ReasonPhrase, 1, False, "", "", 1, "", "", "")
+                                            Exit Sub
                                         End If
                                     Catch ex2 As Exception
+                                        Utils.LogError(ERROR_REFRESHING_USERS_KEY & ex2.Message, 1, False, "", "", 1, "", "", "")
+                                        Exit Sub
                                     End Try
 
                                 Else

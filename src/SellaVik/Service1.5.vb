@@ -71,14 +71,16 @@ Partial Public Class Service1
                             Utils.SetQueryString(apiConfig, CStr(StringTable.ReadAt59210Length94()) & CStr(PageSize) & CStr(StringTable.DecodeStringAt31140Len14()) & CStr(customerPriceGroups.Count) & url)
                             uri = New Uri(apiConfig.getURI(""))
                             Try
-                                ' Result blocks until the request finishes. Any failure here ends
-                                ' the run before the database is touched, and only the 501 /
-                                ' not-implemented case is logged.
+                                ' Result blocks until the request finishes. Any failure here is
+                                ' logged and ends the run before the database is touched; the 501 /
+                                ' not-implemented case has a log entry of its own.
                                 response = client.GetAsync(uri).Result
                             Catch ex0 As Exception
                                 ex = ex0
                                 If ex.Message.IndexOf(STATUS_501) > -1 AndAlso ex.InnerException IsNot Nothing AndAlso ex.InnerException.Message.IndexOf(STATUS_NOT_IMPLEMENTED) > -1 Then
                                     Utils.LogError(TEXT_APP_ERROR & ERROR_WEBSERVICE_OPTION_NO_RESYNCVS, 1)
+                                Else
+                                    Utils.LogError(TEXT_APP_ERROR & ERROR_STRING_WEBSERVICE_ERROR & ex.GetBaseException().Message, 1)
                                 End If
                                 Exit Sub
                             End Try
@@ -93,9 +95,14 @@ Partial Public Class Service1
                                         Else
                                             Exit Do
                                         End If
+                                    Else
+                                        Utils.LogError(TEXT_APP_ERROR & ERROR_STRING_WEBSERVICE_ERROR & response.ReasonPhrase, 1)
+                                        Exit Sub
                                     End If
                                 Catch ex1 As Exception
                                     ex = ex1
+                                    Utils.LogError(TEXT_APP_ERROR & ERROR_STRING_WEBSERVICE_ERROR & ex.Message, 1)
+                                    Exit Sub
                                 End Try
                             Else
                                 ' A non-success status ends the run with nothing written, so the
@@ -288,14 +295,16 @@ Partial Public Class Service1
                             Utils.SetQueryString(apiConfig, CStr(StringTable.ReadAt54868Length84()) & CStr(PageSize) & CStr(StringTable.DecodeStringAt31140Len14()) & CStr(salesPrices.Count) & url)
                             uri = New Uri(apiConfig.getURI(""))
                             Try
-                                ' Result blocks until the request finishes. Any failure here ends
-                                ' the run before the database is touched, and only the 501 /
-                                ' not-implemented case is logged.
+                                ' Result blocks until the request finishes. Any failure here is
+                                ' logged and ends the run before the database is touched; the 501 /
+                                ' not-implemented case has a log entry of its own.
                                 response = client.GetAsync(uri).Result
                             Catch ex0 As Exception
                                 ex = ex0
                                 If ex.Message.IndexOf(STATUS_501) > -1 AndAlso ex.InnerException IsNot Nothing AndAlso ex.InnerException.Message.IndexOf(STATUS_NOT_IMPLEMENTED) > -1 Then
                                     Utils.LogError(TEXT_APP_ERROR & ERROR_WEBSERVICE_OPTION_NO_RESYNCVS, 1)
+                                Else
+                                    Utils.LogError(TEXT_APP_ERROR & ERROR_STRING_WEBSERVICE_ERROR & ex.GetBaseException().Message, 1)
                                 End If
                                 Exit Sub
                             End Try
@@ -310,9 +319,14 @@ Partial Public Class Service1
                                         Else
                                             Exit Do
                                         End If
+                                    Else
+                                        Utils.LogError(TEXT_APP_ERROR & ERROR_STRING_WEBSERVICE_ERROR & response.ReasonPhrase, 1)
+                                        Exit Sub
                                     End If
                                 Catch ex1 As Exception
                                     ex = ex1
+                                    Utils.LogError(TEXT_APP_ERROR & ERROR_STRING_WEBSERVICE_ERROR & ex.Message, 1)
+                                    Exit Sub
                                 End Try
                             Else
                                 ' A non-success status ends the run with nothing written, so the

@@ -92,10 +92,12 @@ Partial Public Class Service1
                                 response = client.GetAsync(requestUri).Result
                             Catch ex As Exception
 
-                                ' Any send failure ends the run before the database is touched.
-                                ' Only this one message combination is logged.
+                                ' Any send failure is logged and ends the run before the database
+                                ' is touched. This one message combination has an entry of its own.
                                 If ex.Message.IndexOf(StringTable.DecodeStringAt30570Len54()) > -1 AndAlso ex.InnerException IsNot Nothing AndAlso ex.InnerException.Message.IndexOf(StringTable.DecodeStringAt28886Len38()) > -1 Then
                                     Utils.LogError(StringTable.ReadAt34358Length124(), 1, False, "", "", 1, "", "", "")
+                                Else
+                                    Utils.LogError(StringTable.ReadAt31800Length24() & ex.GetBaseException().Message, 1, False, "", "", 1, "", "", "")
                                 End If
 
                                 Exit Sub
@@ -115,9 +117,14 @@ Partial Public Class Service1
                                             Exit Do
                                         End If
 
+                                    Else
+                                        Utils.LogError(StringTable.ReadAt31800Length24() & response.ReasonPhrase, 1, False, "", "", 1, "", "", "")
+                                        Exit Sub
                                     End If
                                 Catch ex As Exception
                                     'Something was wrong with the response.
+                                    Utils.LogError(StringTable.ReadAt31800Length24() & ex.Message, 1, False, "", "", 1, "", "", "")
+                                    Exit Sub
                                 End Try
                             Else
                                 Utils.LogError(StringTable.ReadAt31800Length24() & response.ReasonPhrase, 1, False, "", "", 1, "", "", "")
@@ -328,10 +335,12 @@ Partial Public Class Service1
 
                                 If ex.Message.IndexOf(StringTable.DecodeStringAt30570Len54()) > -1 AndAlso ex.InnerException IsNot Nothing AndAlso ex.InnerException.Message.IndexOf(StringTable.DecodeStringAt28886Len38()) > -1 Then
                                     Utils.LogError(StringTable.ReadAt41340Length114(), 1, False, "", "", 1, "", "", "")
+                                Else
+                                    Utils.LogError(StringTable.ReadAt50492Length22() & ex.GetBaseException().Message, 1, False, "", "", 1, "", "", "")
                                 End If
 
-                                ' Any send failure ends the run with no database change. Only the
-                                ' matched message pair is logged.
+                                ' Any send failure is logged and ends the run with no database
+                                ' change. The matched message pair has an entry of its own.
                                 Exit Sub
                             End Try
 
@@ -349,9 +358,14 @@ Partial Public Class Service1
                                             Exit Do
                                         End If
 
+                                    Else
+                                        Utils.LogError(StringTable.ReadAt50492Length22() & response.ReasonPhrase, 1, False, "", "", 1, "", "", "")
+                                        Exit Sub
                                     End If
                                 Catch ex As Exception
                                     'Something was wrong with the response.
+                                    Utils.LogError(StringTable.ReadAt50492Length22() & ex.Message, 1, False, "", "", 1, "", "", "")
+                                    Exit Sub
                                 End Try
                             Else
                                 Utils.LogError(StringTable.ReadAt50492Length22() & response.ReasonPhrase, 1, False, "", "", 1, "", "", "")

@@ -83,12 +83,14 @@ Partial Public Class Service1
                                     Response = client.GetAsync(RequestUri).Result
 
                                 Catch ex As Exception
-                                    ' Every request failure ends the run before anything is
-                                    ' written and leaves the last-sync mark where it was. Only a
-                                    ' failure whose outer and inner messages match both texts is
-                                    ' logged.
+                                    ' Every request failure is logged and ends the run before
+                                    ' anything is written, leaving the last-sync mark where it was.
+                                    ' A failure whose outer and inner messages match both texts has
+                                    ' an entry of its own.
                                     If ex.Message.IndexOf(StringTable.DecodeStringAt30570Len54()) > -1 AndAlso ex.InnerException IsNot Nothing AndAlso ex.InnerException.Message.IndexOf(StringTable.DecodeStringAt28886Len38()) > -1 Then
                                         Utils.LogError(StringTable.ReadAt43258Length118(), 1, False, "", "", 1, "", "", "")
+                                    Else
+                                        Utils.LogError(StringTable.ReadAt45418Length24() & ex.GetBaseException().Message, 1, False, "", "", 1, "", "", "")
                                     End If
 
                                     Return
@@ -110,20 +112,19 @@ Partial Public Class Service1
                                             End If
                                         End If
 
-                                        ' Continue Do jumps straight to the Loop While test. A
-                                        ' page that adds no rows, such as an empty body or a body
-                                        ' that fails to parse, therefore leaves Results.Count
-                                        ' unchanged and the test decides alone whether to request
-                                        ' again.
-                                        Continue Do
+                                        ' Continue Do jumps straight to the Loop While test. An
+                                        ' empty body goes on to the log below, and a body that fails
+                                        ' to parse is logged; either ends the run.
+                                        If ResponseContent <> "" Then Continue Do
 
                                     Catch ex As Exception
-                                        Continue Do
+                                        Utils.LogError(StringTable.ReadAt45418Length24() & ex.Message, 1, False, "", "", 1, "", "", "")
+                                        Return
                                     End Try
                                 End If
 
-                                ' This is reached only for a non-success status. The run ends here
-                                ' with no rows written and no sync recorded.
+                                ' This is reached for a non-success status or an empty body. The
+                                ' run ends here with no rows written and no sync recorded.
                                 Utils.LogError(StringTable.ReadAt45418Length24() & Response.ReasonPhrase, 1, False, "", "", 1, "", "", "")
                                 Return
                             Loop While Results.Count > 0 AndAlso Results.Count Mod PageSize = 0
@@ -442,6 +443,8 @@ Partial Public Class Service1
                                 Catch ex As Exception
                                     If ex.Message.IndexOf(StringTable.DecodeStringAt30570Len54()) > -1 AndAlso ex.InnerException IsNot Nothing AndAlso ex.InnerException.Message.IndexOf(StringTable.DecodeStringAt28886Len38()) > -1 Then
                                         Utils.LogError(StringTable.ReadAt17032Length104(), 1, False, "", "", 1, "", "", "")
+                                    Else
+                                        Utils.LogError(StringTable.ReadAt14226Length22() & ex.GetBaseException().Message, 1, False, "", "", 1, "", "", "")
                                     End If
 
                                     Return
@@ -461,15 +464,16 @@ Partial Public Class Service1
                                             End If
                                         End If
 
-                                        Continue Do
+                                        If ResponseContent <> "" Then Continue Do
 
                                     Catch ex As Exception
-                                        Continue Do
+                                        Utils.LogError(StringTable.ReadAt14226Length22() & ex.Message, 1, False, "", "", 1, "", "", "")
+                                        Return
                                     End Try
                                 End If
 
-                                ' This is reached only for a non-success status, and it ends the
-                                ' run with nothing written.
+                                ' This is reached for a non-success status or an empty body, and
+                                ' it ends the run with nothing written.
                                 Utils.LogError(StringTable.ReadAt14226Length22() & Response.ReasonPhrase, 1, False, "", "", 1, "", "", "")
                                 Return
                             Loop While Results.Count > 0 AndAlso Results.Count Mod PageSize = 0

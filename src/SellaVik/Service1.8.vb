@@ -79,12 +79,15 @@ Partial Public Class Service1
                                 ' which the check below inspects.
                                 result = client.GetAsync(uri).Result
                             Catch ex As Exception
-                                ' The host-unreachable message is logged only when both the outer
-                                ' and the inner message contain the configured texts. Every
-                                ' request failure ends the call before the database is touched,
-                                ' and the Finally below still closes the connection.
+                                ' The host-unreachable message is logged when both the outer and
+                                ' the inner message contain the configured texts, any other failure
+                                ' with its reason. Every request failure ends the call before the
+                                ' database is touched, and the Finally below still closes the
+                                ' connection.
                                 If ex.Message.IndexOf(GetResourceString("sync_host_string")) > -1 AndAlso ex.InnerException IsNot Nothing AndAlso ex.InnerException.Message.IndexOf(GetResourceString("sync_host_failure_text")) > -1 Then
                                     Utils.LogError("Cannot reach host. If problem persists, contact administrator.", 1, False, "", "", 1, "", "", "")
+                                Else
+                                    Utils.LogError(GetResourceString("sync_server_message") & ex.GetBaseException().Message, 1, False, "", "", 1, "", "", "")
                                 End If
                                 Return
                             End Try
@@ -103,11 +106,15 @@ Partial Public Class Service1
                                         Else
                                             Exit Do
                                         End If
+                                    Else
+                                        Utils.LogError(GetResourceString("sync_server_message") & result.ReasonPhrase, 1, False, "", "", 1, "", "", "")
+                                        Return
                                     End If
                                 Catch ex As Exception
                                     Utils.LogError(GetResourceString("deserialization_error_message") & ex.Message, 1, False, "", "", 1, "", "", "")
                                     If ex.InnerException IsNot Nothing Then _
                                     Utils.LogError(GetResourceString("deserialization_inner_error_message") & ex.InnerException.Message, 1, False, "", "", 1, "", "", "")
+                                    Return
                                 End Try
                             Else
                                 Utils.LogError(GetResourceString("sync_server_message") & result.ReasonPhrase, 1, False, "", "", 1, "", "", "")
@@ -323,6 +330,8 @@ Partial Public Class Service1
                             Catch ex As Exception
                                 If ex.Message.IndexOf(GetResourceString("sync_host_string")) > -1 AndAlso ex.InnerException IsNot Nothing AndAlso ex.InnerException.Message.IndexOf(GetResourceString("sync_host_failure_text")) > -1 Then
                                     Utils.LogError("Cannot reach host. If problem persists, contact administrator.", 1, False, "", "", 1, "", "", "")
+                                Else
+                                    Utils.LogError(GetResourceString("sync_server_message") & ex.GetBaseException().Message, 1, False, "", "", 1, "", "", "")
                                 End If
                                 Return
                             End Try
@@ -331,16 +340,21 @@ Partial Public Class Service1
                                 jsonString = result.Content.ReadAsStringAsync().Result
                                 Try
                                     If jsonString <> "" Then
-                                        ' Deserialization errors here are ignored without logging,
-                                        ' unlike in the item stock refresh.
+                                        ' A body that fails to parse is logged and ends the run,
+                                        ' as in the item stock refresh.
                                         items = JsonConvert.DeserializeObject(Of List(Of ApiRecords.CodeNameEntry))(Utils.LoadJsonArray(jsonString).ToString())
                                         If items.Count > 0 Then
                                             allItems.AddRange(items)
                                         Else
                                             Exit Do
                                         End If
+                                    Else
+                                        Utils.LogError(GetResourceString("sync_server_message") & result.ReasonPhrase, 1, False, "", "", 1, "", "", "")
+                                        Return
                                     End If
                                 Catch ex As Exception
+                                    Utils.LogError(GetResourceString("deserialization_error_message") & ex.Message, 1, False, "", "", 1, "", "", "")
+                                    Return
                                 End Try
                             Else
                                 Utils.LogError(GetResourceString("sync_server_message") & result.ReasonPhrase, 1, False, "", "", 1, "", "", "")

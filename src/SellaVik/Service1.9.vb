@@ -83,6 +83,8 @@ Partial Public Class Service1
                                                 Utils.LogError(My.Resources.MsgTimedOut, 1, False, "", "", 1, "", "", "")
                                             End If
                                         End If
+                                    Else
+                                        Utils.LogError(My.Resources.MsgBC & ex.GetBaseException().Message, 1, False, "", "", 1, "", "", "")
                                     End If
                                     Return
                                 End Try
@@ -98,9 +100,13 @@ Partial Public Class Service1
                                             Else
                                                 Exit Do
                                             End If
+                                        Else
+                                            Utils.LogError(My.Resources.MsgBC & rsp.ReasonPhrase, 1, False, "", "", 1, "", "", "")
+                                            Return
                                         End If
                                     Catch ex As Exception
-                                        Continue Do
+                                        Utils.LogError(My.Resources.MsgBC & ex.Message, 1, False, "", "", 1, "", "", "")
+                                        Return
                                     End Try
                                 Else
                                     Utils.LogError(My.Resources.MsgBC & rsp.ReasonPhrase, 1, False, "", "", 1, "", "", "")
@@ -304,6 +310,8 @@ Partial Public Class Service1
                                                 Utils.LogError(My.Resources.MsgReasonCodesTimedOut, 1, False, "", "", 1, "", "", "")
                                             End If
                                         End If
+                                    Else
+                                        Utils.LogError(My.Resources.MsgBCReasonCodesError & ex.GetBaseException().Message, 1, False, "", "", 1, "", "", "")
                                     End If
                                     Return
                                 End Try
@@ -319,9 +327,13 @@ Partial Public Class Service1
                                             Else
                                                 Exit Do
                                             End If
+                                        Else
+                                            Utils.LogError(My.Resources.MsgBCReasonCodesError & rsp.ReasonPhrase, 1, False, "", "", 1, "", "", "")
+                                            Return
                                         End If
                                     Catch ex As Exception
-                                        Continue Do
+                                        Utils.LogError(My.Resources.MsgBCReasonCodesError & ex.Message, 1, False, "", "", 1, "", "", "")
+                                        Return
                                     End Try
                                 Else
                                     Utils.LogError(My.Resources.MsgBCReasonCodesError & rsp.ReasonPhrase, 1, False, "", "", 1, "", "", "")
