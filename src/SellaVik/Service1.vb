@@ -82,10 +82,12 @@ Partial Public Class Service1
                                 Try
                                     requestMessage = webClient.GetAsync(Url).Result
                                 Catch ex As Exception
-                                    ' Only this timeout text is logged. Any other request failure
-                                    ' ends the run with no log entry.
+                                    ' This timeout text has a log entry of its own. Any other
+                                    ' request failure is logged with its reason.
                                     If ex.Message.IndexOf("A task was canceled.") > -1 AndAlso ex.InnerException IsNot Nothing AndAlso ex.InnerException.Message.IndexOf("The request operation did not complete within the allotted timeout of 00:03:00.") > -1 Then
                                         Utils.LogError("Retrieve timed out", 1)
+                                    Else
+                                        Utils.LogError(GetResourceString("READCUSTERROR", ex.GetBaseException().Message), 1)
                                     End If
                                     ' Leaving here happens before the transaction starts. A failed
                                     ' page discards all pages already fetched and nothing is
@@ -95,9 +97,9 @@ Partial Public Class Service1
                                 If requestMessage.IsSuccessStatusCode Then
                                     JSONCust = requestMessage.Content.ReadAsStringAsync().Result
                                     Try
-                                        ' An empty body, or a body that fails to parse, adds
-                                        ' nothing. The loop condition is then checked against the
-                                        ' unchanged count.
+                                        ' An empty body, or a body that fails to parse, is logged
+                                        ' and ends the run with nothing written, as a failed
+                                        ' request does.
                                         If JSONCust <> "" Then
                                             NAVCustomers = JsonConvert.DeserializeObject(Of List(Of ApiRecords.Customer))(Utils.LoadJsonArray(JSONCust).ToString())
                                             ' An empty page means the previous page was the last
@@ -107,8 +109,13 @@ Partial Public Class Service1
                                             Else
                                                 Exit Do
                                             End If
+                                        Else
+                                            Utils.LogError(GetResourceString("REQUESTERROR", requestMessage.ReasonPhrase), 1)
+                                            Exit Sub
                                         End If
                                     Catch ex As Exception
+                                        Utils.LogError(GetResourceString("READCUSTERROR", ex.Message), 1)
+                                        Exit Sub
                                     End Try
                                 Else
                                     Utils.LogError(GetResourceString("REQUESTERROR", requestMessage.ReasonPhrase), 1)
