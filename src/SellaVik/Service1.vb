@@ -319,7 +319,7 @@ Partial Public Class Service1
                                             Else
                                                 mySqlCmd.Parameters(GetResourceString("SQLFIELDPAYMENTTERMS")).Value = DBNull.Value
                                             End If
-                                            mySqlCmd.Parameters(GetResourceString("SQLFIELDINCLUDEINSHOPIFY")).Value = NAVCustomerString(currentRec).defaultValueOfInclInShopify <> GetResourceString("YESSTR")
+                                            mySqlCmd.Parameters(GetResourceString("SQLFIELDINCLUDEINSHOPIFY")).Value = NAVCustomerString(currentRec).defaultValueOfInclInShopify = GetResourceString("YESSTR")
                                             If NAVCustomerString(currentRec).webSite IsNot Nothing Then
                                                 mySqlCmd.Parameters(GetResourceString("SQLFIELDWEBSITE")).Value = NAVCustomerString(currentRec).webSite
                                             Else
@@ -345,7 +345,7 @@ Partial Public Class Service1
                                             Else
                                                 mySqlCmd.Parameters(GetResourceString("SQLFIELDSELLERCODE")).Value = DBNull.Value
                                             End If
-                                            mySqlCmd.Parameters(GetResourceString("SQLFIELDBLOCKED")).Value = NAVCustomerString(currentRec).blocked
+                                            mySqlCmd.Parameters(GetResourceString("SQLFIELDBLOCKED")).Value = Trim(NAVCustomerString(currentRec).blocked) <> ""
                                             mySqlCmd.Parameters(GetResourceString("SQLFIELDPRICESINCLVAT")).Value = NAVCustomerString(currentRec).pricesIncludingVAT
 
                                             Try
