@@ -48,7 +48,7 @@ Namespace SellaVik
         ''' <summary>Text SQL Server reports for a duplicate key.</summary>
         Private Const EXCEPTION_DESSUPP_SUPP_UNIQUE As String = "Cannot insert duplicate key"
 
-        ' RefreshTaxDetails and RefreshSalesReps (Service1.4.vb)
+        ' RefreshTaxDetails and RefreshSalesReps (Service1.TaxCodesAndSalesReps.vb)
         Private Const TAX_CODES_LKEY As String = "TaxCode"
         Private Const SALES_REPS_LKEY As String = "SalesRep"
         Private Const NO_CONNECTION_KEY As String = "No Database Connection"
@@ -91,7 +91,7 @@ Namespace SellaVik
         Private Const TAX_CODES_LAST_SYNCD_KEY As String = "Tax code refresh error - "
         Private Const ERROR_GETTING_SYNCD_METADATA_FOR_USERS_KEY As String = "Sales rep refresh error - "
 
-        ' RefreshCustPriceGroup and RefreshSalesPrices (Service1.5.vb)
+        ' RefreshCustPriceGroup and RefreshSalesPrices (Service1.PriceGroupsAndSalesPrices.vb)
         Private Const TEXT_APP_ERROR As String = "Error: "
         Private Const TEXT_APP_INFO As String = "Info: "
         Private Const TEXT_APP_WARNING As String = "Warning: "
