@@ -7,7 +7,6 @@ Imports App.Strings
 
 Namespace SellaVik
 Partial Public Class Service1
-#Enable Warning BC42302 ' XML comment tag 'param' is not valid.
 
     ''' <summary>
     ''' Pulls items and then stock lists from the ERP and writes them to SQL Server under a named
@@ -52,12 +51,12 @@ Partial Public Class Service1
                 ' Every failure inside this block is logged in the catch below, and the Finally
                 ' closes the connection on all paths, including each early Return.
                 Try
-                    Dim updateCommand2 As String
-                    Dim updateCommand As String
-                    Dim updateCommand1 As String
+                    Dim commandSQL As String
+                    Dim insertSQL As String
+                    Dim updateSQL As String
 
-                    'create command URL
-                    Dim command As ApiRecords.ApiConnectionSettings = CreateApiConfig(StringTable.DecodeSlice8030Len208() & whereClause)
+                    'create the API settings
+                    Dim apiSettings As ApiRecords.ApiConnectionSettings = CreateApiConfig(StringTable.DecodeSlice8030Len208() & whereClause)
 
                     Using client As New HttpClient()
                         ' Each page request may take up to three minutes before it fails with a
@@ -65,9 +64,9 @@ Partial Public Class Service1
                         client.Timeout = TimeSpan.FromMinutes(3)
                         Dim response As HttpResponseMessage = Nothing
 
-                        ' AcquireToken is expected to set AuthToken. If it stays Nothing,
+                        ' CheckAuthToken is expected to set AuthToken. If it stays Nothing,
                         ' the run ends before any write and the Finally closes the connection.
-                        CheckAuthToken(command)
+                        CheckAuthToken(apiSettings)
                         If AuthToken Is Nothing Then Return
 
                         ' The token is placed on the client once, so every page of this loop
@@ -75,8 +74,8 @@ Partial Public Class Service1
                         client.DefaultRequestHeaders.Authorization = New AuthenticationHeaderValue(StringTable.DecodeStringAt22456Len12(), AuthToken.AccessToken)
                         client.DefaultRequestHeaders.Accept.Add(New MediaTypeWithQualityHeaderValue(StringTable.DecodeStringAt35654Len32()))
 
-                        Dim spListHierarchiesToStore As New List(Of ApiRecords.Item)
-                        Dim tempListOfHierarchies As New List(Of ApiRecords.Item)
+                        Dim items As New List(Of ApiRecords.Item)
+                        Dim itemPage As New List(Of ApiRecords.Item)
                         Dim body As String
                         ' Paging stops when the running total is not a positive multiple of 500.
                         ' For example, pages of 500, 500 and 120 give totals of 500, 1000 and
@@ -84,10 +83,10 @@ Partial Public Class Service1
                         ' exactly on a multiple of 500, one more request is made and an empty page
                         ' ends the loop through Exit Do.
                         Do
-                            ' The log text carries the page size 500 and the number of rows read
+                            ' The page query carries the page size and the number of rows read
                             ' so far.
-                            SetQueryString(command, StringTable.DecodeSlice8030Len220() & 500 & StringTable.DecodeStringAt31140Len14() & spListHierarchiesToStore.Count & whereClause)
-                            Dim tempUri As New Uri(command.getURI(""))
+                            SetQueryString(apiSettings, StringTable.DecodeSlice8030Len220() & PageSize & StringTable.DecodeStringAt31140Len14() & items.Count & whereClause)
+                            Dim tempUri As New Uri(apiSettings.getURI(""))
 
                             Try
                                 response = client.GetAsync(tempUri).Result
@@ -111,10 +110,10 @@ Partial Public Class Service1
                                 body = response.Content.ReadAsStringAsync().Result
                                 Try
                                     If body <> "" Then
-                                        tempListOfHierarchies = JsonConvert.DeserializeObject(Of List(Of ApiRecords.Item))(LoadJsonArray(body).ToString())
+                                        itemPage = JsonConvert.DeserializeObject(Of List(Of ApiRecords.Item))(LoadJsonArray(body).ToString())
 
-                                        If tempListOfHierarchies.Count > 0 Then
-                                            spListHierarchiesToStore.AddRange(tempListOfHierarchies)
+                                        If itemPage.Count > 0 Then
+                                            items.AddRange(itemPage)
                                         Else
                                             ' An empty page ends paging. Rows gathered from
                                             ' earlier pages are still written.
@@ -137,9 +136,9 @@ Partial Public Class Service1
                                 LogError(StringTable.DecodeSlice58214Len22() & response.ReasonPhrase, 1, False, "", "", 1, "", "", "")
                                 Return
                             End If
-                        Loop While spListHierarchiesToStore.Count > 0 AndAlso spListHierarchiesToStore.Count Mod 500 = 0           'nothing returned or last batch returned less than 500 - DONE calling the service!
+                        Loop While items.Count > 0 AndAlso items.Count Mod PageSize = 0           'nothing returned or last batch returned less than 500 - DONE calling the service!
 
-                        If verbose Then LogError(spListHierarchiesToStore.Count & StringTable.DecodeSlice55232Len72(), 4, False, "", "", 1, "", "", "")
+                        If verbose Then LogError(items.Count & StringTable.DecodeSlice55232Len72(), 4, False, "", "", 1, "", "", "")
 
                         ' All item writes share one transaction. Commit happens only after the
                         ' last row. If an exception escapes before it, disposing the transaction
@@ -164,22 +163,22 @@ Partial Public Class Service1
                                 End Try
                             End If
 
-                            ' In refresh mode the first statement tried is updateCommand,
-                            ' otherwise updateCommand1. The 0-row and error branches below decide
+                            ' In refresh mode the first statement tried is insertSQL,
+                            ' otherwise updateSQL. The 0-row and error branches below decide
                             ' what runs after it.
-                            If spListHierarchiesToStore.Count > 0 Then
-                                updateCommand = StringTable.DecodeSlice47906Len1618()
-                                updateCommand1 = StringTable.DecodeSlice6488Len1542()
+                            If items.Count > 0 Then
+                                insertSQL = StringTable.DecodeSlice47906Len1618()
+                                updateSQL = StringTable.DecodeSlice6488Len1542()
                                 If isRefresh Then
-                                    updateCommand2 = updateCommand
+                                    commandSQL = insertSQL
                                 Else
-                                    updateCommand2 = updateCommand1
+                                    commandSQL = updateSQL
                                 End If
 
                                 ' The parameters are created once and only their values change per
                                 ' row. Every parameter must be assigned on every pass, or a row
                                 ' would go out with the previous row's value.
-                                Using upsertCommand As New SqlCommand(updateCommand2, conn)
+                                Using upsertCommand As New SqlCommand(commandSQL, conn)
                                     upsertCommand.Parameters.Add(StringTable.DecodeSlice8014Len16(), SqlDbType.NVarChar)
                                     upsertCommand.Parameters.Add(StringTable.DecodeSlice6546Len14(), SqlDbType.NVarChar)
                                     upsertCommand.Parameters.Add(StringTable.DecodeSlice6390Len26(), SqlDbType.NVarChar)
@@ -215,31 +214,31 @@ Partial Public Class Service1
                                     upsertCommand.Parameters.Add(StringTable.DecodeSlice7958Len22(), SqlDbType.Bit)
 
                                     upsertCommand.Transaction = tran
-                                    For r As Integer = 0 To spListHierarchiesToStore.Count - 1
-                                        upsertCommand.Parameters(StringTable.DecodeSlice8014Len16()).Value = spListHierarchiesToStore(r).number
+                                    For r As Integer = 0 To items.Count - 1
+                                        upsertCommand.Parameters(StringTable.DecodeSlice8014Len16()).Value = items(r).number
 
                                         ' The sales unit falls back to the base unit. The
                                         ' base-unit parameter further down uses the opposite
                                         ' order.
-                                        If spListHierarchiesToStore(r).salesUnitOfMeasure IsNot Nothing Then
-                                            upsertCommand.Parameters(StringTable.DecodeSlice6546Len14()).Value = spListHierarchiesToStore(r).salesUnitOfMeasure
-                                        ElseIf spListHierarchiesToStore(r).baseUnitOfMeasureCode IsNot Nothing Then
-                                            upsertCommand.Parameters(StringTable.DecodeSlice6546Len14()).Value = spListHierarchiesToStore(r).baseUnitOfMeasureCode
+                                        If items(r).salesUnitOfMeasure IsNot Nothing Then
+                                            upsertCommand.Parameters(StringTable.DecodeSlice6546Len14()).Value = items(r).salesUnitOfMeasure
+                                        ElseIf items(r).baseUnitOfMeasureCode IsNot Nothing Then
+                                            upsertCommand.Parameters(StringTable.DecodeSlice6546Len14()).Value = items(r).baseUnitOfMeasureCode
                                         Else
                                             upsertCommand.Parameters(StringTable.DecodeSlice6546Len14()).Value = DBNull.Value
                                         End If
                                         ' This parameter is always DBNull for item rows.
                                         upsertCommand.Parameters(StringTable.DecodeSlice6390Len26()).Value = DBNull.Value
-                                        If spListHierarchiesToStore(r).displayName IsNot Nothing Then
-                                            upsertCommand.Parameters(StringTable.ReadAt5136Length12()).Value = spListHierarchiesToStore(r).displayName
+                                        If items(r).displayName IsNot Nothing Then
+                                            upsertCommand.Parameters(StringTable.ReadAt5136Length12()).Value = items(r).displayName
                                         Else
                                             upsertCommand.Parameters(StringTable.ReadAt5136Length12()).Value = DBNull.Value
                                         End If
                                         ' Only the first brand is used. A missing or empty brand
                                         ' name is stored as an empty string, not DBNull, so the
                                         ' concatenation below always works on a string.
-                                        If spListHierarchiesToStore(r).brandsVEL IsNot Nothing AndAlso spListHierarchiesToStore(r).brandsVEL.Count > 0 AndAlso spListHierarchiesToStore(r).brandsVEL(0).brandName2 IsNot Nothing AndAlso spListHierarchiesToStore(r).brandsVEL(0).brandName2 <> "" Then
-                                            upsertCommand.Parameters(StringTable.DecodeStringAt7250Len12()).Value = spListHierarchiesToStore(r).brandsVEL(0).brandName2
+                                        If items(r).brandsVEL IsNot Nothing AndAlso items(r).brandsVEL.Count > 0 AndAlso items(r).brandsVEL(0).brandName2 IsNot Nothing AndAlso items(r).brandsVEL(0).brandName2 <> "" Then
+                                            upsertCommand.Parameters(StringTable.DecodeStringAt7250Len12()).Value = items(r).brandsVEL(0).brandName2
                                         Else
                                             upsertCommand.Parameters(StringTable.DecodeStringAt7250Len12()).Value = ""
                                         End If
@@ -248,28 +247,28 @@ Partial Public Class Service1
                                         ' separator only when a brand name is already there. With
                                         ' brand "Acme" and description2 "Red" the result is Acme,
                                         ' separator, Red. With no brand it is just "Red".
-                                        If spListHierarchiesToStore(r).description2 IsNot Nothing AndAlso spListHierarchiesToStore(r).description2 <> "" Then
+                                        If items(r).description2 IsNot Nothing AndAlso items(r).description2 <> "" Then
                                             If upsertCommand.Parameters(StringTable.DecodeStringAt7250Len12()).Value <> "" Then
                                                 With upsertCommand.Parameters(StringTable.DecodeStringAt7250Len12())
                                                     .Value = .Value & StringTable.DecodeSlice51162Len6()
                                                 End With
                                             End If
                                             With upsertCommand.Parameters(StringTable.DecodeStringAt7250Len12())
-                                                .Value = .Value & spListHierarchiesToStore(r).description2
+                                                .Value = .Value & items(r).description2
                                             End With
                                         End If
 
                                         ' Size starts as sizeDescription or an empty string. The
                                         ' quantity of the first matching unit of measure is then
                                         ' appended, after the separator when size is not empty.
-                                        If spListHierarchiesToStore(r).sizeDescriptionVEL IsNot Nothing Then
-                                            upsertCommand.Parameters(StringTable.DecodeSlice7296Len12()).Value = spListHierarchiesToStore(r).sizeDescriptionVEL
+                                        If items(r).sizeDescriptionVEL IsNot Nothing Then
+                                            upsertCommand.Parameters(StringTable.DecodeSlice7296Len12()).Value = items(r).sizeDescriptionVEL
                                         Else
                                             upsertCommand.Parameters(StringTable.DecodeSlice7296Len12()).Value = ""
                                         End If
 
-                                        If spListHierarchiesToStore(r).itemUnitofMeasuresvel IsNot Nothing AndAlso spListHierarchiesToStore(r).itemUnitofMeasuresvel.Count > 0 Then
-                                            Dim uomIndex As Integer = spListHierarchiesToStore(r).itemUnitofMeasuresvel.FindIndex(AddressOf IsMatchingUnitOfMeasure)
+                                        If items(r).itemUnitofMeasuresvel IsNot Nothing AndAlso items(r).itemUnitofMeasuresvel.Count > 0 Then
+                                            Dim uomIndex As Integer = items(r).itemUnitofMeasuresvel.FindIndex(AddressOf IsMatchingUnitOfMeasure)
                                             If uomIndex > -1 Then
                                                 If upsertCommand.Parameters(StringTable.DecodeSlice7296Len12()).Value <> "" Then
                                                     With upsertCommand.Parameters(StringTable.DecodeSlice7296Len12())
@@ -277,19 +276,19 @@ Partial Public Class Service1
                                                     End With
                                                 End If
                                                 With upsertCommand.Parameters(StringTable.DecodeSlice7296Len12())
-                                                    .Value = .Value & (StringTable.DecodeSlice50972Len8() & spListHierarchiesToStore(r).itemUnitofMeasuresvel(uomIndex).qtyPerUnitOfMeasure)
+                                                    .Value = .Value & (StringTable.DecodeSlice50972Len8() & items(r).itemUnitofMeasuresvel(uomIndex).qtyPerUnitOfMeasure)
                                                 End With
                                             End If
                                         End If
 
-                                        If spListHierarchiesToStore(r).generalProductPostingGroupCode IsNot Nothing Then
-                                            upsertCommand.Parameters(StringTable.DecodeSlice7686Len24()).Value = spListHierarchiesToStore(r).generalProductPostingGroupCode
+                                        If items(r).generalProductPostingGroupCode IsNot Nothing Then
+                                            upsertCommand.Parameters(StringTable.DecodeSlice7686Len24()).Value = items(r).generalProductPostingGroupCode
                                         Else
                                             upsertCommand.Parameters(StringTable.DecodeSlice7686Len24()).Value = DBNull.Value
                                         End If
 
-                                        If spListHierarchiesToStore(r).brandsVEL IsNot Nothing AndAlso spListHierarchiesToStore(r).brandsVEL.Count > 0 AndAlso spListHierarchiesToStore(r).brandsVEL(0).description IsNot Nothing AndAlso spListHierarchiesToStore(r).brandsVEL(0).description <> "" Then
-                                            upsertCommand.Parameters(StringTable.DecodeSlice7738Len10()).Value = spListHierarchiesToStore(r).brandsVEL(0).description
+                                        If items(r).brandsVEL IsNot Nothing AndAlso items(r).brandsVEL.Count > 0 AndAlso items(r).brandsVEL(0).description IsNot Nothing AndAlso items(r).brandsVEL(0).description <> "" Then
+                                            upsertCommand.Parameters(StringTable.DecodeSlice7738Len10()).Value = items(r).brandsVEL(0).description
                                         Else
                                             upsertCommand.Parameters(StringTable.DecodeSlice7738Len10()).Value = DBNull.Value
                                         End If
@@ -298,30 +297,30 @@ Partial Public Class Service1
                                             ' The category is cut to its first 50 characters, so a
                                             ' 63-character value keeps 50. A null description
                                             ' throws here and is stored as an empty string.
-                                            If spListHierarchiesToStore(r).itemCategoryDescription.Length > 50 Then
-                                                upsertCommand.Parameters(StringTable.DecodeSlice7602Len10()).Value = spListHierarchiesToStore(r).itemCategoryDescription.Substring(0, 50)
+                                            If items(r).itemCategoryDescription.Length > 50 Then
+                                                upsertCommand.Parameters(StringTable.DecodeSlice7602Len10()).Value = items(r).itemCategoryDescription.Substring(0, 50)
                                             Else
-                                                upsertCommand.Parameters(StringTable.DecodeSlice7602Len10()).Value = spListHierarchiesToStore(r).itemCategoryDescription
+                                                upsertCommand.Parameters(StringTable.DecodeSlice7602Len10()).Value = items(r).itemCategoryDescription
                                             End If
                                         Catch ex As Exception
                                             upsertCommand.Parameters(StringTable.DecodeSlice7602Len10()).Value = ""
                                         End Try
 
-                                        upsertCommand.Parameters(StringTable.ReadAt4286Length20()).Value = spListHierarchiesToStore(r).unitPrice
-                                        upsertCommand.Parameters(StringTable.DecodeSlice4286Len22()).Value = spListHierarchiesToStore(r).bottomPriceVEL
-                                        upsertCommand.Parameters(StringTable.ReadAt5726Length14()).Value = spListHierarchiesToStore(r).inventory
-                                        upsertCommand.Parameters(StringTable.DecodeSlice7958Len22()).Value = spListHierarchiesToStore(r).salesBlocked
+                                        upsertCommand.Parameters(StringTable.ReadAt4286Length20()).Value = items(r).unitPrice
+                                        upsertCommand.Parameters(StringTable.DecodeSlice4286Len22()).Value = items(r).bottomPriceVEL
+                                        upsertCommand.Parameters(StringTable.ReadAt5726Length14()).Value = items(r).inventory
+                                        upsertCommand.Parameters(StringTable.DecodeSlice7958Len22()).Value = items(r).salesBlocked
 
                                         ' Cost is taken from the first stock-keeping unit that
                                         ' matches. No units, or no match, stores DBNull. The
                                         ' item's own unitCost goes to a separate parameter further
                                         ' down.
-                                        If spListHierarchiesToStore(r).stockkeepingUnitsvel IsNot Nothing AndAlso spListHierarchiesToStore(r).stockkeepingUnitsvel.Count > 0 Then
-                                            Dim skuIndex As Integer = spListHierarchiesToStore(r).stockkeepingUnitsvel.FindIndex(AddressOf IsMatchingStockkeepingUnit)
+                                        If items(r).stockkeepingUnitsvel IsNot Nothing AndAlso items(r).stockkeepingUnitsvel.Count > 0 Then
+                                            Dim skuIndex As Integer = items(r).stockkeepingUnitsvel.FindIndex(AddressOf IsMatchingStockkeepingUnit)
                                             If skuIndex = -1 Then
                                                 upsertCommand.Parameters(StringTable.DecodeSlice7768Len12()).Value = DBNull.Value
                                             Else
-                                                upsertCommand.Parameters(StringTable.DecodeSlice7768Len12()).Value = spListHierarchiesToStore(r).stockkeepingUnitsvel(skuIndex).unitCost
+                                                upsertCommand.Parameters(StringTable.DecodeSlice7768Len12()).Value = items(r).stockkeepingUnitsvel(skuIndex).unitCost
                                             End If
                                         Else
                                             upsertCommand.Parameters(StringTable.DecodeSlice7768Len12()).Value = DBNull.Value
@@ -330,43 +329,43 @@ Partial Public Class Service1
                                         ' whatever the API returned.
                                         upsertCommand.Parameters(StringTable.DecodeSlice7812Len24()).Value = 0
 
-                                        If spListHierarchiesToStore(r).itemTrackingCode IsNot Nothing Then
-                                            upsertCommand.Parameters(StringTable.DecodeSlice6790Len16()).Value = spListHierarchiesToStore(r).itemTrackingCode
+                                        If items(r).itemTrackingCode IsNot Nothing Then
+                                            upsertCommand.Parameters(StringTable.DecodeSlice6790Len16()).Value = items(r).itemTrackingCode
                                         Else
                                             upsertCommand.Parameters(StringTable.DecodeSlice6790Len16()).Value = DBNull.Value
                                         End If
-                                        If spListHierarchiesToStore(r).taxGroupCode IsNot Nothing Then
-                                            upsertCommand.Parameters(StringTable.DecodeSlice3474Len24()).Value = spListHierarchiesToStore(r).taxGroupCode
+                                        If items(r).taxGroupCode IsNot Nothing Then
+                                            upsertCommand.Parameters(StringTable.DecodeSlice3474Len24()).Value = items(r).taxGroupCode
                                         Else
                                             upsertCommand.Parameters(StringTable.DecodeSlice3474Len24()).Value = DBNull.Value
                                         End If
                                         ' Sent as a fixed value for every item row.
                                         upsertCommand.Parameters(StringTable.DecodeStringAt620Len14()).Value = 1
 
-                                        If spListHierarchiesToStore(r).baseUnitOfMeasureCode IsNot Nothing Then
-                                            upsertCommand.Parameters(StringTable.DecodeSlice2144Len16()).Value = spListHierarchiesToStore(r).baseUnitOfMeasureCode
-                                        ElseIf spListHierarchiesToStore(r).salesUnitOfMeasure IsNot Nothing Then
-                                            upsertCommand.Parameters(StringTable.DecodeSlice2144Len16()).Value = spListHierarchiesToStore(r).salesUnitOfMeasure
+                                        If items(r).baseUnitOfMeasureCode IsNot Nothing Then
+                                            upsertCommand.Parameters(StringTable.DecodeSlice2144Len16()).Value = items(r).baseUnitOfMeasureCode
+                                        ElseIf items(r).salesUnitOfMeasure IsNot Nothing Then
+                                            upsertCommand.Parameters(StringTable.DecodeSlice2144Len16()).Value = items(r).salesUnitOfMeasure
                                         Else
                                             upsertCommand.Parameters(StringTable.DecodeSlice2144Len16()).Value = DBNull.Value
                                         End If
-                                        If spListHierarchiesToStore(r).haImageFileNameVEL IsNot Nothing Then
-                                            upsertCommand.Parameters(StringTable.DecodeSlice1736Len12()).Value = spListHierarchiesToStore(r).haImageFileNameVEL
+                                        If items(r).haImageFileNameVEL IsNot Nothing Then
+                                            upsertCommand.Parameters(StringTable.DecodeSlice1736Len12()).Value = items(r).haImageFileNameVEL
                                         Else
                                             upsertCommand.Parameters(StringTable.DecodeSlice1736Len12()).Value = DBNull.Value
                                         End If
-                                        If spListHierarchiesToStore(r).salesOrderRemarkVEL IsNot Nothing Then
-                                            upsertCommand.Parameters(StringTable.DecodeSlice7864Len20()).Value = spListHierarchiesToStore(r).salesOrderRemarkVEL
+                                        If items(r).salesOrderRemarkVEL IsNot Nothing Then
+                                            upsertCommand.Parameters(StringTable.DecodeSlice7864Len20()).Value = items(r).salesOrderRemarkVEL
                                         Else
                                             upsertCommand.Parameters(StringTable.DecodeSlice7864Len20()).Value = DBNull.Value
                                         End If
-                                        If spListHierarchiesToStore(r).storageTypeVEL IsNot Nothing Then
-                                            upsertCommand.Parameters(StringTable.DecodeSlice7916Len16()).Value = spListHierarchiesToStore(r).storageTypeVEL
+                                        If items(r).storageTypeVEL IsNot Nothing Then
+                                            upsertCommand.Parameters(StringTable.DecodeSlice7916Len16()).Value = items(r).storageTypeVEL
                                         Else
                                             upsertCommand.Parameters(StringTable.DecodeSlice7916Len16()).Value = DBNull.Value
                                         End If
-                                        If spListHierarchiesToStore(r).haSpecDocFileNameVEL IsNot Nothing Then
-                                            upsertCommand.Parameters(StringTable.DecodeSlice7024Len10()).Value = spListHierarchiesToStore(r).haSpecDocFileNameVEL
+                                        If items(r).haSpecDocFileNameVEL IsNot Nothing Then
+                                            upsertCommand.Parameters(StringTable.DecodeSlice7024Len10()).Value = items(r).haSpecDocFileNameVEL
                                         Else
                                             upsertCommand.Parameters(StringTable.DecodeSlice7024Len10()).Value = DBNull.Value
                                         End If
@@ -374,20 +373,20 @@ Partial Public Class Service1
                                         upsertCommand.Parameters(StringTable.DecodeStringAt756Len10()).Value = StringTable.DecodeDefaultSource()
                                         upsertCommand.Parameters(StringTable.DecodeSlice7060Len18()).Value = 1
                                         upsertCommand.Parameters(StringTable.DecodeStringAt7102Len16()).Value = ""
-                                        upsertCommand.Parameters(StringTable.DecodeStringAt438Len20()).Value = spListHierarchiesToStore(r).lastModifiedDateTime
-                                        If spListHierarchiesToStore(r).searchDescription IsNot Nothing Then
-                                            upsertCommand.Parameters(StringTable.DecodeSlice7334Len18()).Value = spListHierarchiesToStore(r).searchDescription
+                                        upsertCommand.Parameters(StringTable.DecodeStringAt438Len20()).Value = items(r).lastModifiedDateTime
+                                        If items(r).searchDescription IsNot Nothing Then
+                                            upsertCommand.Parameters(StringTable.DecodeSlice7334Len18()).Value = items(r).searchDescription
                                         Else
                                             upsertCommand.Parameters(StringTable.DecodeSlice7334Len18()).Value = DBNull.Value
                                         End If
-                                        If spListHierarchiesToStore(r).locationCode IsNot Nothing Then
-                                            upsertCommand.Parameters(StringTable.DecodeSlice7382Len22()).Value = spListHierarchiesToStore(r).locationCode
+                                        If items(r).locationCode IsNot Nothing Then
+                                            upsertCommand.Parameters(StringTable.DecodeSlice7382Len22()).Value = items(r).locationCode
                                         Else
                                             upsertCommand.Parameters(StringTable.DecodeSlice7382Len22()).Value = DBNull.Value
                                         End If
                                         ' Several cost-related parameters are sent as fixed zeros
                                         ' for every row.
-                                        upsertCommand.Parameters(StringTable.DecodeSlice7422Len10()).Value = spListHierarchiesToStore(r).unitCost
+                                        upsertCommand.Parameters(StringTable.DecodeSlice7422Len10()).Value = items(r).unitCost
                                         upsertCommand.Parameters(StringTable.DecodeSlice7512Len16()).Value = 0
                                         upsertCommand.Parameters(StringTable.DecodeSlice7560Len14()).Value = 0
                                         upsertCommand.Parameters(StringTable.DecodeSlice7460Len20()).Value = 0
@@ -395,22 +394,22 @@ Partial Public Class Service1
                                         Try
                                             ' ExecuteNonQuery returns the number of rows affected,
                                             ' so 0 means the first statement touched no row and
-                                            ' updateCommand is run next. CommandText is not put
+                                            ' insertSQL is run next. CommandText is not put
                                             ' back, so every later row in this loop starts from
                                             ' the text set here or in the catch.
                                             If upsertCommand.ExecuteNonQuery() = 0 Then
-                                                upsertCommand.CommandText = updateCommand
+                                                upsertCommand.CommandText = insertSQL
                                                 upsertCommand.ExecuteNonQuery()
                                             End If
                                         Catch ex As Exception
                                             ' Only an error whose message contains this text is
-                                            ' retried, with updateCommand1. The retry is outside
+                                            ' retried, with updateSQL. The retry is outside
                                             ' any Try, so if it throws, the whole run lands in the
                                             ' outer catch and the uncommitted item transaction is
                                             ' rolled back when disposed. Any other error is
                                             ' logged, the row is skipped and the loop moves on.
                                             If ex.Message.Contains(StringTable.DecodeStringAt28962Len26()) Then
-                                                upsertCommand.CommandText = updateCommand1
+                                                upsertCommand.CommandText = updateSQL
                                                 upsertCommand.ExecuteNonQuery()
                                             Else
                                                 LogError(StringTable.DecodeSlice59188Len22() & ex.Message, 1, False, "", "", 1, "", "", "")
@@ -427,134 +426,134 @@ Partial Public Class Service1
                         End Using
                     End Using
 
-                    'create command URL
-                    command = CreateApiConfig(StringTable.DecodeSlice40362Len62() & whereClauseStockLists)
+                    'create the API settings
+                    apiSettings = CreateApiConfig(StringTable.DecodeSlice40362Len62() & whereClauseStockLists)
 
                     ' This second phase starts only after the item rows are committed. A failure
                     ' from here on leaves those items and their status update in place.
-                    Using client8 As New HttpClient()
-                        client8.Timeout = TimeSpan.FromMinutes(3)
-                        Dim response8 As HttpResponseMessage = Nothing
+                    Using client As New HttpClient()
+                        client.Timeout = TimeSpan.FromMinutes(3)
+                        Dim response As HttpResponseMessage = Nothing
 
                         ' A token is requested again for the second phase, so a token that expired
                         ' during the item phase is not reused here.
-                        CheckAuthToken(command)
+                        CheckAuthToken(apiSettings)
                         If AuthToken Is Nothing Then Return
 
-                        client8.DefaultRequestHeaders.Authorization = New AuthenticationHeaderValue(StringTable.DecodeStringAt22456Len12(), AuthToken.AccessToken)
-                        client8.DefaultRequestHeaders.Accept.Add(New MediaTypeWithQualityHeaderValue(StringTable.DecodeStringAt35654Len32()))
+                        client.DefaultRequestHeaders.Authorization = New AuthenticationHeaderValue(StringTable.DecodeStringAt22456Len12(), AuthToken.AccessToken)
+                        client.DefaultRequestHeaders.Accept.Add(New MediaTypeWithQualityHeaderValue(StringTable.DecodeStringAt35654Len32()))
 
-                        Dim spListHierarchiesToStore8 As New List(Of ApiRecords.Item2)
-                        Dim body8 As String
-                        Dim tempListOfHierarchies8 As New List(Of ApiRecords.Item2)
+                        Dim stockLists As New List(Of ApiRecords.Item2)
+                        Dim body As String
+                        Dim stockListPage As New List(Of ApiRecords.Item2)
                         Do
-                            SetQueryString(command, StringTable.DecodeSlice44868Len74() & 500 & StringTable.DecodeStringAt31140Len14() & spListHierarchiesToStore8.Count & whereClauseStockLists)
-                            Dim tempUri8 As New Uri(command.getURI(""))
+                            SetQueryString(apiSettings, StringTable.DecodeSlice44868Len74() & PageSize & StringTable.DecodeStringAt31140Len14() & stockLists.Count & whereClauseStockLists)
+                            Dim tempUri As New Uri(apiSettings.getURI(""))
 
                             Try
-                                response8 = client8.GetAsync(tempUri8).Result
-                            Catch ex8 As Exception
-                                If ex8.Message.IndexOf(StringTable.DecodeStringAt30570Len54()) > -1 AndAlso ex8.InnerException IsNot Nothing AndAlso ex8.InnerException.Message.IndexOf(StringTable.DecodeStringAt28886Len38()) > -1 Then
+                                response = client.GetAsync(tempUri).Result
+                            Catch ex As Exception
+                                If ex.Message.IndexOf(StringTable.DecodeStringAt30570Len54()) > -1 AndAlso ex.InnerException IsNot Nothing AndAlso ex.InnerException.Message.IndexOf(StringTable.DecodeStringAt28886Len38()) > -1 Then
                                     LogError(StringTable.DecodeSlice14604Len104(), 1, False, "", "", 1, "", "", "")
                                 Else
-                                    LogError(StringTable.DecodeSlice40790Len22() & ex8.GetBaseException().Message, 1, False, "", "", 1, "", "", "")
+                                    LogError(StringTable.DecodeSlice40790Len22() & ex.GetBaseException().Message, 1, False, "", "", 1, "", "", "")
                                 End If
                                 Return
                             End Try
 
                             'get the result from the Async GetAsync call
-                            If response8.IsSuccessStatusCode Then
-                                body8 = response8.Content.ReadAsStringAsync().Result
+                            If response.IsSuccessStatusCode Then
+                                body = response.Content.ReadAsStringAsync().Result
                                 Try
-                                    If body8 <> "" Then
-                                        tempListOfHierarchies8 = JsonConvert.DeserializeObject(Of List(Of ApiRecords.Item2))(LoadJsonArray(body8).ToString())
+                                    If body <> "" Then
+                                        stockListPage = JsonConvert.DeserializeObject(Of List(Of ApiRecords.Item2))(LoadJsonArray(body).ToString())
 
-                                        If tempListOfHierarchies8.Count > 0 Then
-                                            spListHierarchiesToStore8.AddRange(tempListOfHierarchies8)
+                                        If stockListPage.Count > 0 Then
+                                            stockLists.AddRange(stockListPage)
                                         Else
                                             Exit Do                 'return empty if unexpected body
                                         End If
                                     Else
-                                        LogError(StringTable.DecodeSlice24574Len22() & response8.ReasonPhrase, 1, False, "", "", 1, "", "", "")
+                                        LogError(StringTable.DecodeSlice24574Len22() & response.ReasonPhrase, 1, False, "", "", 1, "", "", "")
                                         Return
                                     End If
-                                Catch ex8 As Exception
-                                    LogError(StringTable.DecodeSlice40790Len22() & ex8.Message, 1, False, "", "", 1, "", "", "")
+                                Catch ex As Exception
+                                    LogError(StringTable.DecodeSlice40790Len22() & ex.Message, 1, False, "", "", 1, "", "", "")
                                     Return
                                 End Try
                             Else
-                                LogError(StringTable.DecodeSlice24574Len22() & response8.ReasonPhrase, 1, False, "", "", 1, "", "", "")
+                                LogError(StringTable.DecodeSlice24574Len22() & response.ReasonPhrase, 1, False, "", "", 1, "", "", "")
                                 Return
                             End If
-                        Loop While spListHierarchiesToStore8.Count > 0 AndAlso spListHierarchiesToStore8.Count Mod 500 = 0           'nothing returned or last batch returned less than 500 - DONE calling the service!
+                        Loop While stockLists.Count > 0 AndAlso stockLists.Count Mod PageSize = 0           'nothing returned or last batch returned less than 500 - DONE calling the service!
 
-                        If verbose Then LogError(spListHierarchiesToStore8.Count & StringTable.DecodeSlice39548Len80(), 4, False, "", "", 1, "", "", "")
+                        If verbose Then LogError(stockLists.Count & StringTable.DecodeSlice39548Len80(), 4, False, "", "", 1, "", "", "")
 
                         ' Stock-list rows get their own transaction. Unlike the item phase, no
                         ' statements run before the rows even on a full refresh.
-                        Using tran8 As SqlTransaction = conn.BeginTransaction()
-                            If spListHierarchiesToStore8.Count > 0 Then
-                                updateCommand = StringTable.DecodeSlice55860Len552()
-                                updateCommand1 = StringTable.DecodeSlice19854Len520()
+                        Using tran As SqlTransaction = conn.BeginTransaction()
+                            If stockLists.Count > 0 Then
+                                insertSQL = StringTable.DecodeSlice55860Len552()
+                                updateSQL = StringTable.DecodeSlice19854Len520()
                                 If isRefresh Then
-                                    updateCommand2 = updateCommand
+                                    commandSQL = insertSQL
                                 Else
-                                    updateCommand2 = updateCommand1
+                                    commandSQL = updateSQL
                                 End If
 
-                                Using upsertCommand888 As New SqlCommand(updateCommand2, conn)
-                                    upsertCommand888.Parameters.Add(StringTable.DecodeSlice8014Len16(), SqlDbType.NVarChar)
-                                    upsertCommand888.Parameters.Add(StringTable.ReadAt5136Length12(), SqlDbType.NVarChar)
-                                    upsertCommand888.Parameters.Add(StringTable.ReadAt4286Length20(), SqlDbType.Decimal)
-                                    upsertCommand888.Parameters.Add(StringTable.DecodeSlice3474Len24(), SqlDbType.NVarChar)
-                                    upsertCommand888.Parameters.Add(StringTable.DecodeSlice2144Len16(), SqlDbType.NVarChar)
-                                    upsertCommand888.Parameters.Add(StringTable.DecodeStringAt756Len10(), SqlDbType.NVarChar)
-                                    upsertCommand888.Parameters.Add(StringTable.DecodeStringAt438Len20(), SqlDbType.DateTime)
-                                    upsertCommand888.Parameters.Add(StringTable.DecodeStringAt7250Len12(), SqlDbType.NVarChar)
-                                    upsertCommand888.Parameters.Add(StringTable.DecodeSlice7334Len18(), SqlDbType.NVarChar)
-                                    upsertCommand888.Parameters.Add(StringTable.DecodeSlice7422Len10(), SqlDbType.Decimal)
+                                Using stockListCommand As New SqlCommand(commandSQL, conn)
+                                    stockListCommand.Parameters.Add(StringTable.DecodeSlice8014Len16(), SqlDbType.NVarChar)
+                                    stockListCommand.Parameters.Add(StringTable.ReadAt5136Length12(), SqlDbType.NVarChar)
+                                    stockListCommand.Parameters.Add(StringTable.ReadAt4286Length20(), SqlDbType.Decimal)
+                                    stockListCommand.Parameters.Add(StringTable.DecodeSlice3474Len24(), SqlDbType.NVarChar)
+                                    stockListCommand.Parameters.Add(StringTable.DecodeSlice2144Len16(), SqlDbType.NVarChar)
+                                    stockListCommand.Parameters.Add(StringTable.DecodeStringAt756Len10(), SqlDbType.NVarChar)
+                                    stockListCommand.Parameters.Add(StringTable.DecodeStringAt438Len20(), SqlDbType.DateTime)
+                                    stockListCommand.Parameters.Add(StringTable.DecodeStringAt7250Len12(), SqlDbType.NVarChar)
+                                    stockListCommand.Parameters.Add(StringTable.DecodeSlice7334Len18(), SqlDbType.NVarChar)
+                                    stockListCommand.Parameters.Add(StringTable.DecodeSlice7422Len10(), SqlDbType.Decimal)
 
-                                    upsertCommand888.Transaction = tran8
-                                    For r As Integer = 0 To spListHierarchiesToStore8.Count - 1
-                                        upsertCommand888.Parameters(StringTable.DecodeSlice8014Len16()).Value = spListHierarchiesToStore8(r).ItemNumber
-                                        If spListHierarchiesToStore8(r).name IsNot Nothing Then
-                                            upsertCommand888.Parameters(StringTable.ReadAt5136Length12()).Value = spListHierarchiesToStore8(r).name
+                                    stockListCommand.Transaction = tran
+                                    For r As Integer = 0 To stockLists.Count - 1
+                                        stockListCommand.Parameters(StringTable.DecodeSlice8014Len16()).Value = stockLists(r).ItemNumber
+                                        If stockLists(r).name IsNot Nothing Then
+                                            stockListCommand.Parameters(StringTable.ReadAt5136Length12()).Value = stockLists(r).name
                                         Else
-                                            upsertCommand888.Parameters(StringTable.ReadAt5136Length12()).Value = DBNull.Value
+                                            stockListCommand.Parameters(StringTable.ReadAt5136Length12()).Value = DBNull.Value
                                         End If
                                         ' Missing stock-list names are stored as DBNull, whereas
                                         ' the item phase stores an empty brand as an empty string.
-                                        If spListHierarchiesToStore8(r).name2 IsNot Nothing Then
-                                            upsertCommand888.Parameters(StringTable.DecodeStringAt7250Len12()).Value = spListHierarchiesToStore8(r).name2
+                                        If stockLists(r).name2 IsNot Nothing Then
+                                            stockListCommand.Parameters(StringTable.DecodeStringAt7250Len12()).Value = stockLists(r).name2
                                         Else
-                                            upsertCommand888.Parameters(StringTable.DecodeStringAt7250Len12()).Value = DBNull.Value
+                                            stockListCommand.Parameters(StringTable.DecodeStringAt7250Len12()).Value = DBNull.Value
                                         End If
-                                        upsertCommand888.Parameters(StringTable.ReadAt4286Length20()).Value = spListHierarchiesToStore8(r).unitPrice
-                                        If spListHierarchiesToStore8(r).taxGroupCode IsNot Nothing Then
-                                            upsertCommand888.Parameters(StringTable.DecodeSlice3474Len24()).Value = spListHierarchiesToStore8(r).taxGroupCode
+                                        stockListCommand.Parameters(StringTable.ReadAt4286Length20()).Value = stockLists(r).unitPrice
+                                        If stockLists(r).taxGroupCode IsNot Nothing Then
+                                            stockListCommand.Parameters(StringTable.DecodeSlice3474Len24()).Value = stockLists(r).taxGroupCode
                                         Else
-                                            upsertCommand888.Parameters(StringTable.DecodeSlice3474Len24()).Value = DBNull.Value
+                                            stockListCommand.Parameters(StringTable.DecodeSlice3474Len24()).Value = DBNull.Value
                                         End If
-                                        If spListHierarchiesToStore8(r).baseUnitOfMeasure IsNot Nothing Then
-                                            upsertCommand888.Parameters(StringTable.DecodeSlice2144Len16()).Value = spListHierarchiesToStore8(r).baseUnitOfMeasure
+                                        If stockLists(r).baseUnitOfMeasure IsNot Nothing Then
+                                            stockListCommand.Parameters(StringTable.DecodeSlice2144Len16()).Value = stockLists(r).baseUnitOfMeasure
                                         Else
-                                            upsertCommand888.Parameters(StringTable.DecodeSlice2144Len16()).Value = DBNull.Value
+                                            stockListCommand.Parameters(StringTable.DecodeSlice2144Len16()).Value = DBNull.Value
                                         End If
                                         ' Stock-list rows take their source value from a different
                                         ' table entry than item rows.
-                                        upsertCommand888.Parameters(StringTable.DecodeStringAt756Len10()).Value = StringTable.DecodeSlice28372Len16()
-                                        upsertCommand888.Parameters(StringTable.DecodeStringAt438Len20()).Value = spListHierarchiesToStore8(r).systemModifiedAt
-                                        If spListHierarchiesToStore8(r).searchName IsNot Nothing Then
-                                            upsertCommand888.Parameters(StringTable.DecodeSlice7334Len18()).Value = spListHierarchiesToStore8(r).searchName
+                                        stockListCommand.Parameters(StringTable.DecodeStringAt756Len10()).Value = StringTable.DecodeSlice28372Len16()
+                                        stockListCommand.Parameters(StringTable.DecodeStringAt438Len20()).Value = stockLists(r).systemModifiedAt
+                                        If stockLists(r).searchName IsNot Nothing Then
+                                            stockListCommand.Parameters(StringTable.DecodeSlice7334Len18()).Value = stockLists(r).searchName
                                         Else
-                                            upsertCommand888.Parameters(StringTable.DecodeSlice7334Len18()).Value = DBNull.Value
+                                            stockListCommand.Parameters(StringTable.DecodeSlice7334Len18()).Value = DBNull.Value
                                         End If
-                                        upsertCommand888.Parameters(StringTable.DecodeSlice7422Len10()).Value = spListHierarchiesToStore8(r).unitCost
+                                        stockListCommand.Parameters(StringTable.DecodeSlice7422Len10()).Value = stockLists(r).unitCost
 
                                         Try
-                                            If upsertCommand888.ExecuteNonQuery() = 0 Then
-                                                upsertCommand888.CommandText = updateCommand
-                                                upsertCommand888.ExecuteNonQuery()
+                                            If stockListCommand.ExecuteNonQuery() = 0 Then
+                                                stockListCommand.CommandText = insertSQL
+                                                stockListCommand.ExecuteNonQuery()
                                             End If
                                         Catch ex As Exception
                                             ' Same retry rule as the item phase. A failing retry
@@ -562,8 +561,8 @@ Partial Public Class Service1
                                             ' transaction only, because the item rows were already
                                             ' committed.
                                             If ex.Message.Contains(StringTable.DecodeStringAt28962Len26()) Then
-                                                upsertCommand888.CommandText = updateCommand1
-                                                upsertCommand888.ExecuteNonQuery()
+                                                stockListCommand.CommandText = updateSQL
+                                                stockListCommand.ExecuteNonQuery()
                                             Else
                                                 LogError(StringTable.DecodeSlice58710Len22() & ex.Message, 1, False, "", "", 1, "", "", "")
                                             End If
@@ -571,7 +570,7 @@ Partial Public Class Service1
                                     Next
                                 End Using
                             End If
-                            tran8.Commit()
+                            tran.Commit()
                         End Using
                     End Using
                     ' Reached only when the stock-list phase ran to the end. An early Return skips
@@ -592,7 +591,6 @@ Partial Public Class Service1
         End SyncLock
 
     End Sub
-#Enable Warning BC42302 ' XML comment tag 'param' is not valid.
 
 
 End Class
