@@ -22,9 +22,9 @@ Partial Public Class Service1
             Dim lastSyncdFilter As String = ""
             Try
 
-                Dim sourceTable As String
-                Dim destinationTable As String
-                Dim command As String
+                Dim insertSQL As String
+                Dim updateSQL As String
+                Dim commandSQL As String
 
                 Dim connection As SqlConnection = Utils.ConnectDB()
 
@@ -44,12 +44,12 @@ Partial Public Class Service1
                     End If
 
                     ' A non-empty filter always takes the full-reload branch above, so
-                    ' lastSyncdFilter is still empty here and the SUSPENDED_FILTER prefix is the
+                    ' lastSyncdFilter is still empty here and the FILTER_START prefix is the
                     ' one appended.
                     If filter <> "" Then
                         lastSyncdFilter = lastSyncdFilter & IIf(lastSyncdFilter <> "",
-                                 ONHOLD_FILTER & filter,
-                                 SUSPENDED_FILTER & filter)
+                                 FILTER_AND & filter,
+                                 FILTER_START & filter)
                     End If
 
                     Try
@@ -84,7 +84,7 @@ Partial Public Class Service1
                             ' and 1000 and stops at 1120. An exact 1000 needs a fourth request,
                             ' and its empty list ends the loop.
                             Do
-                                Utils.SetQueryString(apiSettings, CHECKING_TAX & PageSize & OFFSET_KEY & taxDetails.Count & lastSyncdFilter)
+                                Utils.SetQueryString(apiSettings, TOP_KEY & PageSize & OFFSET_KEY & taxDetails.Count & lastSyncdFilter)
                                 FinalURL = New Uri(apiSettings.getURI(""))
                                 Try
                                     ' The call blocks on the result, so a failure arrives wrapped,
@@ -145,7 +145,7 @@ Partial Public Class Service1
 
                                 If deleteBeforeInsert Then
 
-                                    Using command1 As SqlCommand = New SqlCommand(DELETE_CONSIGNMENTS_SQL, connection)
+                                    Using command1 As SqlCommand = New SqlCommand(DELETE_TAX_CODES_SQL, connection)
                                         command1.Transaction = transaction
                                         command1.ExecuteNonQuery()
                                     End Using
@@ -153,7 +153,7 @@ Partial Public Class Service1
                                     ' A failure of this second delete is swallowed, and the reload
                                     ' continues with the first delete still in place.
                                     Try
-                                        Using command2 As SqlCommand = New SqlCommand(DELETE_ROUTES_SQL, connection)
+                                        Using command2 As SqlCommand = New SqlCommand(TRUNCATE_TAX_CODES_SQL, connection)
                                             command2.Transaction = transaction
                                             command2.ExecuteNonQuery()
                                         End Using
@@ -164,25 +164,25 @@ Partial Public Class Service1
 
                                 If taxDetails.Count > 0 Then
 
-                                    sourceTable = TAX_CODES_STAGE_TABLE
-                                    destinationTable = TAX_CODES_TABLE
+                                    insertSQL = INSERT_TAX_CODE_SQL
+                                    updateSQL = UPDATE_TAX_CODE_SQL
 
-                                    ' A full reload starts each record with the sourceTable
+                                    ' A full reload starts each record with the insertSQL
                                     ' command, because the tables were just emptied. An
-                                    ' incremental run starts with the destinationTable command.
+                                    ' incremental run starts with the updateSQL command.
                                     If deleteBeforeInsert Then
-                                        command = sourceTable
+                                        commandSQL = insertSQL
                                     Else
-                                        command = destinationTable
+                                        commandSQL = updateSQL
                                     End If
 
-                                    Using command3 As SqlCommand = New SqlCommand(command, connection)
+                                    Using command3 As SqlCommand = New SqlCommand(commandSQL, connection)
                                         ' Parameters are created once and only their values change
                                         ' per record.
                                         command3.Parameters.Add(ID_KEY, SqlDbType.NVarChar)
                                         command3.Parameters.Add(DESCRIPTION_KEY, SqlDbType.NVarChar)
                                         command3.Parameters.Add(RATE_KEY, SqlDbType.Decimal)
-                                        command3.Parameters.Add(STATE_STATUS, SqlDbType.NVarChar)
+                                        command3.Parameters.Add(STATUS_KEY, SqlDbType.NVarChar)
                                         command3.Parameters.Add(LAST_SYNCD_KEY, SqlDbType.DateTime)
                                         command3.Transaction = transaction
 
@@ -199,19 +199,19 @@ Partial Public Class Service1
                                             ' A Nothing value would leave the parameter unsent, so
                                             ' a missing status is passed as DBNull.
                                             If taxDetails(i).taxType IsNot Nothing Then
-                                                command3.Parameters(STATE_STATUS).Value = taxDetails(i).taxType
+                                                command3.Parameters(STATUS_KEY).Value = taxDetails(i).taxType
                                             Else
-                                                command3.Parameters(STATE_STATUS).Value = DBNull.Value
+                                                command3.Parameters(STATUS_KEY).Value = DBNull.Value
                                             End If
 
                                             Try
-                                                ' Zero affected rows falls back to the sourceTable
+                                                ' Zero affected rows falls back to the insertSQL
                                                 ' command. A RECORD_ALREADY_EXISTS_KEY error falls
-                                                ' back to the destinationTable command. CommandText
+                                                ' back to the updateSQL command. CommandText
                                                 ' is not reset, so the following records start with
                                                 ' whichever command ran last.
                                                 If command3.ExecuteNonQuery() = 0 Then
-                                                    command3.CommandText = sourceTable
+                                                    command3.CommandText = insertSQL
                                                     command3.ExecuteNonQuery()
                                                 End If
                                             Catch ex5 As Exception
@@ -220,7 +220,7 @@ Partial Public Class Service1
                                                 ' itself escapes to the outer handler and rolls back
                                                 ' the whole run.
                                                 If ex5.Message.Contains(RECORD_ALREADY_EXISTS_KEY) Then
-                                                    command3.CommandText = destinationTable
+                                                    command3.CommandText = updateSQL
                                                     command3.ExecuteNonQuery()
                                                 Else
                                                     Utils.LogError(ERROR_INSERTING_RECORD_KEY & ex5.Message, 1, False, "", "", 1, "", "", "")
@@ -262,7 +262,7 @@ Partial Public Class Service1
             Catch ex As Exception
                 ' Catches errors that happen outside the inner Try, such as a failure in
                 ' GetConnection.
-                Utils.LogError(TAX_CODES_LAST_SYNCD_KEY & ex.Message, 1, False, "", "", 1, "", "", "")
+                Utils.LogError(ERROR_TAX_CODES_KEY & ex.Message, 1, False, "", "", 1, "", "", "")
             End Try
 
         End SyncLock
@@ -283,9 +283,9 @@ Partial Public Class Service1
             Dim lastSyncdFilter As String = ""
             Try
 
-                Dim sourceTable As String
-                Dim destinationTable As String
-                Dim command As String
+                Dim insertSQL As String
+                Dim updateSQL As String
+                Dim commandSQL As String
 
                 Dim connection As SqlConnection = Utils.ConnectDB()
 
@@ -307,10 +307,10 @@ Partial Public Class Service1
 
                     If filter <> "" Then
                         ' lastSyncdFilter is always empty when a filter is present, so
-                        ' SUSPENDED_FILTER is the prefix used.
+                        ' FILTER_START is the prefix used.
                         lastSyncdFilter = lastSyncdFilter & IIf(lastSyncdFilter <> "",
-                                 ONHOLD_FILTER & filter,
-                                 SUSPENDED_FILTER & filter)
+                                 FILTER_AND & filter,
+                                 FILTER_START & filter)
                     End If
                     Try
 
@@ -337,7 +337,7 @@ Partial Public Class Service1
                                 ' The offset is the count collected so far. Paging stops at the
                                 ' first page that leaves the total short of a multiple of
                                 ' PageSize, or at an empty page.
-                                Utils.SetQueryString(apiSettings, CHECKING_SALES_REPS & PageSize & OFFSET_KEY & salesReps.Count & lastSyncdFilter)
+                                Utils.SetQueryString(apiSettings, TOP_KEY & PageSize & OFFSET_KEY & salesReps.Count & lastSyncdFilter)
                                 FinalURL = New Uri(apiSettings.getURI(""))
                                 Try
                                     response = (client.GetAsync(FinalURL)).Result
@@ -409,16 +409,16 @@ Partial Public Class Service1
 
                                 If salesReps.Count > 0 Then
 
-                                    sourceTable = USERS_STAGE_TABLE
-                                    destinationTable = USERS_TABLE
+                                    insertSQL = INSERT_SALES_REP_SQL
+                                    updateSQL = UPDATE_SALES_REP_SQL
 
                                     If deleteBeforeInsert Then
-                                        command = sourceTable
+                                        commandSQL = insertSQL
                                     Else
-                                        command = destinationTable
+                                        commandSQL = updateSQL
                                     End If
 
-                                    Using command3 As SqlCommand = New SqlCommand(command, connection)
+                                    Using command3 As SqlCommand = New SqlCommand(commandSQL, connection)
                                         command3.Parameters.Add(SYSTEM_USER_ID_KEY, SqlDbType.NVarChar)
                                         command3.Parameters.Add(EMAIL_KEY, SqlDbType.NVarChar)
                                         command3.Parameters.Add(StringTable.DecodeStringAt438Len20(), SqlDbType.DateTime)
@@ -440,14 +440,14 @@ Partial Public Class Service1
                                                 ' Same fallback as tax codes. The switched
                                                 ' CommandText carries over to the following records.
                                                 If command3.ExecuteNonQuery() = 0 Then
-                                                    command3.CommandText = sourceTable
+                                                    command3.CommandText = insertSQL
                                                     command3.ExecuteNonQuery()
                                                 End If
                                             Catch ex5 As Exception
                                                 ' An exception from the fallback command escapes to
                                                 ' the outer handler, and the transaction rolls back.
                                                 If ex5.Message.Contains(RECORD_ALREADY_EXISTS_KEY) Then
-                                                    command3.CommandText = destinationTable
+                                                    command3.CommandText = updateSQL
                                                     command3.ExecuteNonQuery()
                                                 Else
                                                     Utils.LogError(ERROR_INSERTING_USER_KEY & ex5.Message, 1, False, "", "", 1, "", "", "")
@@ -489,7 +489,7 @@ Partial Public Class Service1
 
                 End If
             Catch ex As Exception
-                Utils.LogError(ERROR_GETTING_SYNCD_METADATA_FOR_USERS_KEY & ex.Message, 1, False, "", "", 1, "", "", "")
+                Utils.LogError(ERROR_SALES_REPS_KEY & ex.Message, 1, False, "", "", 1, "", "", "")
             End Try
 
         End SyncLock
