@@ -15,7 +15,7 @@ Partial Public Class Service1
     Public Sub RefreshItemExpQty(lastSyncd As Date?, filter As String)
         ' Runs that share this lock key execute one at a time. The two refresh methods use
         ' different keys.
-        SyncLock LockManager.GetLock(CStr(StringTable.DecodeStringAt41950Len34()))
+        SyncLock LockManager.GetLock(StringTable.DecodeStringAt41950Len34())
             Dim itemExpQtyReplace As Boolean = False
             Dim itemExpQtyFilter As String = ""
             Try
@@ -25,7 +25,7 @@ Partial Public Class Service1
                 Dim itemExpQtyConn As SqlConnection = Utils.ConnectDB()
 
                 If itemExpQtyConn Is Nothing Then
-                    Utils.LogError(CStr(StringTable.DecodeStringAt46684Len66()), EventLogEntryType.Error, False, "", "", 1, "", "", "")
+                    Utils.LogError(StringTable.DecodeStringAt46684Len66(), EventLogEntryType.Error, False, "", "", 1, "", "", "")
                     Exit Sub
                 End If
 
@@ -34,20 +34,20 @@ Partial Public Class Service1
                 If lastSyncd Is Nothing OrElse IsDBNull(lastSyncd) OrElse filter <> "" Then
                     itemExpQtyReplace = True
                     If Utils.verbose Then
-                        Utils.LogError(CStr(StringTable.DecodeStringAt5520Len90()), EventLogEntryType.Information, False, "", "", 1, "", "", "")
+                        Utils.LogError(StringTable.DecodeStringAt5520Len90(), EventLogEntryType.Information, False, "", "", 1, "", "", "")
                     End If
                 Else
-                    itemExpQtyFilter = CStr(StringTable.DecodeStringAt42552Len66()) & Utils.FormatDate(lastSyncd, True, False, True)
+                    itemExpQtyFilter = StringTable.DecodeStringAt42552Len66() & Utils.FormatDate(lastSyncd, True, False, True)
                 End If
 
                 ' Two different prefixes are used here. One joins the caller's filter to an
                 ' existing date clause; the other is used when the filter is the only clause.
                 If filter <> "" Then
-                    itemExpQtyFilter = itemExpQtyFilter & IIf(itemExpQtyFilter <> "", CStr(StringTable.DecodeStringAt5230Len10()) & filter, CStr(StringTable.DecodeStringAt2192Len18()) & filter)
+                    itemExpQtyFilter = itemExpQtyFilter & IIf(itemExpQtyFilter <> "", StringTable.DecodeStringAt5230Len10() & filter, StringTable.DecodeStringAt2192Len18() & filter)
                 End If
 
                 Try
-                    Dim itemExpQtyApiConfig As ApiRecords.ApiConnectionSettings = Utils.CreateApiConfig(CStr(StringTable.DecodeStringAt34206Len140()) & itemExpQtyFilter)
+                    Dim itemExpQtyApiConfig As ApiRecords.ApiConnectionSettings = Utils.CreateApiConfig(StringTable.DecodeStringAt34206Len140() & itemExpQtyFilter)
                     Using itemExpQtyHttpClient As New Net.Http.HttpClient()
 
                         ' The timeout applies to each page request on its own, not to the whole
@@ -60,8 +60,8 @@ Partial Public Class Service1
                         ' If no token is available, the run ends before any request is sent or
                         ' data is changed.
                         If AuthToken Is Nothing Then Exit Sub
-                        itemExpQtyHttpClient.DefaultRequestHeaders.Authorization = New AuthenticationHeaderValue(CStr(StringTable.DecodeStringAt22456Len12()), AuthToken.AccessToken)
-                        itemExpQtyHttpClient.DefaultRequestHeaders.Accept.Add(New MediaTypeWithQualityHeaderValue(CStr(StringTable.DecodeStringAt35654Len32())))
+                        itemExpQtyHttpClient.DefaultRequestHeaders.Authorization = New AuthenticationHeaderValue(StringTable.DecodeStringAt22456Len12(), AuthToken.AccessToken)
+                        itemExpQtyHttpClient.DefaultRequestHeaders.Accept.Add(New MediaTypeWithQualityHeaderValue(StringTable.DecodeStringAt35654Len32()))
                         Dim apiURI As Uri
                         Dim itemExpQtys As New List(Of ApiRecords.PurchaseInvoice)
                         Dim itemExpQtyResponseMsg As String
@@ -71,18 +71,18 @@ Partial Public Class Service1
                             ' request asks for the page right after the rows already held.
                             ' PageSize is used both here and in the loop's end test, so the two
                             ' always agree.
-                            Utils.SetQueryString(itemExpQtyApiConfig, CStr(StringTable.DecodeStringAt34206Len152()) & CStr(PageSize) & CStr(StringTable.DecodeStringAt31140Len14()) & CStr(itemExpQtys.Count) & itemExpQtyFilter)
+                            Utils.SetQueryString(itemExpQtyApiConfig, StringTable.DecodeStringAt34206Len152() & PageSize & StringTable.DecodeStringAt31140Len14() & itemExpQtys.Count & itemExpQtyFilter)
                             apiURI = New Uri(itemExpQtyApiConfig.getURI(""))
 
                             Try
                                 itemExpQtyResponseMessage = itemExpQtyHttpClient.GetAsync(apiURI).Result
                             Catch ex_ItemExpQty As Exception
-                                If ex_ItemExpQty.Message.IndexOf(CStr(StringTable.DecodeStringAt30570Len54())) > -1 AndAlso
+                                If ex_ItemExpQty.Message.IndexOf(StringTable.DecodeStringAt30570Len54()) > -1 AndAlso
                                             ex_ItemExpQty.InnerException IsNot Nothing AndAlso
-                                            ex_ItemExpQty.InnerException.Message.IndexOf(CStr(StringTable.DecodeStringAt28886Len38())) > -1 Then
-                                    Utils.LogError(CStr(StringTable.DecodeStringAt30646Len120()), EventLogEntryType.Error, False, "", "", 1, "", "", "")
+                                            ex_ItemExpQty.InnerException.Message.IndexOf(StringTable.DecodeStringAt28886Len38()) > -1 Then
+                                    Utils.LogError(StringTable.DecodeStringAt30646Len120(), EventLogEntryType.Error, False, "", "", 1, "", "", "")
                                 Else
-                                    Utils.LogError(CStr(StringTable.DecodeStringAt27098Len24()) & ex_ItemExpQty.GetBaseException().Message, EventLogEntryType.Error, False, "", "", 1, "", "", "")
+                                    Utils.LogError(StringTable.DecodeStringAt27098Len24() & ex_ItemExpQty.GetBaseException().Message, EventLogEntryType.Error, False, "", "", 1, "", "", "")
                                 End If
                                 ' Every request exception ends the run before the database is
                                 ' touched. One particular message pair has a log entry of its own;
@@ -105,24 +105,24 @@ Partial Public Class Service1
                                         End If
 
                                     Else
-                                        Utils.LogError(CStr(StringTable.DecodeStringAt27098Len24()) & itemExpQtyResponseMessage.ReasonPhrase, EventLogEntryType.Error, False, "", "", 1, "", "", "")
+                                        Utils.LogError(StringTable.DecodeStringAt27098Len24() & itemExpQtyResponseMessage.ReasonPhrase, EventLogEntryType.Error, False, "", "", 1, "", "", "")
                                         Exit Sub
                                     End If
                                 Catch ex_ItemExpQty As Exception
-                                    Utils.LogError(CStr(StringTable.DecodeStringAt27098Len24()) & ex_ItemExpQty.Message, EventLogEntryType.Error, False, "", "", 1, "", "", "")
+                                    Utils.LogError(StringTable.DecodeStringAt27098Len24() & ex_ItemExpQty.Message, EventLogEntryType.Error, False, "", "", 1, "", "", "")
                                     Exit Sub
                                 End Try
                             Else
                                 ' A failed status exits before any database work, so an incomplete
                                 ' set of pages is never written and the last-sync time does not
                                 ' move.
-                                Utils.LogError(CStr(StringTable.DecodeStringAt27098Len24()) & itemExpQtyResponseMessage.ReasonPhrase, EventLogEntryType.Error, False, "", "", 1, "", "", "")
+                                Utils.LogError(StringTable.DecodeStringAt27098Len24() & itemExpQtyResponseMessage.ReasonPhrase, EventLogEntryType.Error, False, "", "", 1, "", "", "")
                                 Exit Sub
                             End If
                         Loop While itemExpQtys.Count > 0 AndAlso itemExpQtys.Count Mod PageSize = 0
 
                         If Utils.verbose Then
-                            Utils.LogError(CStr(itemExpQtys.Count) & CStr(StringTable.DecodeStringAt24776Len84()), EventLogEntryType.Information, False, "", "", 1, "", "", "")
+                            Utils.LogError(itemExpQtys.Count & StringTable.DecodeStringAt24776Len84(), EventLogEntryType.Information, False, "", "", 1, "", "", "")
                         End If
 
                         Dim itemExpQtyTrans As SqlTransaction
@@ -134,7 +134,7 @@ Partial Public Class Service1
                         Try
 
                             If itemExpQtyReplace Then
-                                Using itemExpQtyCmdDel As New System.Data.SqlClient.SqlCommand(CStr(StringTable.DecodeStringAt22180Len50()), itemExpQtyConn)
+                                Using itemExpQtyCmdDel As New System.Data.SqlClient.SqlCommand(StringTable.DecodeStringAt22180Len50(), itemExpQtyConn)
                                     itemExpQtyCmdDel.Transaction = itemExpQtyTrans
                                     itemExpQtyCmdDel.ExecuteNonQuery()
                                 End Using
@@ -142,7 +142,7 @@ Partial Public Class Service1
                                 ' Errors from this second delete are swallowed, so they do not
                                 ' stop the replace.
                                 Try
-                                    Using itemExpQtyDefaultCmdDel As New System.Data.SqlClient.SqlCommand(CStr(StringTable.DecodeStringAt21382Len180()), itemExpQtyConn)
+                                    Using itemExpQtyDefaultCmdDel As New System.Data.SqlClient.SqlCommand(StringTable.DecodeStringAt21382Len180(), itemExpQtyConn)
                                         itemExpQtyDefaultCmdDel.Transaction = itemExpQtyTrans
                                         itemExpQtyDefaultCmdDel.ExecuteNonQuery()
                                     End Using
@@ -151,16 +151,16 @@ Partial Public Class Service1
                             End If
 
                             If itemExpQtys.Count > 0 Then
-                                itemExpQtyTSQL = CStr(StringTable.DecodeStringAt12494Len294())
+                                itemExpQtyTSQL = StringTable.DecodeStringAt12494Len294()
 
                                 Using itemExpQtyCmdIns As New System.Data.SqlClient.SqlCommand(itemExpQtyTSQL, itemExpQtyConn)
-                                    itemExpQtyCmdIns.Parameters.Add(CStr(StringTable.DecodeStringAt386Len10()), SqlDbType.NVarChar)
-                                    itemExpQtyCmdIns.Parameters.Add(CStr(StringTable.DecodeStringAt638Len6()), SqlDbType.NVarChar)
-                                    itemExpQtyCmdIns.Parameters.Add(CStr(StringTable.DecodeStringAt2992Len8()), SqlDbType.NVarChar)
-                                    itemExpQtyCmdIns.Parameters.Add(CStr(StringTable.DecodeStringAt660Len10()), SqlDbType.Int)
-                                    itemExpQtyCmdIns.Parameters.Add(CStr(StringTable.DecodeStringAt6026Len8()), SqlDbType.NVarChar)
-                                    itemExpQtyCmdIns.Parameters.Add(CStr(StringTable.DecodeStringAt2040Len14()), SqlDbType.Int)
-                                    itemExpQtyCmdIns.Parameters.Add(CStr(StringTable.DecodeStringAt1146Len22()), SqlDbType.DateTime)
+                                    itemExpQtyCmdIns.Parameters.Add(StringTable.DecodeStringAt386Len10(), SqlDbType.NVarChar)
+                                    itemExpQtyCmdIns.Parameters.Add(StringTable.DecodeStringAt638Len6(), SqlDbType.NVarChar)
+                                    itemExpQtyCmdIns.Parameters.Add(StringTable.DecodeStringAt2992Len8(), SqlDbType.NVarChar)
+                                    itemExpQtyCmdIns.Parameters.Add(StringTable.DecodeStringAt660Len10(), SqlDbType.Int)
+                                    itemExpQtyCmdIns.Parameters.Add(StringTable.DecodeStringAt6026Len8(), SqlDbType.NVarChar)
+                                    itemExpQtyCmdIns.Parameters.Add(StringTable.DecodeStringAt2040Len14(), SqlDbType.Int)
+                                    itemExpQtyCmdIns.Parameters.Add(StringTable.DecodeStringAt1146Len22(), SqlDbType.DateTime)
 
                                     itemExpQtyCmdIns.Transaction = itemExpQtyTrans
 
@@ -169,19 +169,19 @@ Partial Public Class Service1
                                         ' document number is set once and shared by all of that
                                         ' invoice's lines.
                                         If itemExpQtys(TransCount).purchaseInvoiceLinesvel IsNot Nothing Then
-                                            itemExpQtyCmdIns.Parameters(CStr(StringTable.DecodeStringAt2992Len8())).Value = itemExpQtys(TransCount).number
+                                            itemExpQtyCmdIns.Parameters(StringTable.DecodeStringAt2992Len8()).Value = itemExpQtys(TransCount).number
                                             For LineCount = 0 To itemExpQtys(TransCount).purchaseInvoiceLinesvel.Count - 1
-                                                itemExpQtyCmdIns.Parameters(CStr(StringTable.DecodeStringAt638Len6())).Value = itemExpQtys(TransCount).purchaseInvoiceLinesvel(LineCount).unitOfMeasureCode
-                                                itemExpQtyCmdIns.Parameters(CStr(StringTable.DecodeStringAt386Len10())).Value = itemExpQtys(TransCount).purchaseInvoiceLinesvel(LineCount).lineObjectNumber
-                                                itemExpQtyCmdIns.Parameters(CStr(StringTable.DecodeStringAt660Len10())).Value = itemExpQtys(TransCount).purchaseInvoiceLinesvel(LineCount).sequence
-                                                itemExpQtyCmdIns.Parameters(CStr(StringTable.DecodeStringAt6026Len8())).Value = itemExpQtys(TransCount).purchaseInvoiceLinesvel(LineCount).locationCode
-                                                itemExpQtyCmdIns.Parameters(CStr(StringTable.DecodeStringAt2040Len14())).Value = itemExpQtys(TransCount).purchaseInvoiceLinesvel(LineCount).quantity
+                                                itemExpQtyCmdIns.Parameters(StringTable.DecodeStringAt638Len6()).Value = itemExpQtys(TransCount).purchaseInvoiceLinesvel(LineCount).unitOfMeasureCode
+                                                itemExpQtyCmdIns.Parameters(StringTable.DecodeStringAt386Len10()).Value = itemExpQtys(TransCount).purchaseInvoiceLinesvel(LineCount).lineObjectNumber
+                                                itemExpQtyCmdIns.Parameters(StringTable.DecodeStringAt660Len10()).Value = itemExpQtys(TransCount).purchaseInvoiceLinesvel(LineCount).sequence
+                                                itemExpQtyCmdIns.Parameters(StringTable.DecodeStringAt6026Len8()).Value = itemExpQtys(TransCount).purchaseInvoiceLinesvel(LineCount).locationCode
+                                                itemExpQtyCmdIns.Parameters(StringTable.DecodeStringAt2040Len14()).Value = itemExpQtys(TransCount).purchaseInvoiceLinesvel(LineCount).quantity
                                                 ' A receipt date equal to this fixed date is stored
                                                 ' as a substitute value instead of the date itself.
-                                                If itemExpQtys(TransCount).purchaseInvoiceLinesvel(LineCount).expectedReceiptDate = CDate(CStr(StringTable.DecodeStringAt47778Len16())) Then
-                                                    itemExpQtyCmdIns.Parameters(CStr(StringTable.DecodeStringAt1146Len22())).Value = StringTable.DecodeStringAt38196Len20()
+                                                If itemExpQtys(TransCount).purchaseInvoiceLinesvel(LineCount).expectedReceiptDate = CDate(StringTable.DecodeStringAt47778Len16()) Then
+                                                    itemExpQtyCmdIns.Parameters(StringTable.DecodeStringAt1146Len22()).Value = StringTable.DecodeStringAt38196Len20()
                                                 Else
-                                                    itemExpQtyCmdIns.Parameters(CStr(StringTable.DecodeStringAt1146Len22())).Value = itemExpQtys(TransCount).purchaseInvoiceLinesvel(LineCount).expectedReceiptDate
+                                                    itemExpQtyCmdIns.Parameters(StringTable.DecodeStringAt1146Len22()).Value = itemExpQtys(TransCount).purchaseInvoiceLinesvel(LineCount).expectedReceiptDate
                                                 End If
                                                 ' Each line is inserted on its own, and a failed
                                                 ' insert does not stop the batch. Failures whose
@@ -190,8 +190,8 @@ Partial Public Class Service1
                                                 Try
                                                     itemExpQtyCmdIns.ExecuteNonQuery()
                                                 Catch ex_ItemExpQty As Exception
-                                                    If Not ex_ItemExpQty.Message.Contains(CStr(StringTable.DecodeStringAt28962Len26())) Then
-                                                        Utils.LogError(CStr(StringTable.DecodeStringAt59164Len24()) & ex_ItemExpQty.Message, EventLogEntryType.Error, False, "", "", 1, "", "", "")
+                                                    If Not ex_ItemExpQty.Message.Contains(StringTable.DecodeStringAt28962Len26()) Then
+                                                        Utils.LogError(StringTable.DecodeStringAt59164Len24() & ex_ItemExpQty.Message, EventLogEntryType.Error, False, "", "", 1, "", "", "")
                                                     End If
                                                 End Try
                                             Next
@@ -205,9 +205,9 @@ Partial Public Class Service1
                             ' The last-sync time is only updated after a successful commit. Paths
                             ' that exit early, or that throw before this point, leave it
                             ' unchanged, so the next run fetches the same range again.
-                            RaiseEvent updateDatabaseToShopify(CStr(StringTable.DecodeStringAt5520Len20()), itemExpQtyConn)
+                            RaiseEvent updateDatabaseToShopify(StringTable.DecodeStringAt5520Len20(), itemExpQtyConn)
                             If Utils.verbose Then
-                                Utils.LogError(CStr(StringTable.DecodeStringAt44770Len62()), EventLogEntryType.Information, False, "", "", 1, "", "", "")
+                                Utils.LogError(StringTable.DecodeStringAt44770Len62(), EventLogEntryType.Information, False, "", "", 1, "", "", "")
                             End If
                         Finally
                             If itemExpQtyTrans IsNot Nothing Then itemExpQtyTrans.Dispose()
@@ -215,16 +215,16 @@ Partial Public Class Service1
                     End Using
                     ' This runs again after the client is disposed. It is skipped by every Exit
                     ' Sub and by any exception raised inside the Using block.
-                    RaiseEvent updateDatabaseToShopify(CStr(StringTable.DecodeStringAt5520Len20()), itemExpQtyConn)
+                    RaiseEvent updateDatabaseToShopify(StringTable.DecodeStringAt5520Len20(), itemExpQtyConn)
                 Catch ex_ItemExpQty As Exception
-                    Utils.LogError(CStr(StringTable.DecodeStringAt56830Len24()) & ex_ItemExpQty.Message, EventLogEntryType.Error, False, "", "", 1, "", "", "")
+                    Utils.LogError(StringTable.DecodeStringAt56830Len24() & ex_ItemExpQty.Message, EventLogEntryType.Error, False, "", "", 1, "", "", "")
                 Finally
                     itemExpQtyConn.Close()
                 End Try
 
 
             Catch ex As Exception
-                Utils.LogError(CStr(StringTable.DecodeStringAt57666Len24()) & ex.Message, EventLogEntryType.Error, False, "", "", 1, "", "", "")
+                Utils.LogError(StringTable.DecodeStringAt57666Len24() & ex.Message, EventLogEntryType.Error, False, "", "", 1, "", "", "")
             End Try
         End SyncLock
     End Sub
@@ -235,7 +235,7 @@ Partial Public Class Service1
     ''' update or an insert.
     ''' </summary>
     Public Sub RefreshItemVariants(lastSyncd As Date?, filter As String)
-        SyncLock LockManager.GetLock(CStr(StringTable.DecodeStringAt55304Len38()))
+        SyncLock LockManager.GetLock(StringTable.DecodeStringAt55304Len38())
             Dim itemVariantReplace As Boolean = False
             Dim itemVariantFilter As String = ""
             Try
@@ -245,25 +245,25 @@ Partial Public Class Service1
                 Dim itemVariantConn As SqlConnection = Utils.ConnectDB()
 
                 If itemVariantConn Is Nothing Then
-                    Utils.LogError(CStr(StringTable.DecodeStringAt46684Len66()), EventLogEntryType.Error, False, "", "", 1, "", "", "")
+                    Utils.LogError(StringTable.DecodeStringAt46684Len66(), EventLogEntryType.Error, False, "", "", 1, "", "", "")
                     Exit Sub
                 End If
 
                 If lastSyncd Is Nothing OrElse IsDBNull(lastSyncd) OrElse filter <> "" Then
                     itemVariantReplace = True
                     If Utils.verbose Then
-                        Utils.LogError(CStr(StringTable.DecodeStringAt54680Len92()), EventLogEntryType.Information, False, "", "", 1, "", "", "")
+                        Utils.LogError(StringTable.DecodeStringAt54680Len92(), EventLogEntryType.Information, False, "", "", 1, "", "", "")
                     End If
                 Else
-                    itemVariantFilter = CStr(StringTable.DecodeStringAt15992Len58()) & Utils.FormatDate(lastSyncd, True, False, True)
+                    itemVariantFilter = StringTable.DecodeStringAt15992Len58() & Utils.FormatDate(lastSyncd, True, False, True)
                 End If
 
                 If filter <> "" Then
-                    itemVariantFilter = itemVariantFilter & IIf(itemVariantFilter <> "", CStr(StringTable.DecodeStringAt5230Len10()) & filter, CStr(StringTable.DecodeStringAt2192Len18()) & filter)
+                    itemVariantFilter = itemVariantFilter & IIf(itemVariantFilter <> "", StringTable.DecodeStringAt5230Len10() & filter, StringTable.DecodeStringAt2192Len18() & filter)
                 End If
 
                 Try
-                    Dim itemVariantApiConfig As ApiRecords.ApiConnectionSettings = Utils.CreateApiConfig(CStr(StringTable.DecodeStringAt50536Len68()) & itemVariantFilter)
+                    Dim itemVariantApiConfig As ApiRecords.ApiConnectionSettings = Utils.CreateApiConfig(StringTable.DecodeStringAt50536Len68() & itemVariantFilter)
                     Using itemVariantHttpClient As New Net.Http.HttpClient()
 
                         itemVariantHttpClient.Timeout = TimeSpan.FromMinutes(3)
@@ -272,25 +272,25 @@ Partial Public Class Service1
                         CheckAuthToken(itemVariantApiConfig)
 
                         If AuthToken Is Nothing Then Exit Sub
-                        itemVariantHttpClient.DefaultRequestHeaders.Authorization = New AuthenticationHeaderValue(CStr(StringTable.DecodeStringAt22456Len12()), AuthToken.AccessToken)
-                        itemVariantHttpClient.DefaultRequestHeaders.Accept.Add(New MediaTypeWithQualityHeaderValue(CStr(StringTable.DecodeStringAt35654Len32())))
+                        itemVariantHttpClient.DefaultRequestHeaders.Authorization = New AuthenticationHeaderValue(StringTable.DecodeStringAt22456Len12(), AuthToken.AccessToken)
+                        itemVariantHttpClient.DefaultRequestHeaders.Accept.Add(New MediaTypeWithQualityHeaderValue(StringTable.DecodeStringAt35654Len32()))
                         Dim apiURI As Uri
                         Dim itemVariantCodes As New List(Of ApiRecords.ItemDescription)
                         Dim itemVariantResponseMsg As String
                         Dim itemVariantValueItems As New List(Of ApiRecords.ItemDescription)
                         Do
-                            Utils.SetQueryString(itemVariantApiConfig, CStr(StringTable.DecodeStringAt50536Len80()) & CStr(PageSize) & CStr(StringTable.DecodeStringAt31140Len14()) & CStr(itemVariantCodes.Count) & itemVariantFilter)
+                            Utils.SetQueryString(itemVariantApiConfig, StringTable.DecodeStringAt50536Len80() & PageSize & StringTable.DecodeStringAt31140Len14() & itemVariantCodes.Count & itemVariantFilter)
                             apiURI = New Uri(itemVariantApiConfig.getURI(""))
 
                             Try
                                 itemVariantResponseMessage = itemVariantHttpClient.GetAsync(apiURI).Result
                             Catch ex_ItemVariantCode As Exception
-                                If ex_ItemVariantCode.Message.IndexOf(CStr(StringTable.DecodeStringAt30570Len54())) > -1 AndAlso
+                                If ex_ItemVariantCode.Message.IndexOf(StringTable.DecodeStringAt30570Len54()) > -1 AndAlso
                                             ex_ItemVariantCode.InnerException IsNot Nothing AndAlso
-                                            ex_ItemVariantCode.InnerException.Message.IndexOf(CStr(StringTable.DecodeStringAt28886Len38())) > -1 Then
-                                    Utils.LogError(CStr(StringTable.DecodeStringAt32548Len112()), EventLogEntryType.Error, False, "", "", 1, "", "", "")
+                                            ex_ItemVariantCode.InnerException.Message.IndexOf(StringTable.DecodeStringAt28886Len38()) > -1 Then
+                                    Utils.LogError(StringTable.DecodeStringAt32548Len112(), EventLogEntryType.Error, False, "", "", 1, "", "", "")
                                 Else
-                                    Utils.LogError(CStr(StringTable.DecodeStringAt55034Len24()) & ex_ItemVariantCode.GetBaseException().Message, EventLogEntryType.Error, False, "", "", 1, "", "", "")
+                                    Utils.LogError(StringTable.DecodeStringAt55034Len24() & ex_ItemVariantCode.GetBaseException().Message, EventLogEntryType.Error, False, "", "", 1, "", "", "")
                                 End If
                                 Exit Sub
                             End Try
@@ -307,15 +307,15 @@ Partial Public Class Service1
                                         End If
 
                                     Else
-                                        Utils.LogError(CStr(StringTable.DecodeStringAt55034Len24()) & itemVariantResponseMessage.ReasonPhrase, EventLogEntryType.Error, False, "", "", 1, "", "", "")
+                                        Utils.LogError(StringTable.DecodeStringAt55034Len24() & itemVariantResponseMessage.ReasonPhrase, EventLogEntryType.Error, False, "", "", 1, "", "", "")
                                         Exit Sub
                                     End If
                                 Catch ex_ItemVariantCode As Exception
-                                    Utils.LogError(CStr(StringTable.DecodeStringAt55034Len24()) & ex_ItemVariantCode.Message, EventLogEntryType.Error, False, "", "", 1, "", "", "")
+                                    Utils.LogError(StringTable.DecodeStringAt55034Len24() & ex_ItemVariantCode.Message, EventLogEntryType.Error, False, "", "", 1, "", "", "")
                                     Exit Sub
                                 End Try
                             Else
-                                Utils.LogError(CStr(StringTable.DecodeStringAt55034Len24()) & itemVariantResponseMessage.ReasonPhrase, EventLogEntryType.Error, False, "", "", 1, "", "", "")
+                                Utils.LogError(StringTable.DecodeStringAt55034Len24() & itemVariantResponseMessage.ReasonPhrase, EventLogEntryType.Error, False, "", "", 1, "", "", "")
                                 Exit Sub
                             End If
                         Loop While itemVariantCodes.Count > 0 AndAlso itemVariantCodes.Count Mod PageSize = 0
@@ -323,7 +323,7 @@ Partial Public Class Service1
                         If Utils.verbose Then
                             ' The count covers every row gathered across all pages, before
                             ' anything is written.
-                            Utils.LogError(CStr(itemVariantCodes.Count) & CStr(StringTable.DecodeStringAt44094Len86()), EventLogEntryType.Information, False, "", "", 1, "", "", "")
+                            Utils.LogError(itemVariantCodes.Count & StringTable.DecodeStringAt44094Len86(), EventLogEntryType.Information, False, "", "", 1, "", "", "")
                         End If
 
                         Dim itemVariantTrans As SqlTransaction
@@ -332,13 +332,13 @@ Partial Public Class Service1
                         Try
 
                             If itemVariantReplace Then
-                                Using itemVariantCmdDel As New System.Data.SqlClient.SqlCommand(CStr(StringTable.DecodeStringAt42164Len52()), itemVariantConn)
+                                Using itemVariantCmdDel As New System.Data.SqlClient.SqlCommand(StringTable.DecodeStringAt42164Len52(), itemVariantConn)
                                     itemVariantCmdDel.Transaction = itemVariantTrans
                                     itemVariantCmdDel.ExecuteNonQuery()
                                 End Using
 
                                 Try
-                                    Using itemVariantDefaultCmdDel As New System.Data.SqlClient.SqlCommand(CStr(StringTable.DecodeStringAt40812Len182()), itemVariantConn)
+                                    Using itemVariantDefaultCmdDel As New System.Data.SqlClient.SqlCommand(StringTable.DecodeStringAt40812Len182(), itemVariantConn)
                                         itemVariantDefaultCmdDel.Transaction = itemVariantTrans
                                         itemVariantDefaultCmdDel.ExecuteNonQuery()
                                     End Using
@@ -347,8 +347,8 @@ Partial Public Class Service1
                             End If
 
                             If itemVariantCodes.Count > 0 Then
-                                itemVariantInsTSQL = CStr(StringTable.DecodeStringAt35276Len212())
-                                itemVariantUpdTSQL = CStr(StringTable.DecodeStringAt29722Len198())
+                                itemVariantInsTSQL = StringTable.DecodeStringAt35276Len212()
+                                itemVariantUpdTSQL = StringTable.DecodeStringAt29722Len198()
                                 ' In replace mode the table has just been emptied, so rows start
                                 ' with the insert statement. In incremental mode they start with
                                 ' the update statement.
@@ -359,28 +359,28 @@ Partial Public Class Service1
                                 End If
 
                                 Using itemVariantCmdIns As New System.Data.SqlClient.SqlCommand(itemVariantTSQL, itemVariantConn)
-                                    itemVariantCmdIns.Parameters.Add(CStr(StringTable.DecodeStringAt386Len10()), SqlDbType.NVarChar)
-                                    itemVariantCmdIns.Parameters.Add(CStr(StringTable.DecodeStringAt648Len8()), SqlDbType.NVarChar)
-                                    itemVariantCmdIns.Parameters.Add(CStr(StringTable.DecodeStringAt1048Len10()), SqlDbType.NVarChar)
-                                    itemVariantCmdIns.Parameters.Add(CStr(StringTable.DecodeStringAt7250Len12()), SqlDbType.NVarChar)
+                                    itemVariantCmdIns.Parameters.Add(StringTable.DecodeStringAt386Len10(), SqlDbType.NVarChar)
+                                    itemVariantCmdIns.Parameters.Add(StringTable.DecodeStringAt648Len8(), SqlDbType.NVarChar)
+                                    itemVariantCmdIns.Parameters.Add(StringTable.DecodeStringAt1048Len10(), SqlDbType.NVarChar)
+                                    itemVariantCmdIns.Parameters.Add(StringTable.DecodeStringAt7250Len12(), SqlDbType.NVarChar)
 
                                     itemVariantCmdIns.Transaction = itemVariantTrans
 
                                     For TransCount = 0 To itemVariantCodes.Count - 1
 
-                                        itemVariantCmdIns.Parameters(CStr(StringTable.DecodeStringAt648Len8())).Value = itemVariantCodes(TransCount).Code
-                                        itemVariantCmdIns.Parameters(CStr(StringTable.DecodeStringAt386Len10())).Value = itemVariantCodes(TransCount).Description
+                                        itemVariantCmdIns.Parameters(StringTable.DecodeStringAt648Len8()).Value = itemVariantCodes(TransCount).Code
+                                        itemVariantCmdIns.Parameters(StringTable.DecodeStringAt386Len10()).Value = itemVariantCodes(TransCount).Description
                                         ' A missing item or variant is stored as the default
                                         ' string value rather than as a database null.
                                         If itemVariantCodes(TransCount).itemNumber IsNot Nothing Then
-                                            itemVariantCmdIns.Parameters(CStr(StringTable.DecodeStringAt1048Len10())).Value = itemVariantCodes(TransCount).itemNumber
+                                            itemVariantCmdIns.Parameters(StringTable.DecodeStringAt1048Len10()).Value = itemVariantCodes(TransCount).itemNumber
                                         Else
-                                            itemVariantCmdIns.Parameters(CStr(StringTable.DecodeStringAt1048Len10())).Value = GetDefaultStrVal()
+                                            itemVariantCmdIns.Parameters(StringTable.DecodeStringAt1048Len10()).Value = GetDefaultStrVal()
                                         End If
                                         If itemVariantCodes(TransCount).description2 IsNot Nothing Then
-                                            itemVariantCmdIns.Parameters(CStr(StringTable.DecodeStringAt7250Len12())).Value = itemVariantCodes(TransCount).description2
+                                            itemVariantCmdIns.Parameters(StringTable.DecodeStringAt7250Len12()).Value = itemVariantCodes(TransCount).description2
                                         Else
-                                            itemVariantCmdIns.Parameters(CStr(StringTable.DecodeStringAt7250Len12())).Value = GetDefaultStrVal()
+                                            itemVariantCmdIns.Parameters(StringTable.DecodeStringAt7250Len12()).Value = GetDefaultStrVal()
                                         End If
 
                                         Try
@@ -396,14 +396,14 @@ Partial Public Class Service1
                                                 itemVariantCmdIns.ExecuteNonQuery()
                                             End If
                                         Catch ex_ItemVariantCode As Exception
-                                            If ex_ItemVariantCode.Message.Contains(CStr(StringTable.DecodeStringAt28962Len26())) Then
+                                            If ex_ItemVariantCode.Message.Contains(StringTable.DecodeStringAt28962Len26()) Then
                                                 itemVariantCmdIns.CommandText = itemVariantUpdTSQL
                                                 ' An exception thrown here is not caught per row. It
                                                 ' leaves the batch, the transaction rolls back on
                                                 ' dispose, and the last-sync time is not updated.
                                                 itemVariantCmdIns.ExecuteNonQuery()
                                             Else
-                                                Utils.LogError(CStr(StringTable.DecodeStringAt22468Len24()) & ex_ItemVariantCode.Message, EventLogEntryType.Error, False, "", "", 1, "", "", "")
+                                                Utils.LogError(StringTable.DecodeStringAt22468Len24() & ex_ItemVariantCode.Message, EventLogEntryType.Error, False, "", "", 1, "", "", "")
                                             End If
                                         End Try
                                     Next
@@ -412,24 +412,24 @@ Partial Public Class Service1
 
                             itemVariantTrans.Commit()
 
-                            RaiseEvent updateDatabaseToShopify(CStr(StringTable.DecodeStringAt21730Len22()), itemVariantConn)
+                            RaiseEvent updateDatabaseToShopify(StringTable.DecodeStringAt21730Len22(), itemVariantConn)
                             If Utils.verbose Then
-                                Utils.LogError(CStr(StringTable.DecodeStringAt21702Len64()), EventLogEntryType.Information, False, "", "", 1, "", "", "")
+                                Utils.LogError(StringTable.DecodeStringAt21702Len64(), EventLogEntryType.Information, False, "", "", 1, "", "", "")
                             End If
                         Finally
                             If itemVariantTrans IsNot Nothing Then itemVariantTrans.Dispose()
                         End Try
                     End Using
-                    RaiseEvent updateDatabaseToShopify(CStr(StringTable.DecodeStringAt21730Len22()), itemVariantConn)
+                    RaiseEvent updateDatabaseToShopify(StringTable.DecodeStringAt21730Len22(), itemVariantConn)
                 Catch ex_ItemVariantCode As Exception
-                    Utils.LogError(CStr(StringTable.DecodeStringAt17008Len24()) & ex_ItemVariantCode.Message, EventLogEntryType.Error, False, "", "", 1, "", "", "")
+                    Utils.LogError(StringTable.DecodeStringAt17008Len24() & ex_ItemVariantCode.Message, EventLogEntryType.Error, False, "", "", 1, "", "", "")
                 Finally
                     itemVariantConn.Close()
                 End Try
 
 
             Catch ex As Exception
-                Utils.LogError(CStr(StringTable.DecodeStringAt15472Len24()) & ex.Message, EventLogEntryType.Error, False, "", "", 1, "", "", "")
+                Utils.LogError(StringTable.DecodeStringAt15472Len24() & ex.Message, EventLogEntryType.Error, False, "", "", 1, "", "", "")
             End Try
         End SyncLock
     End Sub

@@ -42,7 +42,7 @@ Partial Public Class Service1
                 If filter <> "" Then
                     ' The filter gets one prefix when url already holds a condition and another
                     ' when it is empty.
-                    url = url & IIf(url <> "", CStr(StringTable.DecodeStringAt5230Len10()) & filter, CStr(StringTable.DecodeStringAt2192Len18()) & filter)
+                    url = url & IIf(url <> "", StringTable.DecodeStringAt5230Len10() & filter, StringTable.DecodeStringAt2192Len18() & filter)
                 End If
 
                 Try
@@ -68,7 +68,7 @@ Partial Public Class Service1
                         Do
                             ' Each request carries PageSize and the number of records gathered so
                             ' far: 0 on the first request, 500 on the second, 1000 on the third.
-                            Utils.SetQueryString(apiConfig, CStr(StringTable.ReadAt59210Length94()) & CStr(PageSize) & CStr(StringTable.DecodeStringAt31140Len14()) & CStr(customerPriceGroups.Count) & url)
+                            Utils.SetQueryString(apiConfig, StringTable.ReadAt59210Length94() & PageSize & StringTable.DecodeStringAt31140Len14() & customerPriceGroups.Count & url)
                             uri = New Uri(apiConfig.getURI(""))
                             Try
                                 ' Result blocks until the request finishes. Any failure here is
@@ -112,7 +112,7 @@ Partial Public Class Service1
                             End If
                         Loop While (customerPriceGroups.Count > 0 AndAlso customerPriceGroups.Count Mod PageSize = 0)
                         If Utils.verbose Then
-                            Utils.LogError(CStr(customerPriceGroups.Count) & INFO_STRING_CUSTOMER_PRICE_GROUP, 4)
+                            Utils.LogError(customerPriceGroups.Count & INFO_STRING_CUSTOMER_PRICE_GROUP, 4)
                         End If
 
                         ' The clear and all writes share one transaction. If anything throws
@@ -210,13 +210,13 @@ Partial Public Class Service1
                             ' Listeners are notified only after the commit, so they read committed
                             ' data.
                             trans.Commit()
-                            RaiseEvent updateDatabaseToShopify(CStr(StringTable.ReadAt6248Length24()), cnt)
+                            RaiseEvent updateDatabaseToShopify(StringTable.ReadAt6248Length24(), cnt)
                             If Utils.verbose Then
                                 Utils.LogError(TEXT_APP_INFO & INFO_STRING_COMMIT_CUSTPRICEGROUP, 4)
                             End If
                         End Using
                     End Using
-                    RaiseEvent updateDatabaseToShopify(CStr(StringTable.ReadAt6248Length24()), cnt)
+                    RaiseEvent updateDatabaseToShopify(StringTable.ReadAt6248Length24(), cnt)
                 Catch ex As Exception
                     Utils.LogError(TEXT_APP_WARNING & WARNING_STRING_UNABLE_TO_REFRESH_CUSTPRICEGROUP & ex.Message, 1)
                 Finally
@@ -267,7 +267,7 @@ Partial Public Class Service1
                 If filter <> "" Then
                     ' The filter gets one prefix when url already holds a condition and another
                     ' when it is empty.
-                    url = url & IIf(url <> "", CStr(StringTable.DecodeStringAt5230Len10()) & filter, CStr(StringTable.DecodeStringAt2192Len18()) & filter)
+                    url = url & IIf(url <> "", StringTable.DecodeStringAt5230Len10() & filter, StringTable.DecodeStringAt2192Len18() & filter)
                 End If
 
                 Try
@@ -292,7 +292,7 @@ Partial Public Class Service1
                         Do
                             ' Each request carries PageSize and the number of records gathered so
                             ' far, so every request continues after the records already held.
-                            Utils.SetQueryString(apiConfig, CStr(StringTable.ReadAt54868Length84()) & CStr(PageSize) & CStr(StringTable.DecodeStringAt31140Len14()) & CStr(salesPrices.Count) & url)
+                            Utils.SetQueryString(apiConfig, StringTable.ReadAt54868Length84() & PageSize & StringTable.DecodeStringAt31140Len14() & salesPrices.Count & url)
                             uri = New Uri(apiConfig.getURI(""))
                             Try
                                 ' Result blocks until the request finishes. Any failure here is
@@ -336,7 +336,7 @@ Partial Public Class Service1
                             End If
                         Loop While (salesPrices.Count > 0 AndAlso salesPrices.Count Mod PageSize = 0)
                         If Utils.verbose Then
-                            Utils.LogError(CStr(salesPrices.Count) & INFO_STRING_SALES_PRICINGS, 4)
+                            Utils.LogError(salesPrices.Count & INFO_STRING_SALES_PRICINGS, 4)
                         End If
 
                         ' The clear, the key deletes and all writes share one transaction. If
@@ -354,7 +354,7 @@ Partial Public Class Service1
                                 ' A failure of this second clear is caught and ignored, and the
                                 ' run goes on to insert.
                                 Try
-                                    Using delCmd2 As New SqlCommand(CStr(StringTable.ReadAt52408Length180()), cnt)
+                                    Using delCmd2 As New SqlCommand(StringTable.ReadAt52408Length180(), cnt)
                                         delCmd2.Transaction = trans
                                         delCmd2.ExecuteNonQuery()
                                     End Using

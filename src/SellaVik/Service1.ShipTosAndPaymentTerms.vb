@@ -75,7 +75,7 @@ Partial Public Class Service1
                                 ' asks for the slice that follows. For example, the third request
                                 ' goes out with PageSize 500 and offset 1000. The query is rebuilt
                                 ' every pass, which replaces the one given to CreateApiConfig.
-                                Utils.SetQueryString(Request, StringTable.ReadAt52672Length86() & CStr(PageSize) & StringTable.DecodeStringAt31140Len14() & CStr(Results.Count) & lastSyncText)
+                                Utils.SetQueryString(Request, StringTable.ReadAt52672Length86() & PageSize & StringTable.DecodeStringAt31140Len14() & Results.Count & lastSyncText)
 
                                 RequestUri = New Uri(Request.getURI(""))
 
@@ -131,7 +131,7 @@ Partial Public Class Service1
 
                             ' Zero results still reach the transaction. In full mode the pre-write
                             ' commands run even when no rows follow.
-                            If Utils.verbose Then Utils.LogError(CStr(Results.Count) & StringTable.ReadAt58092Length76(), 4, False, "", "", 1, "", "", "")
+                            If Utils.verbose Then Utils.LogError(Results.Count & StringTable.ReadAt58092Length76(), 4, False, "", "", 1, "", "", "")
 
                             Using Transaction As SqlTransaction = Connection.BeginTransaction()
 
@@ -433,7 +433,7 @@ Partial Public Class Service1
                             Do
                                 ' The offset equals the count already gathered, and paging stops
                                 ' under the same PageSize multiple rule as the ship-to loop.
-                                Utils.SetQueryString(Request, StringTable.ReadAt21830Length74() & CStr(PageSize) & StringTable.DecodeStringAt31140Len14() & CStr(Results.Count) & lastSyncText)
+                                Utils.SetQueryString(Request, StringTable.ReadAt21830Length74() & PageSize & StringTable.DecodeStringAt31140Len14() & Results.Count & lastSyncText)
 
                                 RequestUri = New Uri(Request.getURI(""))
 
@@ -478,7 +478,7 @@ Partial Public Class Service1
                                 Return
                             Loop While Results.Count > 0 AndAlso Results.Count Mod PageSize = 0
 
-                            If Utils.verbose Then Utils.LogError(CStr(Results.Count) & StringTable.ReadAt12788Length78(), 4, False, "", "", 1, "", "", "")
+                            If Utils.verbose Then Utils.LogError(Results.Count & StringTable.ReadAt12788Length78(), 4, False, "", "", 1, "", "", "")
 
                             Using Transaction As SqlTransaction = Connection.BeginTransaction()
 

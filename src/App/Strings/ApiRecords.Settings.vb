@@ -620,11 +620,11 @@ Partial Module ApiRecords
             MyBase.New()
             ' Publisher, version and scope get fixed defaults. apiGroup and apiEndpoint start
             ' empty, so getURI uses its first general form until apiEndpoint is set.
-            apiPublisher = CStr(StringTable.DecodeStringAt27626Len6())
+            apiPublisher = StringTable.DecodeStringAt27626Len6()
             apiGroup = ""
-            apiVersion = CStr(StringTable.DecodeStringAt27692Len8())
+            apiVersion = StringTable.DecodeStringAt27692Len8()
             apiEndpoint = ""
-            apiScope = CStr(StringTable.DecodeStringAt41628Len98())
+            apiScope = StringTable.DecodeStringAt41628Len98()
         End Sub
 
         Public Property ClientId() As String
@@ -724,25 +724,25 @@ Partial Module ApiRecords
             ' A uriType equal to the single constant below builds a URL from tenantId and
             ' apiVersion only. Any other value, including Nothing, falls to Case Else.
             Select Case uriType
-                Case CStr(StringTable.DecodeStringAt38730Len10())
+                Case StringTable.DecodeStringAt38730Len10()
                     ' String.Format writes a Nothing argument as an empty string, so an unset
                     ' tenantId gives a URL with an empty segment rather than an error.
-                    urlString = String.Format(CStr(StringTable.DecodeStringAt38632Len108()), tenantId, apiVersion)
+                    urlString = String.Format(StringTable.DecodeStringAt38632Len108(), tenantId, apiVersion)
                 Case Else
                     ' In Visual Basic, comparing a string with "" is also True for Nothing, so an
                     ' unset apiEndpoint takes this branch as well. This form uses neither
                     ' companyId nor apiEndpoint.
                     If apiEndpoint = "" Then
-                        urlString = String.Format(CStr(StringTable.DecodeStringAt35488Len142()), tenantId, apiPublisher, apiVersion, instanceName)
+                        urlString = String.Format(StringTable.DecodeStringAt35488Len142(), tenantId, apiPublisher, apiVersion, instanceName)
                     ElseIf apiGroup = "" Then
                         ' Each argument fills the placeholder with its position. Reordering this
                         ' list, or pairing it with another format string, moves values into other
                         ' URL segments. An index past the last argument throws FormatException.
-                        urlString = String.Format(CStr(StringTable.DecodeStringAt32078Len160()), tenantId, apiPublisher, apiVersion, companyId, apiEndpoint, instanceName)
+                        urlString = String.Format(StringTable.DecodeStringAt32078Len160(), tenantId, apiPublisher, apiVersion, companyId, apiEndpoint, instanceName)
                     Else
                         ' Here apiGroup sits between apiPublisher and apiVersion, so the index of
                         ' every later argument is one higher than in the form above.
-                        urlString = String.Format(CStr(StringTable.DecodeStringAt27610Len168()), tenantId, apiPublisher, apiGroup, apiVersion, companyId, apiEndpoint, instanceName)
+                        urlString = String.Format(StringTable.DecodeStringAt27610Len168(), tenantId, apiPublisher, apiGroup, apiVersion, companyId, apiEndpoint, instanceName)
                     End If
             End Select
 
