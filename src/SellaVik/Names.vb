@@ -121,8 +121,6 @@ Namespace SellaVik
         Private Const URL_JOIN_AND_CHARACTER As String = " "
         Private Const CONST_PARAMETER_NAME_BEARER_AUTHORISATION As String = "Bearer"
         Private Const CONST_PARAMETER_NAME_ODATA_TYPE As String = "application/json"
-        Private Const STATUS_501 As String = "One or more errors occurred."
-        Private Const STATUS_NOT_IMPLEMENTED As String = "An error occurred while sending the request."
         Private Const CONST_ERROR_STRING_VIOLATION_OF_PRIMARY_KEY As String = "Violation of PRIMARY KEY constraint"
         Private Const SQL_CLEAR_IW_CUSTOMERPRICEGROUP As String = "DELETE FROM CustPriceGroup"
         Private Const SQL_SP_CLEAR_AVAILABLECUSTOMERPRICEGROUPS As String = "TRUNCATE TABLE CustPriceGroup"

@@ -4,9 +4,6 @@ Imports System.Net.Http.Headers
 Imports Newtonsoft.Json
 Imports App.Strings
 
-Imports SellaVik.DALROLIOSharedLibrary
-
-
 Namespace SellaVik
 Partial Public Class Service1
 
@@ -22,9 +19,9 @@ Partial Public Class Service1
             Dim completeResync As Boolean = False
             Dim url As String = ""
             Try
-                Dim cnt As SqlConnection
-                cnt = Utils.ConnectDB()
-                If cnt Is Nothing Then
+                Dim conn As SqlConnection
+                conn = Utils.ConnectDB()
+                If conn Is Nothing Then
                     Utils.LogError(TEXT_APP_ERROR & ERROR_STRING_CANNOT_SAVE_TO_SQL, 1)
                     Exit Sub
                 End If
@@ -72,12 +69,12 @@ Partial Public Class Service1
                             uri = New Uri(apiConfig.getURI(""))
                             Try
                                 ' Result blocks until the request finishes. Any failure here is
-                                ' logged and ends the run before the database is touched; the 501 /
-                                ' not-implemented case has a log entry of its own.
+                                ' logged and ends the run before the database is touched; the
+                                ' connection-failure case has a log entry of its own.
                                 response = client.GetAsync(uri).Result
                             Catch ex0 As Exception
                                 ex = ex0
-                                If ex.Message.IndexOf(STATUS_501) > -1 AndAlso ex.InnerException IsNot Nothing AndAlso ex.InnerException.Message.IndexOf(STATUS_NOT_IMPLEMENTED) > -1 Then
+                                If ex.Message.IndexOf(EXCEPTION_BASE_UNABLE_TO_CONNECT) > -1 AndAlso ex.InnerException IsNot Nothing AndAlso ex.InnerException.Message.IndexOf(EXCEPTION_HIGHER_NO_CONNECTION) > -1 Then
                                     Utils.LogError(TEXT_APP_ERROR & ERROR_WEBSERVICE_OPTION_NO_RESYNCVS, 1)
                                 Else
                                     Utils.LogError(TEXT_APP_ERROR & ERROR_STRING_WEBSERVICE_ERROR & ex.GetBaseException().Message, 1)
@@ -118,11 +115,11 @@ Partial Public Class Service1
                         ' The clear and all writes share one transaction. If anything throws
                         ' before Commit, disposing the transaction rolls it back and the tables
                         ' keep their previous contents.
-                        Using trans As SqlTransaction = cnt.BeginTransaction
+                        Using trans As SqlTransaction = conn.BeginTransaction
                             'We only delete all and resync everything if we have no lastSyncd
                             'Otherwise we just update/replace those we have updated
                             If completeResync Then
-                                Using delCmd As New SqlCommand(SQL_CLEAR_IW_CUSTOMERPRICEGROUP, cnt)
+                                Using delCmd As New SqlCommand(SQL_CLEAR_IW_CUSTOMERPRICEGROUP, conn)
                                     delCmd.Transaction = trans
                                     delCmd.ExecuteNonQuery()
                                 End Using
@@ -130,7 +127,7 @@ Partial Public Class Service1
                                 ' A failure of this second clear is caught and ignored, and the
                                 ' run goes on to insert.
                                 Try
-                                    Using delCmd2 As New SqlCommand(SQL_SP_CLEAR_AVAILABLECUSTOMERPRICEGROUPS, cnt)
+                                    Using delCmd2 As New SqlCommand(SQL_SP_CLEAR_AVAILABLECUSTOMERPRICEGROUPS, conn)
                                         delCmd2.Transaction = trans
                                         delCmd2.ExecuteNonQuery()
                                     End Using
@@ -153,7 +150,7 @@ Partial Public Class Service1
                                 Else
                                     strCmd = strUpdCmd
                                 End If
-                                Using insCmd As New SqlCommand(strCmd, cnt)
+                                Using insCmd As New SqlCommand(strCmd, conn)
                                     With insCmd
                                         .Parameters.Add(TEXT_PARAMETER_NAME_PARAM_CUSTOMERPRICEGROUPID, SqlDbType.NVarChar)
                                         .Parameters.Add(TEXT_PARAMETER_NAME_DISPLAYVALUE, SqlDbType.NVarChar)
@@ -210,19 +207,19 @@ Partial Public Class Service1
                             ' Listeners are notified only after the commit, so they read committed
                             ' data.
                             trans.Commit()
-                            RaiseEvent updateDatabaseToShopify(StringTable.ReadAt6248Length24(), cnt)
+                            RaiseEvent updateDatabaseToShopify(StringTable.ReadAt6248Length24(), conn)
                             If Utils.verbose Then
                                 Utils.LogError(TEXT_APP_INFO & INFO_STRING_COMMIT_CUSTPRICEGROUP, 4)
                             End If
                         End Using
                     End Using
-                    RaiseEvent updateDatabaseToShopify(StringTable.ReadAt6248Length24(), cnt)
+                    RaiseEvent updateDatabaseToShopify(StringTable.ReadAt6248Length24(), conn)
                 Catch ex As Exception
                     Utils.LogError(TEXT_APP_WARNING & WARNING_STRING_UNABLE_TO_REFRESH_CUSTPRICEGROUP & ex.Message, 1)
                 Finally
                     ' Runs on every path out of the inner Try, including the early Exit Sub
                     ' statements.
-                    cnt.Dispose()
+                    conn.Dispose()
                 End Try
             Catch ex As Exception
                 ' Catches failures outside the inner Try, such as building the URL or the filter
@@ -245,9 +242,9 @@ Partial Public Class Service1
             Dim url As String = TEXT_MODIFIED_URL
 
             Try
-                Dim cnt As SqlConnection
-                cnt = Utils.ConnectDB()
-                If cnt Is Nothing Then
+                Dim conn As SqlConnection
+                conn = Utils.ConnectDB()
+                If conn Is Nothing Then
                     Utils.LogError(TEXT_APP_ERROR & ERROR_STRING_CANNOT_SAVE_TO_SQL, 1)
                     Exit Sub
                 End If
@@ -296,12 +293,12 @@ Partial Public Class Service1
                             uri = New Uri(apiConfig.getURI(""))
                             Try
                                 ' Result blocks until the request finishes. Any failure here is
-                                ' logged and ends the run before the database is touched; the 501 /
-                                ' not-implemented case has a log entry of its own.
+                                ' logged and ends the run before the database is touched; the
+                                ' connection-failure case has a log entry of its own.
                                 response = client.GetAsync(uri).Result
                             Catch ex0 As Exception
                                 ex = ex0
-                                If ex.Message.IndexOf(STATUS_501) > -1 AndAlso ex.InnerException IsNot Nothing AndAlso ex.InnerException.Message.IndexOf(STATUS_NOT_IMPLEMENTED) > -1 Then
+                                If ex.Message.IndexOf(EXCEPTION_BASE_UNABLE_TO_CONNECT) > -1 AndAlso ex.InnerException IsNot Nothing AndAlso ex.InnerException.Message.IndexOf(EXCEPTION_HIGHER_NO_CONNECTION) > -1 Then
                                     Utils.LogError(TEXT_APP_ERROR & ERROR_WEBSERVICE_OPTION_NO_RESYNCVS, 1)
                                 Else
                                     Utils.LogError(TEXT_APP_ERROR & ERROR_STRING_WEBSERVICE_ERROR & ex.GetBaseException().Message, 1)
@@ -342,19 +339,19 @@ Partial Public Class Service1
                         ' The clear, the key deletes and all writes share one transaction. If
                         ' anything throws before Commit, disposal rolls it back and the tables
                         ' keep their previous contents.
-                        Using trans As SqlTransaction = cnt.BeginTransaction
+                        Using trans As SqlTransaction = conn.BeginTransaction
                             'We only delete all and resync everything if we have no lastSyncd
                             'Otherwise we just update/replace those we have updated
                             If completeResync Then
 
-                                Using delCmd As New SqlCommand(SQL_CLEAR_IW_SALESPRICING, cnt)
+                                Using delCmd As New SqlCommand(SQL_CLEAR_IW_SALESPRICING, conn)
                                     delCmd.Transaction = trans
                                     delCmd.ExecuteNonQuery()
                                 End Using
                                 ' A failure of this second clear is caught and ignored, and the
                                 ' run goes on to insert.
                                 Try
-                                    Using delCmd2 As New SqlCommand(StringTable.ReadAt52408Length180(), cnt)
+                                    Using delCmd2 As New SqlCommand(StringTable.ReadAt52408Length180(), conn)
                                         delCmd2.Transaction = trans
                                         delCmd2.ExecuteNonQuery()
                                     End Using
@@ -374,7 +371,7 @@ Partial Public Class Service1
                                 ' Rows matching each record's key (article, selling unit,
                                 ' valid-from date, account, currency, price unit and unit) are
                                 ' deleted before the insert/update pass below.
-                                Using deleteCmd As New SqlCommand(SQL_CLEAR_SALESPRICE, cnt)
+                                Using deleteCmd As New SqlCommand(SQL_CLEAR_SALESPRICE, conn)
                                     deleteCmd.Transaction = trans
                                     With deleteCmd
                                         .Parameters.Add(TEXT_PARAMETER_NAME_PARAM_ARTICLE, SqlDbType.NVarChar)
@@ -413,7 +410,7 @@ Partial Public Class Service1
                                 Else
                                     strCmd = strUpdCmd
                                 End If
-                                Using insCmd As New SqlCommand(strCmd, cnt)
+                                Using insCmd As New SqlCommand(strCmd, conn)
                                     With insCmd
                                         .Parameters.Add(TEXT_PARAMETER_NAME_PARAM_ARTICLE, SqlDbType.NVarChar)
                                         .Parameters.Add(TEXT_PARAMETER_NAME_PARAM_VALIDFROMDATE, SqlDbType.NVarChar)
@@ -493,19 +490,19 @@ Partial Public Class Service1
                                 End Using
                             End If
                             trans.Commit()
-                            RaiseEvent updateDatabaseToShopify(TABLE_CONST_SALESPRICINGS, cnt)
+                            RaiseEvent updateDatabaseToShopify(TABLE_CONST_SALESPRICINGS, conn)
                             If Utils.verbose Then
                                 Utils.LogError(TEXT_APP_INFO & INFO_STRING_COMMIT_SALES_PRICING, 4)
                             End If
                         End Using
                     End Using
-                    RaiseEvent updateDatabaseToShopify(TABLE_CONST_SALESPRICINGS, cnt)
+                    RaiseEvent updateDatabaseToShopify(TABLE_CONST_SALESPRICINGS, conn)
                 Catch ex As Exception
                     Utils.LogError(TEXT_APP_WARNING & WARNING_STRING_UNABLE_TO_REFRESH_SALES_PRICE & ex.Message, 1)
                 Finally
                     ' Runs on every path out of the inner Try, including the early Exit Sub
                     ' statements.
-                    cnt.Dispose()
+                    conn.Dispose()
                 End Try
             Catch ex As Exception
                 Utils.LogError(TEXT_APP_ERROR & ERROR_STRING_UNABLE_TO_REFRESH_SALES_PRICING & ex.Message, 1)
