@@ -407,20 +407,20 @@ Partial Public Class Service1
 
                                         updateCommand.Transaction = Trans
 
-                                        Dim sitecoreItr As Integer
+                                        Dim locationItr As Integer
 
-                                        For sitecoreItr = 0 To locationList.Count - 1
-                                            updateCommand.Parameters("@LocationName").Value = locationList(sitecoreItr).code
+                                        For locationItr = 0 To locationList.Count - 1
+                                            updateCommand.Parameters("@LocationName").Value = locationList(locationItr).code
 
-                                            If locationList(sitecoreItr).name IsNot Nothing Then
-                                                updateCommand.Parameters("@Company").Value = locationList(sitecoreItr).name
+                                            If locationList(locationItr).name IsNot Nothing Then
+                                                updateCommand.Parameters("@Company").Value = locationList(locationItr).name
                                             Else
                                                 ' A missing company is sent as DBNull, because a
                                                 ' parameter value of Nothing counts as not supplied.
                                                 updateCommand.Parameters("@Company").Value = DBNull.Value
                                             End If
 
-                                            updateCommand.Parameters("@ModifiedOn").Value = locationList(sitecoreItr).systemModifiedAt
+                                            updateCommand.Parameters("@ModifiedOn").Value = locationList(locationItr).systemModifiedAt
 
                                             Try
                                                 ' The command text carries over to the next record
