@@ -18,10 +18,10 @@ Partial Public Class Service1
         ' Callers for the same resource lock name run one at a time, so two refreshes of one table
         ' never interleave their deletes and inserts.
         SyncLock LockManager.GetLock(My.Resources.RefreshShipMethodsLock)
-            Dim aggActive As Boolean = False
-            Dim aggFilter As String = ""
+            Dim fullRefresh As Boolean = False
+            Dim odataFilter As String = ""
             Try
-                Dim siSQL As String
+                Dim commandSQL As String
                 'get the conneciton
                 Dim cn As SqlConnection = Utils.ConnectDB()
                 If cn Is Nothing Then
@@ -30,29 +30,29 @@ Partial Public Class Service1
                 End If
                 'get rows from BC
                 If (Not lastSyncd.HasValue) OrElse IsDBNull(lastSyncd) OrElse filter <> "" Then
-                    aggActive = True
+                    fullRefresh = True
                     If Utils.verbose Then Utils.LogError(My.Resources.MsgNewRefresh, 4, False, "", "", 1, "", "", "")
                 Else
-                    aggFilter = My.Resources.MsgBCModTimeFilter & Utils.FormatDate(lastSyncd, True, False, True)
+                    odataFilter = My.Resources.MsgBCModTimeFilter & Utils.FormatDate(lastSyncd, True, False, True)
                 End If
 
                 'filter  shipmentmethodcode
                 If filter <> "" Then
                     ' A non-empty filter is appended to the API query, and it also forces the
                     ' full-refresh path above.
-                    aggFilter = CStr(aggFilter & IIf(aggFilter <> "", My.Resources.MsgFilterAdd & filter, My.Resources.MsgFilterAndCode & filter))
+                    odataFilter = CStr(odataFilter & IIf(odataFilter <> "", My.Resources.MsgFilterAdd & filter, My.Resources.MsgFilterAndCode & filter))
                 End If
 
                 Try
                     Try
                         'Get the record from BC
-                        Dim apiSettings As ApiConnectionSettings = Utils.CreateApiConfig(My.Resources.MsgGetRows & aggFilter)
+                        Dim apiSettings As ApiConnectionSettings = Utils.CreateApiConfig(My.Resources.MsgGetRows & odataFilter)
                         Utils.SetQueryString(apiSettings, "")
-                        Dim pipeline As HttpClient = New HttpClient
+                        Dim client As HttpClient = New HttpClient
                         Try
                             ' Applies to each page request. A request past three minutes throws
                             ' and ends the refresh.
-                            pipeline.Timeout = TimeSpan.FromMinutes(3)
+                            client.Timeout = TimeSpan.FromMinutes(3)
                             Dim rsp As HttpResponseMessage = Nothing
                             ' When no token is obtained, the method returns before any request,
                             ' and the Finally blocks still dispose the client and close the
@@ -62,8 +62,8 @@ Partial Public Class Service1
                                 Return
                             End If
                             ' Headers are set once on the client and reused by every page request.
-                            pipeline.DefaultRequestHeaders.Authorization = New System.Net.Http.Headers.AuthenticationHeaderValue(My.Resources.HttpAuthorizationBearer, AuthToken.AccessToken)
-                            pipeline.DefaultRequestHeaders.Accept.Add(New System.Net.Http.Headers.MediaTypeWithQualityHeaderValue(My.Resources.HttpJSON))
+                            client.DefaultRequestHeaders.Authorization = New System.Net.Http.Headers.AuthenticationHeaderValue(My.Resources.HttpAuthorizationBearer, AuthToken.AccessToken)
+                            client.DefaultRequestHeaders.Accept.Add(New System.Net.Http.Headers.MediaTypeWithQualityHeaderValue(My.Resources.HttpJSON))
                             Dim requestUri As Uri
                             Dim myShipMethods As New List(Of ShipmentMethod)
                             Dim rspBody As String
@@ -71,11 +71,11 @@ Partial Public Class Service1
                             Do
                                 ' The skip value is the count of rows already received, so each
                                 ' request starts where the last page ended.
-                                Utils.SetQueryString(apiSettings, My.Resources.MsgShipMethodsRequest & PageSize & My.Resources.MsgBCSkip & myShipMethods.Count & aggFilter) 'call REST Method
+                                Utils.SetQueryString(apiSettings, My.Resources.MsgShipMethodsRequest & PageSize & My.Resources.MsgBCSkip & myShipMethods.Count & odataFilter) 'call REST Method
 
                                 requestUri = New Uri(apiSettings.getURI(""))
                                 Try
-                                    rsp = pipeline.GetAsync(requestUri).Result
+                                    rsp = client.GetAsync(requestUri).Result
                                 Catch ex As Exception
                                     If ex.Message.IndexOf(My.Resources.MsgTimeoutPattern) > -1 Then
                                         If ex.InnerException IsNot Nothing Then
@@ -119,7 +119,7 @@ Partial Public Class Service1
                             Dim tran As SqlTransaction = cn.BeginTransaction()
                             Try
                                 'if new refresh delete the old ones from the db
-                                If aggActive Then
+                                If fullRefresh Then
                                     Dim deleteCmd As New SqlCommand(My.Resources.SQLTruncShipMethods, cn)
                                     Try
                                         deleteCmd.Transaction = tran
@@ -149,13 +149,13 @@ Partial Public Class Service1
                                     ' swap between them on the same command.
                                     Dim InsertSQL As String = My.Resources.SQLInsertShipMethods
                                     Dim updateSQL As String = My.Resources.SQLUpdateShipMethods
-                                    If aggActive Then
-                                        siSQL = InsertSQL
+                                    If fullRefresh Then
+                                        commandSQL = InsertSQL
                                     Else
-                                        siSQL = updateSQL
+                                        commandSQL = updateSQL
                                     End If
                                     'put the data into the table
-                                    Dim InsertCmd As New SqlCommand(siSQL, cn)
+                                    Dim InsertCmd As New SqlCommand(commandSQL, cn)
                                     Try
                                         ' Parameters are added once and only their values change
                                         ' per row. The names must match the placeholders in both
@@ -223,8 +223,8 @@ Partial Public Class Service1
                                 End If
                             End Try
                         Finally
-                            If pipeline IsNot Nothing Then
-                                pipeline.Dispose()
+                            If client IsNot Nothing Then
+                                client.Dispose()
                             End If
                         End Try
                         RaiseEvent updateDatabaseToShopify(My.Resources.I_RShipMethods, cn)
@@ -254,10 +254,10 @@ Partial Public Class Service1
         ' A separate lock name from shipment methods, so the two refreshes can run at the same
         ' time but each is serialized with itself.
         SyncLock LockManager.GetLock(My.Resources.RefreshReasonCodesLock)
-            Dim aggActive As Boolean = False
-            Dim aggFilter As String = ""
+            Dim fullRefresh As Boolean = False
+            Dim odataFilter As String = ""
             Try
-                Dim siSQL As String
+                Dim commandSQL As String
                 'get the conneciton
                 Dim cn As SqlConnection = Utils.ConnectDB()
                 If cn Is Nothing Then
@@ -266,30 +266,30 @@ Partial Public Class Service1
                 End If
                 'get rows from BC
                 If (Not lastSyncd.HasValue) OrElse IsDBNull(lastSyncd) OrElse filter <> "" Then
-                    aggActive = True
+                    fullRefresh = True
                     If Utils.verbose Then Utils.LogError(My.Resources.MsgNewRefresh, 4, False, "", "", 1, "", "", "")
                 Else
-                    aggFilter = My.Resources.MsgBCfilterReasonCodes & Utils.FormatDate(lastSyncd, True, False, True)
+                    odataFilter = My.Resources.MsgBCfilterReasonCodes & Utils.FormatDate(lastSyncd, True, False, True)
                 End If
 
                 If filter <> "" Then
-                    aggFilter = CStr(aggFilter & IIf(aggFilter <> "", My.Resources.MsgFilterAdd & filter, My.Resources.MsgFilterAndCode & filter))
+                    odataFilter = CStr(odataFilter & IIf(odataFilter <> "", My.Resources.MsgFilterAdd & filter, My.Resources.MsgFilterAndCode & filter))
                 End If
 
                 Try
                     Try
                         'Get the record from BC
-                        Dim apiSettings As ApiConnectionSettings = Utils.CreateApiConfig(My.Resources.MsgGetReasonCodes & aggFilter)
-                        Dim pipeline As HttpClient = New HttpClient
+                        Dim apiSettings As ApiConnectionSettings = Utils.CreateApiConfig(My.Resources.MsgGetReasonCodes & odataFilter)
+                        Dim client As HttpClient = New HttpClient
                         Try
-                            pipeline.Timeout = TimeSpan.FromMinutes(3)
+                            client.Timeout = TimeSpan.FromMinutes(3)
                             Dim rsp As HttpResponseMessage = Nothing
                             CheckAuthToken(apiSettings)
                             If AuthToken Is Nothing Then
                                 Return
                             End If
-                            pipeline.DefaultRequestHeaders.Authorization = New System.Net.Http.Headers.AuthenticationHeaderValue(My.Resources.HttpAuthorizationBearer, AuthToken.AccessToken)
-                            pipeline.DefaultRequestHeaders.Accept.Add(New System.Net.Http.Headers.MediaTypeWithQualityHeaderValue(My.Resources.HttpJSON))
+                            client.DefaultRequestHeaders.Authorization = New System.Net.Http.Headers.AuthenticationHeaderValue(My.Resources.HttpAuthorizationBearer, AuthToken.AccessToken)
+                            client.DefaultRequestHeaders.Accept.Add(New System.Net.Http.Headers.MediaTypeWithQualityHeaderValue(My.Resources.HttpJSON))
                             Dim requestUri As Uri
                             Dim myReasonCodes As New List(Of ItemGroup)
                             Dim rspBody As String
@@ -298,11 +298,11 @@ Partial Public Class Service1
                                 ' Skip equals the rows already received. Paging ends on an empty
                                 ' page or on a total that is not a multiple of PageSize, e.g. 730
                                 ' rows come as pages of 500 and 230.
-                                Utils.SetQueryString(apiSettings, My.Resources.MsgReasonCodesRequest & PageSize & My.Resources.MsgBCSkip & myReasonCodes.Count & aggFilter) 'call REST Method
+                                Utils.SetQueryString(apiSettings, My.Resources.MsgReasonCodesRequest & PageSize & My.Resources.MsgBCSkip & myReasonCodes.Count & odataFilter) 'call REST Method
 
                                 requestUri = New Uri(apiSettings.getURI(""))
                                 Try
-                                    rsp = pipeline.GetAsync(requestUri).Result
+                                    rsp = client.GetAsync(requestUri).Result
                                 Catch ex As Exception
                                     If ex.Message.IndexOf(My.Resources.MsgTimeoutPattern) > -1 Then
                                         If ex.InnerException IsNot Nothing Then
@@ -347,7 +347,7 @@ Partial Public Class Service1
                             Dim tran As SqlTransaction = cn.BeginTransaction()
                             Try
                                 'if new refresh delete the old ones from the db
-                                If aggActive Then
+                                If fullRefresh Then
                                     Dim deleteCmd As New SqlCommand(My.Resources.SQLTruncReasonCodes, cn)
 
                                     Try
@@ -377,13 +377,13 @@ Partial Public Class Service1
                                 If myReasonCodes.Count > 0 Then
                                     Dim InsertSQL As String = My.Resources.SQLInsertReasonCodes
                                     Dim updateSQL As String = My.Resources.SQLUpdateReasonCodes
-                                    If aggActive Then
-                                        siSQL = InsertSQL
+                                    If fullRefresh Then
+                                        commandSQL = InsertSQL
                                     Else
-                                        siSQL = updateSQL
+                                        commandSQL = updateSQL
                                     End If
 
-                                    Dim InsertCmd As New SqlCommand(siSQL, cn)
+                                    Dim InsertCmd As New SqlCommand(commandSQL, cn)
                                     Try
                                         ' Parameters are created once and reused for every row.
                                         ' Names must match placeholders in both the insert and
@@ -453,8 +453,8 @@ Partial Public Class Service1
                                 End If
                             End Try
                         Finally
-                            If pipeline IsNot Nothing Then
-                                pipeline.Dispose()
+                            If client IsNot Nothing Then
+                                client.Dispose()
                             End If
                         End Try
                         RaiseEvent updateDatabaseToShopify(My.Resources.I_RReasonCodes, cn)
