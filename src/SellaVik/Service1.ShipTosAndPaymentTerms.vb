@@ -22,8 +22,8 @@ Partial Public Class Service1
 
             Try
                 Dim query As String
-                Dim insertSeedQuery As String
-                Dim updateSeedQuery As String
+                Dim insertQuery As String
+                Dim updateQuery As String
 
                 Dim Connection As SqlConnection = Utils.ConnectDB()
                 If Connection Is Nothing Then
@@ -47,7 +47,7 @@ Partial Public Class Service1
 
                 Try
                     Try
-                        Dim Request As ApiRecords.ApiConnectionSettings = Utils.CreateApiConfig(StringTable.ReadAt52672Length74() & lastSyncText)
+                        Dim apiSettings As ApiRecords.ApiConnectionSettings = Utils.CreateApiConfig(StringTable.ReadAt52672Length74() & lastSyncText)
                         Using client As New HttpClient()
                             ' The three-minute limit applies to each page request on its own, not
                             ' to the whole sync.
@@ -55,7 +55,7 @@ Partial Public Class Service1
 
                             Dim Response As HttpResponseMessage = Nothing
 
-                            CheckAuthToken(Request)
+                            CheckAuthToken(apiSettings)
 
                             ' Returning here writes nothing, but the Finally still closes the
                             ' connection.
@@ -75,9 +75,9 @@ Partial Public Class Service1
                                 ' asks for the slice that follows. For example, the third request
                                 ' goes out with PageSize 500 and offset 1000. The query is rebuilt
                                 ' every pass, which replaces the one given to CreateApiConfig.
-                                Utils.SetQueryString(Request, StringTable.ReadAt52672Length86() & PageSize & StringTable.DecodeStringAt31140Len14() & Results.Count & lastSyncText)
+                                Utils.SetQueryString(apiSettings, StringTable.ReadAt52672Length86() & PageSize & StringTable.DecodeStringAt31140Len14() & Results.Count & lastSyncText)
 
-                                RequestUri = New Uri(Request.getURI(""))
+                                RequestUri = New Uri(apiSettings.getURI(""))
 
                                 Try
                                     Response = client.GetAsync(RequestUri).Result
@@ -157,17 +157,17 @@ Partial Public Class Service1
                                 End If
 
                                 If Results.Count > 0 Then
-                                    insertSeedQuery = StringTable.ReadAt36956Length822()
-                                    updateSeedQuery = StringTable.ReadAt9476Length780()
+                                    insertQuery = StringTable.ReadAt36956Length822()
+                                    updateQuery = StringTable.ReadAt9476Length780()
 
                                     ' Full mode starts each row with the insert query and
                                     ' incremental mode starts with the update query. The fallbacks
                                     ' below switch to the other query when the first one does not
                                     ' fit.
                                     If syncOffline Then
-                                        query = insertSeedQuery
+                                        query = insertQuery
                                     Else
-                                        query = updateSeedQuery
+                                        query = updateQuery
                                     End If
 
                                     Using cmdUpsertShipTos As New SqlCommand(query, Connection)
@@ -311,7 +311,7 @@ Partial Public Class Service1
                                                     ' switched here or in the Catch, later rows start
                                                     ' with whichever query was set last, and this
                                                     ' fallback pair handles the mismatch.
-                                                    cmdUpsertShipTos.CommandText = insertSeedQuery
+                                                    cmdUpsertShipTos.CommandText = insertQuery
                                                     cmdUpsertShipTos.ExecuteNonQuery()
                                                 End If
 
@@ -324,7 +324,7 @@ Partial Public Class Service1
                                                 ' without Commit and every row from this run is
                                                 ' rolled back.
                                                 If ex.Message.Contains(StringTable.DecodeStringAt28962Len26()) Then
-                                                    cmdUpsertShipTos.CommandText = updateSeedQuery
+                                                    cmdUpsertShipTos.CommandText = updateQuery
                                                     cmdUpsertShipTos.ExecuteNonQuery()
                                                 Else
                                                     Utils.LogError(StringTable.ReadAt42472Length24() & ex.Message, 1, False, "", "", 1, "", "", "")
@@ -384,8 +384,8 @@ Partial Public Class Service1
 
             Try
                 Dim query As String
-                Dim insertSeedQuery As String
-                Dim updateSeedQuery As String
+                Dim insertQuery As String
+                Dim updateQuery As String
 
                 Dim Connection As SqlConnection = Utils.ConnectDB()
                 If Connection Is Nothing Then
@@ -406,18 +406,18 @@ Partial Public Class Service1
 
                 Try
                     Try
-                        Dim Request As ApiRecords.ApiConnectionSettings = Utils.CreateApiConfig(StringTable.ReadAt21830Length62() & lastSyncText)
+                        Dim apiSettings As ApiRecords.ApiConnectionSettings = Utils.CreateApiConfig(StringTable.ReadAt21830Length62() & lastSyncText)
 
                         ' An empty filter value is set on the request before paging. The ship-to
                         ' refresh makes no such call.
-                        Utils.SetQueryString(Request, "")
+                        Utils.SetQueryString(apiSettings, "")
 
                         Using client As New HttpClient()
                             client.Timeout = TimeSpan.FromMinutes(3)
 
                             Dim Response As HttpResponseMessage = Nothing
 
-                            CheckAuthToken(Request)
+                            CheckAuthToken(apiSettings)
 
                             If AuthToken Is Nothing Then Return
 
@@ -433,9 +433,9 @@ Partial Public Class Service1
                             Do
                                 ' The offset equals the count already gathered, and paging stops
                                 ' under the same PageSize multiple rule as the ship-to loop.
-                                Utils.SetQueryString(Request, StringTable.ReadAt21830Length74() & PageSize & StringTable.DecodeStringAt31140Len14() & Results.Count & lastSyncText)
+                                Utils.SetQueryString(apiSettings, StringTable.ReadAt21830Length74() & PageSize & StringTable.DecodeStringAt31140Len14() & Results.Count & lastSyncText)
 
-                                RequestUri = New Uri(Request.getURI(""))
+                                RequestUri = New Uri(apiSettings.getURI(""))
 
                                 Try
                                     Response = client.GetAsync(RequestUri).Result
@@ -499,13 +499,13 @@ Partial Public Class Service1
                                 End If
 
                                 If Results.Count > 0 Then
-                                    insertSeedQuery = StringTable.ReadAt1830Length188()
-                                    updateSeedQuery = StringTable.ReadAt31944Length134()
+                                    insertQuery = StringTable.ReadAt1830Length188()
+                                    updateQuery = StringTable.ReadAt31944Length134()
 
                                     If syncOffline Then
-                                        query = insertSeedQuery
+                                        query = insertQuery
                                     Else
-                                        query = updateSeedQuery
+                                        query = updateQuery
                                     End If
 
                                     Using cmdUpsertPaymentTerms As New SqlCommand(query, Connection)
@@ -530,7 +530,7 @@ Partial Public Class Service1
                                                 ' instead. CommandText then stays switched for the
                                                 ' rows that follow.
                                                 If RowsAffected = 0 Then
-                                                    cmdUpsertPaymentTerms.CommandText = insertSeedQuery
+                                                    cmdUpsertPaymentTerms.CommandText = insertQuery
                                                     cmdUpsertPaymentTerms.ExecuteNonQuery()
                                                 End If
 
@@ -539,7 +539,7 @@ Partial Public Class Service1
                                                 ' failures are logged and that term is skipped,
                                                 ' while a failing retry rolls back the whole run.
                                                 If ex.Message.Contains(StringTable.DecodeStringAt28962Len26()) Then
-                                                    cmdUpsertPaymentTerms.CommandText = updateSeedQuery
+                                                    cmdUpsertPaymentTerms.CommandText = updateQuery
                                                     cmdUpsertPaymentTerms.ExecuteNonQuery()
                                                 Else
                                                     Utils.LogError(StringTable.ReadAt53004Length22() & ex.Message, 1, False, "", "", 1, "", "", "")
