@@ -87,9 +87,9 @@ Namespace My.Resources
             End Get
         End Property
 
-        Friend ReadOnly Property MsgBC() As String
+        Friend ReadOnly Property MsgBCShipMethodsError() As String
             Get
-                Return ResourceManager.GetString("MsgBC")
+                Return ResourceManager.GetString("MsgBCShipMethodsError")
             End Get
         End Property
 
@@ -129,15 +129,15 @@ Namespace My.Resources
             End Get
         End Property
 
-        Friend ReadOnly Property MsgErrorpdatingTempReasonCodes() As String
+        Friend ReadOnly Property MsgErrorUpdatingTempReasonCodes() As String
             Get
-                Return ResourceManager.GetString("MsgErrorpdatingTempReasonCodes")
+                Return ResourceManager.GetString("MsgErrorUpdatingTempReasonCodes")
             End Get
         End Property
 
-        Friend ReadOnly Property MsgErrorpdatingTempShipMethods() As String
+        Friend ReadOnly Property MsgErrorUpdatingTempShipMethods() As String
             Get
-                Return ResourceManager.GetString("MsgErrorpdatingTempShipMethods")
+                Return ResourceManager.GetString("MsgErrorUpdatingTempShipMethods")
             End Get
         End Property
 
@@ -147,9 +147,9 @@ Namespace My.Resources
             End Get
         End Property
 
-        Friend ReadOnly Property MsgFailedShpMethodRefresh() As String
+        Friend ReadOnly Property MsgFailedShipMethodRefresh() As String
             Get
-                Return ResourceManager.GetString("MsgFailedShpMethodRefresh")
+                Return ResourceManager.GetString("MsgFailedShipMethodRefresh")
             End Get
         End Property
 
@@ -177,9 +177,9 @@ Namespace My.Resources
             End Get
         End Property
 
-        Friend ReadOnly Property MsgGetRows() As String
+        Friend ReadOnly Property MsgGetShipMethods() As String
             Get
-                Return ResourceManager.GetString("MsgGetRows")
+                Return ResourceManager.GetString("MsgGetShipMethods")
             End Get
         End Property
 

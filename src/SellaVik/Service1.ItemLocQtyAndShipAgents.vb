@@ -71,7 +71,7 @@ Partial Public Class Service1
                         Do
                             ' The query is rebuilt on every pass because the skip value is
                             ' allItems.Count, which grows by the size of each page.
-                            Utils.SetQueryString(connSettings, GetResourceString("multiple_parameters") & PageSize & GetResourceString("skip_parameter") & allItems.Count & where)
+                            Utils.SetQueryString(connSettings, GetResourceString("top_parameter") & PageSize & GetResourceString("skip_parameter") & allItems.Count & where)
                             uri = New Uri(connSettings.getURI(""))
                             Try
                                 ' Blocking on Result wraps request failures in an
@@ -297,7 +297,7 @@ Partial Public Class Service1
                         Utils.LogError(GetResourceString("save_all_message"), 4, False, "", "", 1, "", "", "")
                     End If
                 Else
-                    where = GetResourceString("having_clause") & Utils.FormatDate(lastSyncd, True, False, True)
+                    where = GetResourceString("modified_since_clause") & Utils.FormatDate(lastSyncd, True, False, True)
                 End If
 
                 If filter <> "" Then
@@ -323,7 +323,7 @@ Partial Public Class Service1
                         Dim items As New List(Of ApiRecords.CodeNameEntry)
 
                         Do
-                            Utils.SetQueryString(connSettings, GetResourceString("multiple_parameters") & PageSize & GetResourceString("skip_parameter") & allItems.Count & where)
+                            Utils.SetQueryString(connSettings, GetResourceString("top_parameter") & PageSize & GetResourceString("skip_parameter") & allItems.Count & where)
                             uri = New Uri(connSettings.getURI(""))
                             Try
                                 result = client.GetAsync(uri).Result

@@ -46,7 +46,7 @@ Partial Public Class Service1
                 Try
                     Try
                         'Get the record from BC
-                        Dim apiSettings As ApiConnectionSettings = Utils.CreateApiConfig(My.Resources.MsgGetRows & odataFilter)
+                        Dim apiSettings As ApiConnectionSettings = Utils.CreateApiConfig(My.Resources.MsgGetShipMethods & odataFilter)
                         Utils.SetQueryString(apiSettings, "")
                         Dim client As HttpClient = New HttpClient
                         Try
@@ -84,7 +84,7 @@ Partial Public Class Service1
                                             End If
                                         End If
                                     Else
-                                        Utils.LogError(My.Resources.MsgBC & ex.GetBaseException().Message, 1, False, "", "", 1, "", "", "")
+                                        Utils.LogError(My.Resources.MsgBCShipMethodsError & ex.GetBaseException().Message, 1, False, "", "", 1, "", "", "")
                                     End If
                                     Return
                                 End Try
@@ -101,15 +101,15 @@ Partial Public Class Service1
                                                 Exit Do
                                             End If
                                         Else
-                                            Utils.LogError(My.Resources.MsgBC & rsp.ReasonPhrase, 1, False, "", "", 1, "", "", "")
+                                            Utils.LogError(My.Resources.MsgBCShipMethodsError & rsp.ReasonPhrase, 1, False, "", "", 1, "", "", "")
                                             Return
                                         End If
                                     Catch ex As Exception
-                                        Utils.LogError(My.Resources.MsgBC & ex.Message, 1, False, "", "", 1, "", "", "")
+                                        Utils.LogError(My.Resources.MsgBCShipMethodsError & ex.Message, 1, False, "", "", 1, "", "", "")
                                         Return
                                     End Try
                                 Else
-                                    Utils.LogError(My.Resources.MsgBC & rsp.ReasonPhrase, 1, False, "", "", 1, "", "", "")
+                                    Utils.LogError(My.Resources.MsgBCShipMethodsError & rsp.ReasonPhrase, 1, False, "", "", 1, "", "", "")
                                     Return
                                 End If
                             Loop While myShipMethods.Count > 0 AndAlso myShipMethods.Count Mod PageSize = 0
@@ -201,7 +201,7 @@ Partial Public Class Service1
                                                     ' Any other per-row error is only logged. The loop
                                                     ' goes on, and the rows that succeeded are still
                                                     ' committed.
-                                                    Utils.LogError(My.Resources.MsgErrorpdatingTempShipMethods & ex.Message, 1, False, "", "", 1, "", "", "")
+                                                    Utils.LogError(My.Resources.MsgErrorUpdatingTempShipMethods & ex.Message, 1, False, "", "", 1, "", "", "")
                                                 End If
                                             End Try
                                         Next
@@ -239,7 +239,7 @@ Partial Public Class Service1
             Catch ex As Exception
                 ' Catches failures outside the fetch-and-store block, such as opening the
                 ' connection or building the filter.
-                Utils.LogError(My.Resources.MsgFailedShpMethodRefresh & ex.Message, 1, False, "", "", 1, "", "", "")
+                Utils.LogError(My.Resources.MsgFailedShipMethodRefresh & ex.Message, 1, False, "", "", 1, "", "", "")
             End Try
         End SyncLock
     End Sub
@@ -431,7 +431,7 @@ Partial Public Class Service1
                                                     InsertCmd.CommandText = updateSQL
                                                     InsertCmd.ExecuteNonQuery()
                                                 Else
-                                                    Utils.LogError(My.Resources.MsgErrorpdatingTempReasonCodes & ex.Message, 1, False, "", "", 1, "", "", "")
+                                                    Utils.LogError(My.Resources.MsgErrorUpdatingTempReasonCodes & ex.Message, 1, False, "", "", 1, "", "", "")
                                                 End If
                                             End Try
                                         Next

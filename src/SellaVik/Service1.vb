@@ -77,7 +77,7 @@ Partial Public Class Service1
                                 ' The skip offset is the number of records already gathered, so
                                 ' the third request skips 1000 when PageSize is 500. Token is also
                                 ' appended to every page's query string.
-                                Utils.SetQueryString(apiSettings, GetResourceString("HABCTOKENSTRING1") & PageSize & GetResourceString("HABCTOKEN3") & NAVCustomerString.Count & Token)
+                                Utils.SetQueryString(apiSettings, GetResourceString("CUSTEXPANDTOP") & PageSize & GetResourceString("CUSTPAGESKIP") & NAVCustomerString.Count & Token)
                                 Dim Url As Uri = New Uri(apiSettings.getURI(""))
                                 Try
                                     requestMessage = webClient.GetAsync(Url).Result
@@ -169,8 +169,8 @@ Partial Public Class Service1
                                 ' tables and still raises both update events.
                                 If NAVCustomerString.Count > 0 Then
 
-                                    insertSQL = GetResourceString("INSERTDELETEDSQL_CUSTOMER")
-                                    updateSQL = GetResourceString("INSERTINSERTEDSQL_CUSTOMER")
+                                    insertSQL = GetResourceString("INSERTSQL_CUSTOMER")
+                                    updateSQL = GetResourceString("UPDATESQL_CUSTOMER")
                                     ' A full reload starts with the insert text on the cleared
                                     ' table. An incremental run starts with the update text and
                                     ' falls back to insert for customers not yet stored.
