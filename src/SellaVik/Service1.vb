@@ -26,33 +26,33 @@ Partial Public Class Service1
     Public Sub RefreshCustomers(ByVal lastSyncd As Date?, ByVal filter As String)
         SyncLock [SyncLock]
             Dim fullSync As Boolean = False
-            Dim Token As String = ""
+            Dim customerFilter As String = ""
             Try
                 Dim SQLconn As System.Data.SqlClient.SqlConnection = Utils.ConnectDB()
-                ' BeginTransaction later needs an open connection, so getSQLConn must hand one
+                ' BeginTransaction later needs an open connection, so ConnectDB must hand one
                 ' back already open. Nothing ends the run before any request is made.
                 If SQLconn Is Nothing Then
                     Utils.LogError(GetResourceString("NOSQLCONN"), 1)
                     Exit Sub
                 End If
                 ' Any non-empty filter takes the full-reload path, so the clearing statements run
-                ' for filtered calls too. Token therefore stays empty when the filter is added
-                ' below.
+                ' for filtered calls too. customerFilter therefore stays empty when the filter is
+                ' added below.
                 If lastSyncd Is Nothing OrElse lastSyncd = System.DateTime.MinValue OrElse filter <> "" Then
                     fullSync = True
                     If Utils.verbose = True Then Utils.LogError(GetResourceString("FULLSYNCRUN"), 4)
                 Else
                     ' Incremental runs fetch only customers modified since lastSyncd. This text
                     ' goes into the endpoint and into each page request.
-                    Token = GetResourceString("CUSTMODIFIEDFILTER", Utils.FormatDate(lastSyncd, True, False, True))
+                    customerFilter = GetResourceString("CUSTMODIFIEDFILTER", Utils.FormatDate(lastSyncd, True, False, True))
                 End If
                 If filter <> "" Then
                     ' IIf evaluates both resource calls before it chooses one.
-                    Token = Token & IIf(Token <> "", GetResourceString("CUSTFILTERAND", filter), GetResourceString("CUSTFILTER", filter))
+                    customerFilter = customerFilter & IIf(customerFilter <> "", GetResourceString("CUSTFILTERAND", filter), GetResourceString("CUSTFILTER", filter))
                 End If
                 Try
                     Try
-                        Dim apiSettings As ApiRecords.ApiConnectionSettings = Utils.CreateApiConfig(GetResourceString("CUSTAPIENDPOINT", Token))
+                        Dim apiSettings As ApiRecords.ApiConnectionSettings = Utils.CreateApiConfig(GetResourceString("CUSTAPIENDPOINT", customerFilter))
                         Dim webClient = New HttpClient
                         Try
                             ' The timeout check in the request's Catch block matches the text
@@ -70,14 +70,14 @@ Partial Public Class Service1
                             webClient.DefaultRequestHeaders.Accept.Add(New MediaTypeWithQualityHeaderValue(GetResourceString("JSONMEDIATYPE")))
                             ' Holds every page fetched so far. Its Count is both the next skip
                             ' offset and the number of records written below.
-                            Dim NAVCustomerString As List(Of ApiRecords.Customer) = New List(Of ApiRecords.Customer)
+                            Dim NAVCustomerList As List(Of ApiRecords.Customer) = New List(Of ApiRecords.Customer)
                             Dim JSONCust As String
                             Dim NAVCustomers As List(Of ApiRecords.Customer) = New List(Of ApiRecords.Customer)
                             Do
                                 ' The skip offset is the number of records already gathered, so
-                                ' the third request skips 1000 when PageSize is 500. Token is also
+                                ' the third request skips 1000 when PageSize is 500. customerFilter is also
                                 ' appended to every page's query string.
-                                Utils.SetQueryString(apiSettings, GetResourceString("CUSTEXPANDTOP") & PageSize & GetResourceString("CUSTPAGESKIP") & NAVCustomerString.Count & Token)
+                                Utils.SetQueryString(apiSettings, GetResourceString("CUSTEXPANDTOP") & PageSize & GetResourceString("CUSTPAGESKIP") & NAVCustomerList.Count & customerFilter)
                                 Dim Url As Uri = New Uri(apiSettings.getURI(""))
                                 Try
                                     requestMessage = webClient.GetAsync(Url).Result
@@ -105,7 +105,7 @@ Partial Public Class Service1
                                             ' An empty page means the previous page was the last
                                             ' one. A run with no records at all also ends here.
                                             If NAVCustomers.Count > 0 Then
-                                                NAVCustomerString.AddRange(NAVCustomers)
+                                                NAVCustomerList.AddRange(NAVCustomers)
                                             Else
                                                 Exit Do
                                             End If
@@ -123,8 +123,8 @@ Partial Public Class Service1
                                     ' far and writes nothing.
                                     Exit Sub
                                 End If
-                            Loop While NAVCustomerString.Count > 0 AndAlso NAVCustomerString.Count Mod PageSize = 0
-                            If Utils.verbose Then Utils.LogError(NAVCustomerString.Count & GetResourceString("RECORDSRETRIEVED"), 4)
+                            Loop While NAVCustomerList.Count > 0 AndAlso NAVCustomerList.Count Mod PageSize = 0
+                            If Utils.verbose Then Utils.LogError(NAVCustomerList.Count & GetResourceString("RECORDSRETRIEVED"), 4)
                             ' Clearing and writing share one transaction. An exception that
                             ' escapes before Commit leaves the transaction uncommitted when it is
                             ' disposed. Disposing it then rolls it back and keeps the previous
@@ -167,7 +167,7 @@ Partial Public Class Service1
 
                                 ' With nothing fetched, a full reload still commits the cleared
                                 ' tables and still raises both update events.
-                                If NAVCustomerString.Count > 0 Then
+                                If NAVCustomerList.Count > 0 Then
 
                                     insertSQL = GetResourceString("INSERTSQL_CUSTOMER")
                                     updateSQL = GetResourceString("UPDATESQL_CUSTOMER")
@@ -225,72 +225,72 @@ Partial Public Class Service1
 
                                         mySqlCmd.Transaction = SQLTrans
 
-                                        For currentRec = 0 To NAVCustomerString.Count - 1
-                                            mySqlCmd.Parameters(GetResourceString("SQLCUSTNAME")).Value = NAVCustomerString(currentRec).displayName
+                                        For currentRec = 0 To NAVCustomerList.Count - 1
+                                            mySqlCmd.Parameters(GetResourceString("SQLCUSTNAME")).Value = NAVCustomerList(currentRec).displayName
                                             ' ADO.NET treats a parameter whose Value is Nothing as
                                             ' not supplied, so missing text fields are sent as
                                             ' DBNull.Value instead.
-                                            If NAVCustomerString(currentRec).contact IsNot Nothing Then
-                                                mySqlCmd.Parameters(GetResourceString("SQLFIELDCONTACT")).Value = NAVCustomerString(currentRec).contact
+                                            If NAVCustomerList(currentRec).contact IsNot Nothing Then
+                                                mySqlCmd.Parameters(GetResourceString("SQLFIELDCONTACT")).Value = NAVCustomerList(currentRec).contact
                                             Else
                                                 mySqlCmd.Parameters(GetResourceString("SQLFIELDCONTACT")).Value = DBNull.Value
                                             End If
-                                            If NAVCustomerString(currentRec).phoneNumber IsNot Nothing Then
-                                                mySqlCmd.Parameters(GetResourceString("SQLFIELDMAINPHONE")).Value = NAVCustomerString(currentRec).phoneNumber
+                                            If NAVCustomerList(currentRec).phoneNumber IsNot Nothing Then
+                                                mySqlCmd.Parameters(GetResourceString("SQLFIELDMAINPHONE")).Value = NAVCustomerList(currentRec).phoneNumber
                                             Else
                                                 mySqlCmd.Parameters(GetResourceString("SQLFIELDMAINPHONE")).Value = DBNull.Value
                                             End If
-                                            If NAVCustomerString(currentRec).otherPhone IsNot Nothing Then
-                                                mySqlCmd.Parameters(GetResourceString("SQLFIELDOTHERPHONE")).Value = NAVCustomerString(currentRec).otherPhone
+                                            If NAVCustomerList(currentRec).otherPhone IsNot Nothing Then
+                                                mySqlCmd.Parameters(GetResourceString("SQLFIELDOTHERPHONE")).Value = NAVCustomerList(currentRec).otherPhone
                                             Else
                                                 mySqlCmd.Parameters(GetResourceString("SQLFIELDOTHERPHONE")).Value = DBNull.Value
                                             End If
-                                            If NAVCustomerString(currentRec).email IsNot Nothing Then
-                                                mySqlCmd.Parameters(GetResourceString("SQLFIELDEMAIL1")).Value = NAVCustomerString(currentRec).email
+                                            If NAVCustomerList(currentRec).email IsNot Nothing Then
+                                                mySqlCmd.Parameters(GetResourceString("SQLFIELDEMAIL1")).Value = NAVCustomerList(currentRec).email
                                             Else
                                                 mySqlCmd.Parameters(GetResourceString("SQLFIELDEMAIL1")).Value = DBNull.Value
                                             End If
-                                            If NAVCustomerString(currentRec).email2 IsNot Nothing Then
-                                                mySqlCmd.Parameters(GetResourceString("SQLFIELDEMAIL2")).Value = NAVCustomerString(currentRec).email2
+                                            If NAVCustomerList(currentRec).email2 IsNot Nothing Then
+                                                mySqlCmd.Parameters(GetResourceString("SQLFIELDEMAIL2")).Value = NAVCustomerList(currentRec).email2
                                             Else
                                                 mySqlCmd.Parameters(GetResourceString("SQLFIELDEMAIL2")).Value = DBNull.Value
                                             End If
-                                            If NAVCustomerString(currentRec).country IsNot Nothing Then
-                                                mySqlCmd.Parameters(GetResourceString("SQLFIELDCOUNTRY")).Value = NAVCustomerString(currentRec).country
+                                            If NAVCustomerList(currentRec).country IsNot Nothing Then
+                                                mySqlCmd.Parameters(GetResourceString("SQLFIELDCOUNTRY")).Value = NAVCustomerList(currentRec).country
                                             Else
                                                 mySqlCmd.Parameters(GetResourceString("SQLFIELDCOUNTRY")).Value = DBNull.Value
                                             End If
-                                            If NAVCustomerString(currentRec).faxNo IsNot Nothing Then
-                                                mySqlCmd.Parameters(GetResourceString("SQLFIELDFAX")).Value = NAVCustomerString(currentRec).faxNo
+                                            If NAVCustomerList(currentRec).faxNo IsNot Nothing Then
+                                                mySqlCmd.Parameters(GetResourceString("SQLFIELDFAX")).Value = NAVCustomerList(currentRec).faxNo
                                             Else
                                                 mySqlCmd.Parameters(GetResourceString("SQLFIELDFAX")).Value = DBNull.Value
                                             End If
-                                            If NAVCustomerString(currentRec).contactsInformation IsNot Nothing AndAlso NAVCustomerString(currentRec).contactsInformation.Count > 0 Then
-                                                If NAVCustomerString(currentRec).contactsInformation.FindIndex(Function(e) e.contactAlternateEmail IsNot Nothing) > -1 Then
-                                                    mySqlCmd.Parameters(GetResourceString("SQLFIELDEMAIL3")).Value = NAVCustomerString(currentRec).contactsInformation.Find(Function(e) e.contactAlternateEmail IsNot Nothing).contactAlternateEmail
+                                            If NAVCustomerList(currentRec).contactsInformation IsNot Nothing AndAlso NAVCustomerList(currentRec).contactsInformation.Count > 0 Then
+                                                If NAVCustomerList(currentRec).contactsInformation.FindIndex(Function(e) e.contactAlternateEmail IsNot Nothing) > -1 Then
+                                                    mySqlCmd.Parameters(GetResourceString("SQLFIELDEMAIL3")).Value = NAVCustomerList(currentRec).contactsInformation.Find(Function(e) e.contactAlternateEmail IsNot Nothing).contactAlternateEmail
                                                 Else
                                                     mySqlCmd.Parameters(GetResourceString("SQLFIELDEMAIL3")).Value = DBNull.Value
                                                 End If
                                             Else
                                                 mySqlCmd.Parameters(GetResourceString("SQLFIELDEMAIL3")).Value = DBNull.Value
                                             End If
-                                            If NAVCustomerString(currentRec).addressLine1 IsNot Nothing Then
-                                                mySqlCmd.Parameters(GetResourceString("SQLFIELDADDRESS")).Value = NAVCustomerString(currentRec).addressLine1
+                                            If NAVCustomerList(currentRec).addressLine1 IsNot Nothing Then
+                                                mySqlCmd.Parameters(GetResourceString("SQLFIELDADDRESS")).Value = NAVCustomerList(currentRec).addressLine1
                                             Else
                                                 mySqlCmd.Parameters(GetResourceString("SQLFIELDADDRESS")).Value = DBNull.Value
                                             End If
-                                            If NAVCustomerString(currentRec).city IsNot Nothing Then
-                                                mySqlCmd.Parameters(GetResourceString("SQLFIELDCITY")).Value = NAVCustomerString(currentRec).city
+                                            If NAVCustomerList(currentRec).city IsNot Nothing Then
+                                                mySqlCmd.Parameters(GetResourceString("SQLFIELDCITY")).Value = NAVCustomerList(currentRec).city
                                             Else
                                                 mySqlCmd.Parameters(GetResourceString("SQLFIELDCITY")).Value = DBNull.Value
                                             End If
-                                            If NAVCustomerString(currentRec).state IsNot Nothing Then
-                                                mySqlCmd.Parameters(GetResourceString("SQLFIELDSTATE")).Value = NAVCustomerString(currentRec).state
+                                            If NAVCustomerList(currentRec).state IsNot Nothing Then
+                                                mySqlCmd.Parameters(GetResourceString("SQLFIELDSTATE")).Value = NAVCustomerList(currentRec).state
                                             Else
                                                 mySqlCmd.Parameters(GetResourceString("SQLFIELDSTATE")).Value = DBNull.Value
                                             End If
-                                            If NAVCustomerString(currentRec).postalCode IsNot Nothing Then
-                                                mySqlCmd.Parameters(GetResourceString("SQLFIELDZIP")).Value = NAVCustomerString(currentRec).postalCode
+                                            If NAVCustomerList(currentRec).postalCode IsNot Nothing Then
+                                                mySqlCmd.Parameters(GetResourceString("SQLFIELDZIP")).Value = NAVCustomerList(currentRec).postalCode
                                             Else
                                                 mySqlCmd.Parameters(GetResourceString("SQLFIELDZIP")).Value = DBNull.Value
                                             End If
@@ -298,55 +298,55 @@ Partial Public Class Service1
                                             mySqlCmd.Parameters(GetResourceString("SQLFIELDFOLDERLINK")).Value = DBNull.Value
                                             ' The same taxID fills both the tax ID and the tax
                                             ' registration number parameters.
-                                            If NAVCustomerString(currentRec).taxID IsNot Nothing Then
-                                                mySqlCmd.Parameters(GetResourceString("SQLFIELDTAXID")).Value = NAVCustomerString(currentRec).taxID
-                                                mySqlCmd.Parameters(GetResourceString("SQLFIELDTAXREGNO")).Value = NAVCustomerString(currentRec).taxID
+                                            If NAVCustomerList(currentRec).taxID IsNot Nothing Then
+                                                mySqlCmd.Parameters(GetResourceString("SQLFIELDTAXID")).Value = NAVCustomerList(currentRec).taxID
+                                                mySqlCmd.Parameters(GetResourceString("SQLFIELDTAXREGNO")).Value = NAVCustomerList(currentRec).taxID
                                             Else
                                                 mySqlCmd.Parameters(GetResourceString("SQLFIELDTAXID")).Value = DBNull.Value
                                                 mySqlCmd.Parameters(GetResourceString("SQLFIELDTAXREGNO")).Value = DBNull.Value
                                             End If
-                                            mySqlCmd.Parameters(GetResourceString("SQLFIELDLIMIT")).Value = NAVCustomerString(currentRec).creditLimit
-                                            mySqlCmd.Parameters(GetResourceString("SQLFIELDCUSTDISCPERC")).Value = NAVCustomerString(currentRec).customerDiscountPerc
-                                            mySqlCmd.Parameters(GetResourceString("SQLFIELDTAXLIABILITY")).Value = NAVCustomerString(currentRec).taxLiable
-                                            If NAVCustomerString(currentRec).currencyCode IsNot Nothing Then
-                                                mySqlCmd.Parameters(GetResourceString("SQLFIELDCURRENCY")).Value = NAVCustomerString(currentRec).currencyCode
+                                            mySqlCmd.Parameters(GetResourceString("SQLFIELDLIMIT")).Value = NAVCustomerList(currentRec).creditLimit
+                                            mySqlCmd.Parameters(GetResourceString("SQLFIELDCUSTDISCPERC")).Value = NAVCustomerList(currentRec).customerDiscountPerc
+                                            mySqlCmd.Parameters(GetResourceString("SQLFIELDTAXLIABILITY")).Value = NAVCustomerList(currentRec).taxLiable
+                                            If NAVCustomerList(currentRec).currencyCode IsNot Nothing Then
+                                                mySqlCmd.Parameters(GetResourceString("SQLFIELDCURRENCY")).Value = NAVCustomerList(currentRec).currencyCode
                                             Else
                                                 mySqlCmd.Parameters(GetResourceString("SQLFIELDCURRENCY")).Value = DBNull.Value
                                             End If
-                                            mySqlCmd.Parameters(GetResourceString("SQLFIELDLASTDATEMODIFIED")).Value = NAVCustomerString(currentRec).lastModifiedDateTime
-                                            If NAVCustomerString(currentRec).paymentTerm IsNot Nothing AndAlso NAVCustomerString(currentRec).paymentTerm.code IsNot Nothing Then
-                                                mySqlCmd.Parameters(GetResourceString("SQLFIELDPAYMENTTERMS")).Value = NAVCustomerString(currentRec).paymentTerm.code
+                                            mySqlCmd.Parameters(GetResourceString("SQLFIELDLASTDATEMODIFIED")).Value = NAVCustomerList(currentRec).lastModifiedDateTime
+                                            If NAVCustomerList(currentRec).paymentTerm IsNot Nothing AndAlso NAVCustomerList(currentRec).paymentTerm.code IsNot Nothing Then
+                                                mySqlCmd.Parameters(GetResourceString("SQLFIELDPAYMENTTERMS")).Value = NAVCustomerList(currentRec).paymentTerm.code
                                             Else
                                                 mySqlCmd.Parameters(GetResourceString("SQLFIELDPAYMENTTERMS")).Value = DBNull.Value
                                             End If
-                                            mySqlCmd.Parameters(GetResourceString("SQLFIELDINCLUDEINSHOPIFY")).Value = NAVCustomerString(currentRec).defaultValueOfInclInShopify = GetResourceString("YESSTR")
-                                            If NAVCustomerString(currentRec).webSite IsNot Nothing Then
-                                                mySqlCmd.Parameters(GetResourceString("SQLFIELDWEBSITE")).Value = NAVCustomerString(currentRec).webSite
+                                            mySqlCmd.Parameters(GetResourceString("SQLFIELDINCLUDEINSHOPIFY")).Value = NAVCustomerList(currentRec).defaultValueOfInclInShopify = GetResourceString("YESSTR")
+                                            If NAVCustomerList(currentRec).webSite IsNot Nothing Then
+                                                mySqlCmd.Parameters(GetResourceString("SQLFIELDWEBSITE")).Value = NAVCustomerList(currentRec).webSite
                                             Else
                                                 mySqlCmd.Parameters(GetResourceString("SQLFIELDWEBSITE")).Value = DBNull.Value
                                             End If
-                                            If NAVCustomerString(currentRec).paymentMethod IsNot Nothing Then
-                                                mySqlCmd.Parameters(GetResourceString("SQLFIELDPAYMENTMETH")).Value = NAVCustomerString(currentRec).paymentMethod
+                                            If NAVCustomerList(currentRec).paymentMethod IsNot Nothing Then
+                                                mySqlCmd.Parameters(GetResourceString("SQLFIELDPAYMENTMETH")).Value = NAVCustomerList(currentRec).paymentMethod
                                             Else
                                                 mySqlCmd.Parameters(GetResourceString("SQLFIELDPAYMENTMETH")).Value = DBNull.Value
                                             End If
-                                            If NAVCustomerString(currentRec).shipmentMethod IsNot Nothing Then
-                                                mySqlCmd.Parameters(GetResourceString("SQLFIELDSHIPMETHOD")).Value = NAVCustomerString(currentRec).shipmentMethod
+                                            If NAVCustomerList(currentRec).shipmentMethod IsNot Nothing Then
+                                                mySqlCmd.Parameters(GetResourceString("SQLFIELDSHIPMETHOD")).Value = NAVCustomerList(currentRec).shipmentMethod
                                             Else
                                                 mySqlCmd.Parameters(GetResourceString("SQLFIELDSHIPMETHOD")).Value = DBNull.Value
                                             End If
-                                            If NAVCustomerString(currentRec).customerPriceGroup IsNot Nothing Then
-                                                mySqlCmd.Parameters(GetResourceString("SQLFIELDGROUP")).Value = NAVCustomerString(currentRec).customerPriceGroup
+                                            If NAVCustomerList(currentRec).customerPriceGroup IsNot Nothing Then
+                                                mySqlCmd.Parameters(GetResourceString("SQLFIELDGROUP")).Value = NAVCustomerList(currentRec).customerPriceGroup
                                             Else
                                                 mySqlCmd.Parameters(GetResourceString("SQLFIELDGROUP")).Value = DBNull.Value
                                             End If
-                                            If NAVCustomerString(currentRec).salespersonCode IsNot Nothing Then
-                                                mySqlCmd.Parameters(GetResourceString("SQLFIELDSELLERCODE")).Value = NAVCustomerString(currentRec).salespersonCode
+                                            If NAVCustomerList(currentRec).salespersonCode IsNot Nothing Then
+                                                mySqlCmd.Parameters(GetResourceString("SQLFIELDSELLERCODE")).Value = NAVCustomerList(currentRec).salespersonCode
                                             Else
                                                 mySqlCmd.Parameters(GetResourceString("SQLFIELDSELLERCODE")).Value = DBNull.Value
                                             End If
-                                            mySqlCmd.Parameters(GetResourceString("SQLFIELDBLOCKED")).Value = Trim(NAVCustomerString(currentRec).blocked) <> ""
-                                            mySqlCmd.Parameters(GetResourceString("SQLFIELDPRICESINCLVAT")).Value = NAVCustomerString(currentRec).pricesIncludingVAT
+                                            mySqlCmd.Parameters(GetResourceString("SQLFIELDBLOCKED")).Value = Trim(NAVCustomerList(currentRec).blocked) <> ""
+                                            mySqlCmd.Parameters(GetResourceString("SQLFIELDPRICESINCLVAT")).Value = NAVCustomerList(currentRec).pricesIncludingVAT
 
                                             Try
                                                 ' ExecuteNonQuery returns the number of rows
