@@ -21,7 +21,7 @@ Partial Public Class Service1
             Try
                 Dim itemExpQtyTSQL As String
                 ' BeginTransaction requires an open connection, so this relies on
-                ' GetDatabaseConnection returning an open one, or Nothing.
+                ' ConnectDB returning an open one, or Nothing.
                 Dim itemExpQtyConn As SqlConnection = Utils.ConnectDB()
 
                 If itemExpQtyConn Is Nothing Then

@@ -261,7 +261,7 @@ Partial Public Class Service1
                 End If
             Catch ex As Exception
                 ' Catches errors that happen outside the inner Try, such as a failure in
-                ' GetConnection.
+                ' ConnectDB.
                 Utils.LogError(ERROR_TAX_CODES_KEY & ex.Message, 1, False, "", "", 1, "", "", "")
             End Try
 
