@@ -26,11 +26,11 @@ Partial Public Class Service1
         SyncLock LockManager.GetLock(StringTable.ReadAt42444Length28())
 
             Dim bFullRefresh As Boolean = False
-            Dim sqlFilter As String = ""
+            Dim odataFilter As String = ""
 
             Try
                 Dim sqlUsed As String
-                Dim sqlIUpdate As String
+                Dim sqlInsert As String
                 Dim sqlUpdate As String
                 ' BeginTransaction below needs an open connection, so the connection must come
                 ' back already open.
@@ -48,18 +48,18 @@ Partial Public Class Service1
                         Utils.LogError(StringTable.ReadAt41866Length84(), 4, False, "", "", 1, "", "", "")
                     End If
                 Else
-                    sqlFilter = StringTable.DecodeStringAt15992Len58() & Utils.FormatDate(lastSyncd, True, False, True)
+                    odataFilter = StringTable.DecodeStringAt15992Len58() & Utils.FormatDate(lastSyncd, True, False, True)
                 End If
 
-                ' A non-empty filter has already forced a full refresh, so sqlFilter is still
+                ' A non-empty filter has already forced a full refresh, so odataFilter is still
                 ' empty here and the second fragment always introduces the filter.
                 If filter <> "" Then
-                    sqlFilter = sqlFilter & IIf(sqlFilter <> "", StringTable.DecodeStringAt5230Len10() & filter, StringTable.DecodeStringAt2192Len18() & filter)
+                    odataFilter = odataFilter & IIf(odataFilter <> "", StringTable.DecodeStringAt5230Len10() & filter, StringTable.DecodeStringAt2192Len18() & filter)
                 End If
 
                 Try
 
-                    Dim apiConfig As ApiRecords.ApiConnectionSettings = Utils.CreateApiConfig(StringTable.ReadAt38540Length80() & sqlFilter)
+                    Dim apiConfig As ApiRecords.ApiConnectionSettings = Utils.CreateApiConfig(StringTable.ReadAt38540Length80() & odataFilter)
 
                     Using client As New HttpClient()
 
@@ -85,7 +85,7 @@ Partial Public Class Service1
                         ' request returns an empty array and Exit Do ends it.
                         Do
 
-                            Utils.SetQueryString(apiConfig, StringTable.ReadAt38540Length92() & PageSize & StringTable.DecodeStringAt31140Len14() & resultItemUOMs.Count & sqlFilter)
+                            Utils.SetQueryString(apiConfig, StringTable.ReadAt38540Length92() & PageSize & StringTable.DecodeStringAt31140Len14() & resultItemUOMs.Count & odataFilter)
                             requestUri = New Uri(apiConfig.getURI(""))
                             'send the request
                             Try
@@ -164,13 +164,13 @@ Partial Public Class Service1
 
                             'Add/Update the rows
                             If resultItemUOMs.Count > 0 Then
-                                sqlIUpdate = StringTable.ReadAt20738Length360()
+                                sqlInsert = StringTable.ReadAt20738Length360()
                                 sqlUpdate = StringTable.ReadAt4772Length336()
 
-                                ' A full refresh starts with sqlIUpdate because the table was just
+                                ' A full refresh starts with sqlInsert because the table was just
                                 ' emptied. An incremental run starts with sqlUpdate.
                                 If bFullRefresh Then
-                                    sqlUsed = sqlIUpdate
+                                    sqlUsed = sqlInsert
                                 Else
                                     sqlUsed = sqlUpdate
                                 End If
@@ -203,10 +203,10 @@ Partial Public Class Service1
 
                                         Try
                                             ' If the first statement touches no row, the row is
-                                            ' sent again with sqlIUpdate. The new CommandText
+                                            ' sent again with sqlInsert. The new CommandText
                                             ' stays in effect for every later row.
                                             If sqlCommand2.ExecuteNonQuery() = 0 Then
-                                                sqlCommand2.CommandText = sqlIUpdate
+                                                sqlCommand2.CommandText = sqlInsert
                                                 sqlCommand2.ExecuteNonQuery()
                                             End If
 
@@ -273,11 +273,11 @@ Partial Public Class Service1
         SyncLock LockManager.GetLock(StringTable.ReadAt49812Length42())
 
             Dim bFullRefresh As Boolean = False
-            Dim sqlFilter As String = ""
+            Dim odataFilter As String = ""
 
             Try
                 Dim sqlUsed As String
-                Dim sqlIUpdate As String
+                Dim sqlInsert As String
                 Dim sqlUpdate As String
                 Dim connection As System.Data.SqlClient.SqlConnection = Utils.ConnectDB()
 
@@ -292,18 +292,18 @@ Partial Public Class Service1
                         Utils.LogError(StringTable.ReadAt47038Length92(), 4, False, "", "", 1, "", "", "")
                     End If
                 Else
-                    sqlFilter = StringTable.DecodeStringAt15992Len58() & Utils.FormatDate(lastSyncd, True, False, True)
+                    odataFilter = StringTable.DecodeStringAt15992Len58() & Utils.FormatDate(lastSyncd, True, False, True)
                 End If
 
                 If filter <> "" Then
-                    ' Like RefreshItemUOM, sqlFilter is always empty here, because a non-empty
+                    ' Like RefreshItemUOM, odataFilter is always empty here, because a non-empty
                     ' filter has already forced a full refresh.
-                    sqlFilter = sqlFilter & IIf(sqlFilter <> "", StringTable.DecodeStringAt5230Len10() & filter, StringTable.DecodeStringAt2192Len18() & filter)
+                    odataFilter = odataFilter & IIf(odataFilter <> "", StringTable.DecodeStringAt5230Len10() & filter, StringTable.DecodeStringAt2192Len18() & filter)
                 End If
 
                 Try
 
-                    Dim apiConfig As ApiRecords.ApiConnectionSettings = Utils.CreateApiConfig(StringTable.ReadAt28390Length72() & sqlFilter)
+                    Dim apiConfig As ApiRecords.ApiConnectionSettings = Utils.CreateApiConfig(StringTable.ReadAt28390Length72() & odataFilter)
 
                     Using client As New HttpClient()
 
@@ -326,7 +326,7 @@ Partial Public Class Service1
                         ' far, and the loop stops on a short or empty page.
                         Do
 
-                            Utils.SetQueryString(apiConfig, StringTable.ReadAt32950Length84() & PageSize & StringTable.DecodeStringAt31140Len14() & resultPaymentMethods.Count & sqlFilter)
+                            Utils.SetQueryString(apiConfig, StringTable.ReadAt32950Length84() & PageSize & StringTable.DecodeStringAt31140Len14() & resultPaymentMethods.Count & odataFilter)
                             requestUri = New Uri(apiConfig.getURI(""))
                             'send the request
                             Try
@@ -403,11 +403,11 @@ Partial Public Class Service1
 
                             'Add/Update the rows
                             If resultPaymentMethods.Count > 0 Then
-                                sqlIUpdate = StringTable.ReadAt28516Length334()
+                                sqlInsert = StringTable.ReadAt28516Length334()
                                 sqlUpdate = StringTable.ReadAt14708Length310()
 
                                 If bFullRefresh Then
-                                    sqlUsed = sqlIUpdate
+                                    sqlUsed = sqlInsert
                                 Else
                                     sqlUsed = sqlUpdate
                                 End If
@@ -441,11 +441,11 @@ Partial Public Class Service1
 
                                         Try
                                             ' Same retry rule as RefreshItemUOM. Zero rows
-                                            ' affected switches to sqlIUpdate, and a matching
+                                            ' affected switches to sqlInsert, and a matching
                                             ' error message switches to sqlUpdate. The switched
                                             ' CommandText stays in effect for the remaining rows.
                                             If sqlCommand2.ExecuteNonQuery() = 0 Then
-                                                sqlCommand2.CommandText = sqlIUpdate
+                                                sqlCommand2.CommandText = sqlInsert
                                                 sqlCommand2.ExecuteNonQuery()
                                             End If
 
