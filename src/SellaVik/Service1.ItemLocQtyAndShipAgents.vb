@@ -17,7 +17,7 @@ Partial Public Class Service1
         ' table run one at a time. A second call waits here until the first has finished paging
         ' and writing.
         SyncLock LockManager.GetLock(GetResourceString("lock_item_loc_qty"))
-            Dim refreshed As Boolean = False
+            Dim fullRefresh As Boolean = False
             Dim where As String = ""
 
             Try
@@ -31,7 +31,7 @@ Partial Public Class Service1
                 ' is cleared and refilled. Only a dated call without a filter fetches changes
                 ' since lastSyncd.
                 If lastSyncd Is Nothing OrElse IsDBNull(lastSyncd) OrElse filter <> "" Then
-                    refreshed = True
+                    fullRefresh = True
                     If Utils.verbose Then
                         Utils.LogError(GetResourceString("save_all_message"), 4, False, "", "", 1, "", "", "")
                     End If
@@ -128,7 +128,7 @@ Partial Public Class Service1
                         ' Commit, disposing the uncommitted transaction rolls it back and the
                         ' table keeps its previous contents.
                         Using sqlTran As SqlTransaction = db.BeginTransaction()
-                            If refreshed Then
+                            If fullRefresh Then
                                 Using locDelete As New SqlCommand(GetResourceString("dalrolio_delete_location_quantity"), db)
                                     locDelete.Transaction = sqlTran
                                     locDelete.ExecuteNonQuery()
@@ -154,7 +154,7 @@ Partial Public Class Service1
                                 ' After a full delete the rows are new, so insert is tried first.
                                 ' An incremental run mostly touches existing rows, so update is
                                 ' tried first.
-                                If refreshed Then
+                                If fullRefresh Then
                                     sqlCmd = insertOrUpdate
                                 Else
                                     sqlCmd = updateSQL
@@ -279,7 +279,7 @@ Partial Public Class Service1
 
     Public Sub RefreshShipAgents(ByVal lastSyncd As Date?, ByVal filter As String)
         SyncLock LockManager.GetLock(GetResourceString("lock_ship_agents"))
-            Dim refreshed As Boolean = False
+            Dim fullRefresh As Boolean = False
             Dim where As String = ""
 
             Try
@@ -292,7 +292,7 @@ Partial Public Class Service1
                 ' Same rule as the item stock refresh: no previous sync or any filter means delete
                 ' and refill.
                 If lastSyncd Is Nothing OrElse IsDBNull(lastSyncd) OrElse filter <> "" Then
-                    refreshed = True
+                    fullRefresh = True
                     If Utils.verbose Then
                         Utils.LogError(GetResourceString("save_all_message"), 4, False, "", "", 1, "", "", "")
                     End If
@@ -367,7 +367,7 @@ Partial Public Class Service1
                         ' As in the item stock refresh, the deletes only take effect if the whole
                         ' refresh commits.
                         Using sqlTran As SqlTransaction = db.BeginTransaction()
-                            If refreshed Then
+                            If fullRefresh Then
                                 Using cmdDelete As New SqlCommand(GetResourceString("dalrolio_delete_ship_agent"), db)
                                     cmdDelete.Transaction = sqlTran
                                     cmdDelete.ExecuteNonQuery()
@@ -390,7 +390,7 @@ Partial Public Class Service1
 
 
                                 Dim sqlCmd As String
-                                If refreshed Then
+                                If fullRefresh Then
                                     sqlCmd = insertOrUpdate
                                 Else
                                     sqlCmd = updateSQL

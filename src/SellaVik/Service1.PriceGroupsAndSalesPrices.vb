@@ -359,11 +359,11 @@ Partial Public Class Service1
                                     ex = ex0
                                 End Try
                             Else
-                                ' reducedHistory is taken from the full list before RemoveAll
+                                ' currentPrices is taken from the full list before RemoveAll
                                 ' runs. The delete pass therefore sees every record matching
                                 ' currentPricing, even one also matched by futurePricing.
-                                Dim reducedHistory As List(Of ApiRecords.PurchasePrice)
-                                reducedHistory = salesPrices.FindAll(AddressOf ApiRecords.PurchasePrice.currentPricing)
+                                Dim currentPrices As List(Of ApiRecords.PurchasePrice)
+                                currentPrices = salesPrices.FindAll(AddressOf ApiRecords.PurchasePrice.currentPricing)
                                 ' Records matching futurePricing are dropped here and are never
                                 ' written in an incremental run.
                                 salesPrices.RemoveAll(AddressOf ApiRecords.PurchasePrice.futurePricing)
@@ -382,15 +382,15 @@ Partial Public Class Service1
                                         .Parameters.Add(TEXT_PARAMETER_NAME_PARAM_PRICEUNIT, SqlDbType.NVarChar)
                                         .Parameters.Add(TEXT_PARAMETER_NAME_PARAM_UNITID, SqlDbType.NVarChar)
 
-                                        For i As Integer = 0 To reducedHistory.Count - 1
+                                        For i As Integer = 0 To currentPrices.Count - 1
 
-                                            .Parameters(TEXT_PARAMETER_NAME_PARAM_ARTICLE).Value = reducedHistory(i).productNo
-                                            .Parameters(TEXT_PARAMETER_NAME_PARAM_VALIDFROMDATE).Value = reducedHistory(i).startingDate
-                                            .Parameters(TEXT_PARAMETER_NAME_PARAM_SELLINGUNIT).Value = reducedHistory(i).minimumQuantity
-                                            .Parameters(TEXT_PARAMETER_NAME_PARAM_ACCOUNTNUM).Value = reducedHistory(i).sourceNo
-                                            .Parameters(TEXT_PARAMETER_NAME_PARAM_CURRENCY).Value = reducedHistory(i).currencyCode
-                                            .Parameters(TEXT_PARAMETER_NAME_PARAM_PRICEUNIT).Value = reducedHistory(i).variantCode
-                                            .Parameters(TEXT_PARAMETER_NAME_PARAM_UNITID).Value = reducedHistory(i).unitOfMeasureCode
+                                            .Parameters(TEXT_PARAMETER_NAME_PARAM_ARTICLE).Value = currentPrices(i).productNo
+                                            .Parameters(TEXT_PARAMETER_NAME_PARAM_VALIDFROMDATE).Value = currentPrices(i).startingDate
+                                            .Parameters(TEXT_PARAMETER_NAME_PARAM_SELLINGUNIT).Value = currentPrices(i).minimumQuantity
+                                            .Parameters(TEXT_PARAMETER_NAME_PARAM_ACCOUNTNUM).Value = currentPrices(i).sourceNo
+                                            .Parameters(TEXT_PARAMETER_NAME_PARAM_CURRENCY).Value = currentPrices(i).currencyCode
+                                            .Parameters(TEXT_PARAMETER_NAME_PARAM_PRICEUNIT).Value = currentPrices(i).variantCode
+                                            .Parameters(TEXT_PARAMETER_NAME_PARAM_UNITID).Value = currentPrices(i).unitOfMeasureCode
                                             deleteCmd.ExecuteNonQuery()
                                         Next
                                     End With

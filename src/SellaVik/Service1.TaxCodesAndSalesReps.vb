@@ -75,7 +75,7 @@ Partial Public Class Service1
                             Dim FinalURL As Uri
                             Dim taxDetails As List(Of TaxDetail) = New List(Of TaxDetail)
 
-                            Dim nextItems As String
+                            Dim pageBody As String
                             Dim itemsList As List(Of TaxDetail) = New List(Of TaxDetail)
 
                             ' Each page is requested at an offset equal to the records collected
@@ -108,12 +108,12 @@ Partial Public Class Service1
                                 ' Pages fetched so far are discarded and the tables stay as they
                                 ' were.
                                 If response.IsSuccessStatusCode Then
-                                    nextItems = response.Content.ReadAsStringAsync().Result
+                                    pageBody = response.Content.ReadAsStringAsync().Result
                                     Try
                                         ' An empty body, or one that fails to parse, is logged and
                                         ' ends the run, as a non-success status does.
-                                        If nextItems <> "" Then
-                                            itemsList = JsonConvert.DeserializeObject(Of List(Of TaxDetail))(Utils.LoadJsonArray(nextItems).ToString())
+                                        If pageBody <> "" Then
+                                            itemsList = JsonConvert.DeserializeObject(Of List(Of TaxDetail))(Utils.LoadJsonArray(pageBody).ToString())
                                             If itemsList.Count > 0 Then
                                                 taxDetails.AddRange(itemsList)
                                             Else
@@ -330,7 +330,7 @@ Partial Public Class Service1
                             Dim FinalURL As Uri
                             Dim salesReps As List(Of CodeNameRecord) = New List(Of CodeNameRecord)
 
-                            Dim nextItems As String
+                            Dim pageBody As String
                             Dim itemsList As List(Of CodeNameRecord) = New List(Of CodeNameRecord)
 
                             Do
@@ -355,10 +355,10 @@ Partial Public Class Service1
                                     Exit Sub
                                 End Try
                                 If response.IsSuccessStatusCode Then
-                                    nextItems = response.Content.ReadAsStringAsync().Result
+                                    pageBody = response.Content.ReadAsStringAsync().Result
                                     Try
-                                        If nextItems <> "" Then
-                                            itemsList = JsonConvert.DeserializeObject(Of List(Of CodeNameRecord))(Utils.LoadJsonArray(nextItems).ToString())
+                                        If pageBody <> "" Then
+                                            itemsList = JsonConvert.DeserializeObject(Of List(Of CodeNameRecord))(Utils.LoadJsonArray(pageBody).ToString())
                                             If itemsList.Count > 0 Then
                                                 salesReps.AddRange(itemsList)
                                             Else
