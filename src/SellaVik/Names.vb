@@ -26,15 +26,15 @@ Namespace SellaVik
     ''' <summary>SQL of the refreshes (src/schema.sql holds their tables).</summary>
     Public Class SqlStrings
         Public Class UOMMaster
-            Public Const DelAllItems As String = "DELETE FROM UOM"
-            Public Const DelAllSupps As String = "TRUNCATE TABLE UOM"
+            Public Const DeleteAll As String = "DELETE FROM UOM"
+            Public Const TruncateAll As String = "TRUNCATE TABLE UOM"
             Public Const InsertFull As String = "INSERT INTO UOM (UOMName, UPCCode, ModifiedOn) VALUES (@UOMName, @UPCCode, @ModifiedOn)"
             Public Const UpdateModified As String = "UPDATE UOM SET UPCCode = @UPCCode, ModifiedOn = @ModifiedOn WHERE UOMName = @UOMName"
         End Class
 
         Public Class LocationMaster
-            Public Const DelAllItems As String = "DELETE FROM Location"
-            Public Const DelAllSupps As String = "TRUNCATE TABLE Location"
+            Public Const DeleteAll As String = "DELETE FROM Location"
+            Public Const TruncateAll As String = "TRUNCATE TABLE Location"
             Public Const InsertFull As String = "INSERT INTO Location (LocationName, Company, ModifiedOn) VALUES (@LocationName, @Company, @ModifiedOn)"
             Public Const UpdateModified As String = "UPDATE Location SET Company = @Company, ModifiedOn = @ModifiedOn WHERE LocationName = @LocationName"
         End Class
@@ -46,7 +46,7 @@ Namespace SellaVik
         ''' <summary>Text of its inner exception in that case.</summary>
         Private Const EXCEPTION_HIGHER_NO_CONNECTION As String = "An error occurred while sending the request."
         ''' <summary>Text SQL Server reports for a duplicate key.</summary>
-        Private Const EXCEPTION_DESSUPP_SUPP_UNIQUE As String = "Cannot insert duplicate key"
+        Private Const EXCEPTION_DUPLICATE_KEY As String = "Cannot insert duplicate key"
 
         ' RefreshTaxDetails and RefreshSalesReps (Service1.TaxCodesAndSalesReps.vb)
         Private Const TAX_CODES_LKEY As String = "TaxCode"
@@ -108,13 +108,13 @@ Namespace SellaVik
         Private Const WARNING_STRING_UNABLE_TO_REFRESH_SALES_PRICE As String = "Sales price refresh failed - "
         Private Const ERROR_STRING_UNABLE_TO_REFRESH_CUSTPRICEGROUP As String = "Customer price group refresh error - "
         Private Const ERROR_STRING_UNABLE_TO_REFRESH_SALES_PRICING As String = "Sales price refresh error - "
-        Private Const URL_COMMAND_RECEIVE As String = "customerPriceGroups"
+        Private Const URL_CUSTOMER_PRICE_GROUP As String = "customerPriceGroups"
         Private Const URL_SALES_PRICE As String = "salesPrices"
         Private Const TEXT_SLASH_CHARACTER As String = "/"
         ''' <summary>What follows the entity set and the slash: nothing.</summary>
         Private Const SERVICE_AUTHORISATION As String = ""
         Private Const TEXT_S_MODIFIED_FIELDNAME As String = "&$filter=systemModifiedAt"
-        Private Const TEXT_EQUALS As String = " gt "
+        Private Const TEXT_GREATER_THAN As String = " gt "
         Private Const TEXT_MODIFIED_URL As String = "&$filter="
         Private Const URL_FILTER As String = "systemModifiedAt gt "
         ''' <summary>The space that joins the start date's condition to the filter's start.</summary>

@@ -34,7 +34,7 @@ Partial Public Class Service1
                         Utils.LogError(TEXT_APP_INFO & INFO_STRING_CUSTPRICEGROUP_COMPLETERESYNC, 4)
                     End If
                 Else
-                    url = TEXT_S_MODIFIED_FIELDNAME & TEXT_EQUALS & Utils.FormatDate(lastSyncd.Value, True, False, True)
+                    url = TEXT_S_MODIFIED_FIELDNAME & TEXT_GREATER_THAN & Utils.FormatDate(lastSyncd.Value, True, False, True)
                 End If
                 If filter <> "" Then
                     ' The filter gets one prefix when url already holds a condition and another
@@ -44,7 +44,7 @@ Partial Public Class Service1
 
                 Try
 
-                    Dim apiConfig As ApiRecords.ApiConnectionSettings = Utils.CreateApiConfig(URL_COMMAND_RECEIVE & TEXT_SLASH_CHARACTER & SERVICE_AUTHORISATION & url)
+                    Dim apiConfig As ApiRecords.ApiConnectionSettings = Utils.CreateApiConfig(URL_CUSTOMER_PRICE_GROUP & TEXT_SLASH_CHARACTER & SERVICE_AUTHORISATION & url)
                     Using client As HttpClient = New HttpClient
                         ' The three-minute limit applies to each page request separately.
                         client.Timeout = TimeSpan.FromMinutes(3)

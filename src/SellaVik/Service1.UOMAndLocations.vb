@@ -143,14 +143,14 @@ Partial Public Class Service1
                             ' throws before Commit, disposing the uncommitted transaction rolls it
                             ' back and the old rows stay.
                             If doRefreshAll Then
-                                Using deleteCommand As SqlCommand = New SqlCommand(SqlStrings.UOMMaster.DelAllItems, Conn)
+                                Using deleteCommand As SqlCommand = New SqlCommand(SqlStrings.UOMMaster.DeleteAll, Conn)
                                     deleteCommand.Transaction = Trans
 
                                     deleteCommand.ExecuteNonQuery()
                                 End Using
 
                                 Try
-                                    Using truncateCommand As SqlCommand = New SqlCommand(SqlStrings.UOMMaster.DelAllSupps, Conn)
+                                    Using truncateCommand As SqlCommand = New SqlCommand(SqlStrings.UOMMaster.TruncateAll, Conn)
                                         truncateCommand.Transaction = Trans
 
                                         truncateCommand.ExecuteNonQuery()
@@ -219,7 +219,7 @@ Partial Public Class Service1
                                             ' the uncommitted transaction rolls back. Any other
                                             ' failure is logged and that record is skipped, while
                                             ' the rest still commit.
-                                            If ex.Message.Contains(EXCEPTION_DESSUPP_SUPP_UNIQUE) Then
+                                            If ex.Message.Contains(EXCEPTION_DUPLICATE_KEY) Then
                                                 updateCommand.CommandText = UpdateString
 
                                                 updateCommand.ExecuteNonQuery()
@@ -370,14 +370,14 @@ Partial Public Class Service1
                                 ' Delete and inserts share one transaction, so a failure before
                                 ' Commit restores the old rows.
                                 If doRefreshAll Then
-                                    Using deleteCommand As SqlCommand = New SqlCommand(SqlStrings.LocationMaster.DelAllItems, Conn)
+                                    Using deleteCommand As SqlCommand = New SqlCommand(SqlStrings.LocationMaster.DeleteAll, Conn)
                                         deleteCommand.Transaction = Trans
 
                                         deleteCommand.ExecuteNonQuery()
                                     End Using
 
                                     Try
-                                        Using truncateCommand As SqlCommand = New SqlCommand(SqlStrings.LocationMaster.DelAllSupps, Conn)
+                                        Using truncateCommand As SqlCommand = New SqlCommand(SqlStrings.LocationMaster.TruncateAll, Conn)
                                             truncateCommand.Transaction = Trans
 
                                             truncateCommand.ExecuteNonQuery()
@@ -435,7 +435,7 @@ Partial Public Class Service1
                                             Catch ex As Exception
                                                 ' A unique-key violation is retried as an update.
                                                 ' Other errors skip only this record.
-                                                If ex.Message.Contains(EXCEPTION_DESSUPP_SUPP_UNIQUE) Then
+                                                If ex.Message.Contains(EXCEPTION_DUPLICATE_KEY) Then
                                                     updateCommand.CommandText = UpdateString
 
                                                     updateCommand.ExecuteNonQuery()
