@@ -65,7 +65,7 @@ Namespace SellaVik
                                 Dim requestUri As Uri
                                 Dim comments As New List(Of ApiRecords.CommentLine)
                                 Dim content As String
-                                Dim tmp As New List(Of ApiRecords.CommentLine)
+                                Dim pageItems As New List(Of ApiRecords.CommentLine)
                                 Do
                                     ' The skip value is the number of rows already collected, so
                                     ' each request asks for the next page. Example: after two full
@@ -96,13 +96,13 @@ Namespace SellaVik
                                             ' An empty body, or one that fails to parse, is logged
                                             ' and ends the run, as a non-success status does.
                                             If content <> "" Then
-                                                tmp = JsonConvert.DeserializeObject(Of List(Of ApiRecords.CommentLine))(Utils.LoadJsonArray(content).ToString())
+                                                pageItems = JsonConvert.DeserializeObject(Of List(Of ApiRecords.CommentLine))(Utils.LoadJsonArray(content).ToString())
                                                 ' An empty page after full ones ends the download.
                                                 ' This covers a total that is an exact multiple of
                                                 ' PageSize, such as 1000 rows needing a third, empty
                                                 ' request.
-                                                If tmp.Count > 0 Then
-                                                    comments.AddRange(tmp)
+                                                If pageItems.Count > 0 Then
+                                                    comments.AddRange(pageItems)
                                                 Else
                                                     Exit Do
                                                 End If
@@ -279,7 +279,7 @@ Namespace SellaVik
                                 Dim requestUri As Uri
                                 Dim salesLineDiscount As New List(Of ApiRecords.SalesLineDiscount)
                                 Dim content As String
-                                Dim tmp As New List(Of ApiRecords.SalesLineDiscount)
+                                Dim pageItems As New List(Of ApiRecords.SalesLineDiscount)
                                 Do
                                     ' The skip value is the number of rows already collected.
                                     ' Example: after one full page the skip is 500.
@@ -303,11 +303,11 @@ Namespace SellaVik
                                         content = response.Content.ReadAsStringAsync().Result
                                         Try
                                             If content <> "" Then
-                                                tmp = JsonConvert.DeserializeObject(Of List(Of ApiRecords.SalesLineDiscount))(Utils.LoadJsonArray(content).ToString())
+                                                pageItems = JsonConvert.DeserializeObject(Of List(Of ApiRecords.SalesLineDiscount))(Utils.LoadJsonArray(content).ToString())
                                                 ' An empty page after full ones ends the download
                                                 ' when the total is an exact multiple of PageSize.
-                                                If tmp.Count > 0 Then
-                                                    salesLineDiscount.AddRange(tmp)
+                                                If pageItems.Count > 0 Then
+                                                    salesLineDiscount.AddRange(pageItems)
                                                 Else
                                                     Exit Do
                                                 End If

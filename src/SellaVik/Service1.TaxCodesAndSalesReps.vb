@@ -76,7 +76,7 @@ Partial Public Class Service1
                             Dim taxDetails As List(Of TaxDetail) = New List(Of TaxDetail)
 
                             Dim pageBody As String
-                            Dim itemsList As List(Of TaxDetail) = New List(Of TaxDetail)
+                            Dim pageItems As List(Of TaxDetail) = New List(Of TaxDetail)
 
                             ' Each page is requested at an offset equal to the records collected
                             ' so far. Paging continues while the total is a non-zero multiple of
@@ -113,9 +113,9 @@ Partial Public Class Service1
                                         ' An empty body, or one that fails to parse, is logged and
                                         ' ends the run, as a non-success status does.
                                         If pageBody <> "" Then
-                                            itemsList = JsonConvert.DeserializeObject(Of List(Of TaxDetail))(Utils.LoadJsonArray(pageBody).ToString())
-                                            If itemsList.Count > 0 Then
-                                                taxDetails.AddRange(itemsList)
+                                            pageItems = JsonConvert.DeserializeObject(Of List(Of TaxDetail))(Utils.LoadJsonArray(pageBody).ToString())
+                                            If pageItems.Count > 0 Then
+                                                taxDetails.AddRange(pageItems)
                                             Else
                                                 Exit Do
                                             End If
@@ -331,7 +331,7 @@ Partial Public Class Service1
                             Dim salesReps As List(Of CodeNameRecord) = New List(Of CodeNameRecord)
 
                             Dim pageBody As String
-                            Dim itemsList As List(Of CodeNameRecord) = New List(Of CodeNameRecord)
+                            Dim pageItems As List(Of CodeNameRecord) = New List(Of CodeNameRecord)
 
                             Do
                                 ' The offset is the count collected so far. Paging stops at the
@@ -358,9 +358,9 @@ Partial Public Class Service1
                                     pageBody = response.Content.ReadAsStringAsync().Result
                                     Try
                                         If pageBody <> "" Then
-                                            itemsList = JsonConvert.DeserializeObject(Of List(Of CodeNameRecord))(Utils.LoadJsonArray(pageBody).ToString())
-                                            If itemsList.Count > 0 Then
-                                                salesReps.AddRange(itemsList)
+                                            pageItems = JsonConvert.DeserializeObject(Of List(Of CodeNameRecord))(Utils.LoadJsonArray(pageBody).ToString())
+                                            If pageItems.Count > 0 Then
+                                                salesReps.AddRange(pageItems)
                                             Else
                                                 Exit Do
                                             End If
