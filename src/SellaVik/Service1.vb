@@ -75,8 +75,8 @@ Partial Public Class Service1
                             Dim NAVCustomers As List(Of ApiRecords.Customer) = New List(Of ApiRecords.Customer)
                             Do
                                 ' The skip offset is the number of records already gathered, so
-                                ' the third request skips 1000 when PageSize is 500. customerFilter is also
-                                ' appended to every page's query string.
+                                ' the third request skips 1000 when PageSize is 500.
+                                ' customerFilter is also appended to every page's query string.
                                 Utils.SetQueryString(apiSettings, GetResourceString("CUSTEXPANDTOP") & PageSize & GetResourceString("CUSTPAGESKIP") & NAVCustomerList.Count & customerFilter)
                                 Dim Url As Uri = New Uri(apiSettings.getURI(""))
                                 Try
